@@ -1,0 +1,15 @@
+Imports MeterSetting.Common
+
+Namespace Common
+    ''' <summary>
+    ''' Dispose releases nothing, so DB stays usable after this object is disposed.
+    ''' </summary>
+    Public Class BaseDao : Implements IDisposable
+
+        Public DB As DBCommon
+
+        Public Sub Dispose() Implements System.IDisposable.Dispose
+        End Sub
+
+    End Class
+End Namespace

@@ -1,0 +1,48 @@
+Namespace Common
+Public Class BaseDao
+    Implements IDisposable
+
+    ''' <summary>
+    ''' Set by subclass constructors; isExistTable reads it.
+    ''' </summary>
+    Public _TableName As String
+    Private _ErrMessage As String
+
+    Public Sub New()
+    End Sub
+
+    Public Property ErrMessage() As String
+        Get
+            Return _ErrMessage
+        End Get
+        Set(ByVal value As String)
+            _ErrMessage = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Holds no resources, so there is nothing to release.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
+
+    ''' <summary>
+    ''' 指定のテーブルが存在するか？
+    ''' </summary>
+    ''' <returns>存在するか * DBエラー時、Exceptionをthrowする</returns>
+    Public Function isExistTable() As Boolean
+        Return My.Application.DB.IsExistsTable(Me._TableName)
+    End Function
+
+    ''' <summary>
+    ''' SQL文字列リテラル用に単一引用符をエスケープする
+    ''' </summary>
+    Protected Shared Function EscapeSql(ByVal prmValue As String) As String
+        If prmValue Is Nothing Then
+            Return prmValue
+        End If
+        Return prmValue.Replace("'", "''")
+    End Function
+
+End Class
+End Namespace
