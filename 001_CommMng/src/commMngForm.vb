@@ -160,7 +160,7 @@ Public Class commMngForm
                       If _server.SerialNo <> "" Then
                           ser = _server.SerialNo
                       End If
-                      lblSerial.Text = _server.SerialNo
+                      lblSerial.Text = ser
                   End Sub)
     End Sub
     Private Sub DispTarget()
@@ -508,6 +508,8 @@ Public Class commMngForm
     End Sub
 
     Private Sub btnSystemEnd_Click(sender As System.Object, e As System.EventArgs) Handles btnSystemEnd.Click
+        ' Set before Me.Close, as in ProcessEnd, so the close ends the program instead of hiding it.
+        isEndByContextMenu = True
         _server.CloseMng()
         Me.Close()
     End Sub
