@@ -6,6 +6,7 @@ Namespace Common
   ''' </summary>
   ''' <remarks></remarks>
   Public Class DBCommon
+    Implements IDisposable
 
 #Region "メンバー"
     Private _con As OleDbConnection = Nothing
@@ -24,6 +25,7 @@ Namespace Common
     Private _DbType As String
     Private strConnectString = ""
     Public ConnectErrMsg As String = ""
+    Private _ExecuteSQLCount As Integer
 
     Private _ConnectionString As String
 #End Region
@@ -376,7 +378,7 @@ Namespace Common
     Public Function ExecuteSQL(ByVal sql As String) As Boolean
       Try
         Dim cmd As New OleDbCommand(sql, Me._con, Me._trn)
-        cmd.ExecuteNonQuery()
+        _ExecuteSQLCount = cmd.ExecuteNonQuery()
         cmd.Dispose()
 
         Return True
@@ -671,6 +673,63 @@ Namespace Common
       End Try
 
     End Function
+#End Region
+
+#Region "呼び出し形式"
+
+    ''' <summary>
+    '''   データテーブル取得（NonMessage=True のときは失敗しても空のデータテーブルを返す）
+    ''' </summary>
+    Public Function GetDataTable(ByVal sql As String, ByVal NonMessage As Boolean) As DataTable
+      Try
+        Return GetDataTable(sql)
+      Catch ex As Exception
+        If Not NonMessage Then Throw
+        Return New DataTable
+      End Try
+    End Function
+
+    ''' <summary>
+    '''   sql文の実行（NonMessage=True のときは失敗しても例外を投げず False を返す）
+    ''' </summary>
+    Public Function ExecuteSQL(ByVal sql As String, ByVal NonMessage As Boolean) As Boolean
+      Try
+        Return ExecuteSQL(sql)
+      Catch ex As Exception
+        If Not NonMessage Then Throw
+        Return False
+      End Try
+    End Function
+
+    ''' <summary>
+    '''   直前の ExecuteSQL で更新された行数
+    ''' </summary>
+    Public ReadOnly Property ExecuteSQLCount As Integer
+      Get
+        Return _ExecuteSQLCount
+      End Get
+    End Property
+
+    ''' <summary>
+    '''   接続中か
+    ''' </summary>
+    Public Shared Function IsDBConnect(ByVal prmDb As DBCommon) As Boolean
+      Return prmDb IsNot Nothing AndAlso prmDb._con IsNot Nothing AndAlso prmDb._con.State = ConnectionState.Open
+    End Function
+
+    ''' <summary>
+    '''   前後の空白を除き、INSERT文やUPDATE文に使用できるようにする
+    ''' </summary>
+    Public Function ConvertStrTrim(ByVal prmStr As String) As String
+      Return ConvertStr(Trim(prmStr))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+      If Me._con IsNot Nothing Then
+        Me._con.Close()
+      End If
+    End Sub
+
 #End Region
 
   End Class

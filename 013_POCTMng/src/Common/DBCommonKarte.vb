@@ -39,6 +39,9 @@ Public Class DBCommonKarte
     ''' <summary>クエリータイムアウト値</summary>
     Private _TimeOutSecond As Object = 5
 
+    ''' <summary>SetMdbで指定されたAccessファイル（指定時は KnjDbPath より優先）</summary>
+    Private _Mdb As String
+
     Public Sub New()
 
     End Sub
@@ -66,7 +69,7 @@ Public Class DBCommonKarte
                 ''Accessのとき
                 _DbType = "ACCESS"
                 prmConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Persist Security Info=False; Data Source="
-                prmConnectionString += prmRec.KnjDbPath
+                prmConnectionString += If(String.IsNullOrEmpty(_Mdb), prmRec.KnjDbPath, _Mdb)
                 _con.ConnectionString = prmConnectionString + _PassWordString
             End If
             _con.ConnectionString = prmConnectionString
@@ -190,6 +193,74 @@ Public Class DBCommonKarte
             Return False
         End Try
     End Function
+
+#Region "呼び出し形式"
+
+    Public Sub SetMdb(ByVal strMdb As String)
+        _Mdb = strMdb
+    End Sub
+
+    Public Function GetDbType() As String
+        Return _DbType
+    End Function
+
+    Public Shared Function IsDBConnect(ByVal prmDb As DBCommonKarte) As Boolean
+        Return prmDb IsNot Nothing AndAlso prmDb._con IsNot Nothing AndAlso prmDb._con.State = ConnectionState.Open
+    End Function
+
+    ''' <summary>
+    ''' NonMessage=False のときは失敗を呼び出し元へ投げ、True のときは空のデータテーブルを返す。
+    ''' </summary>
+    Public Function GetDataTable(ByVal sql As String, ByVal NonMessage As Boolean) As DataTable
+        Try
+            Return GetDataTableMain(sql)
+        Catch exp As Exception
+            If Not NonMessage Then Throw
+            Return New DataTable
+        End Try
+    End Function
+
+    Public Function ExecuteSQL(ByVal sql As String, Optional ByVal NonMessage As Boolean = False) As Boolean
+        Try
+            Using dc As New OleDbCommand(sql, _con, _trn)
+                dc.CommandTimeout = _TimeOutSecond
+                dc.ExecuteNonQuery()
+            End Using
+            Return True
+        Catch exp As Exception
+            LogWriter.WriteActionLog(LogWriter.OccuerdPointID.COMMONLOG, CLASS_NAME, System.Diagnostics.EventLogEntryType.Error, exp.Message + "sql:" + sql)
+            If Not NonMessage Then Throw
+            Return False
+        End Try
+    End Function
+
+    Public Sub BeginTransaction()
+        _trn = _con.BeginTransaction
+    End Sub
+
+    Public Sub CommitTransaction()
+        Try
+            If _trn IsNot Nothing Then _trn.Commit()
+        Finally
+            _trn = Nothing
+        End Try
+    End Sub
+
+    Public Sub RollbackTransaction()
+        Try
+            If _trn IsNot Nothing Then _trn.Rollback()
+        Finally
+            _trn = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>前後の空白を除き、「'」を「''」に変換する</summary>
+    Public Function ConvertStrTrim(ByVal prmStr As String) As String
+        If IsNothing(prmStr) Then Return ""
+        Return Trim(prmStr).Replace("'", "''")
+    End Function
+
+#End Region
 
 #Region "非同期処理用デリゲート"
     Public Delegate Function GetDataTableAsyncDelegete(ByVal sql As String) As DataTable

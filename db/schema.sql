@@ -1,0 +1,3 @@
+-- The database every program starts on, at its newest layout (SQLite, for the data stand-in in stubs/Data).
+-- Make it beside the programs: sqlite3 bin/SMBG.db < db/schema.sql
+-- Integer columns are INT (read back as Integer), text VARCHAR/TEXT, decimals FLOAT, dates DATETIME.

@@ -1,0 +1,211 @@
+' Part of the data stand-in (stubs/Data): what the OleDb and ADODB stand-ins share. Opens the SQLite file
+' a Jet / SQLOLEDB connection string names, rewrites the few forms of Jet SQL / T-SQL that the given SQL
+' uses and SQLite lacks, registers the Jet / T-SQL functions it calls, loads result rows into DataTables
+' and answers the OLE DB schema rowsets from SQLite's own catalogue.
+Imports System.Data.Common
+Imports System.Globalization
+Imports System.IO
+Imports System.Text.RegularExpressions
+Imports Mono.Data.Sqlite
+
+Namespace Global.System.Data.OleDb
+
+    Friend Module SqliteDialect
+
+        Private _registered As Boolean
+
+        ''' <summary>The file a connection string names by "Data Source", as a full path.</summary>
+        Public Function DataSourceOf(ByVal connectionString As String) As String
+            Dim m As Match = Regex.Match(If(connectionString, ""), "(?:^|;)\s*Data Source\s*=\s*(""[^""]*""|'[^']*'|[^;]*)", RegexOptions.IgnoreCase)
+            If Not m.Success Then Return ""
+            Dim file As String = m.Groups(1).Value.Trim().Trim(""""c, "'"c).Replace("\"c, Path.DirectorySeparatorChar)
+            If file = "" Then Return ""
+            If Not Path.IsPathRooted(file) Then file = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, file)
+            Return Path.GetFullPath(file)
+        End Function
+
+        Public Function Open(ByVal connectionString As String, ByVal timeoutSeconds As Integer) As SqliteConnection
+            Dim file As String = DataSourceOf(connectionString)
+            If file = "" Then Throw New ArgumentException("The connection string names no Data Source.")
+            If Not System.IO.File.Exists(file) Then Throw New FileNotFoundException("Could not find file '" & file & "'.", file)
+            RegisterFunctions()
+            Dim con As New SqliteConnection("Data Source=" & file & ";FailIfMissing=True;Default Timeout=" & Math.Max(timeoutSeconds, 1))
+            con.Open()
+            Return con
+        End Function
+
+        ''' <summary>Jet SQL / T-SQL forms that SQLite lacks: SELECT TOP n, CONVERT(INT, x).</summary>
+        Public Function Rewrite(ByVal sql As String) As String
+            Dim top As Match = Regex.Match(sql, "^(\s*SELECT\s+(?:DISTINCT\s+)?)TOP\s+(\d+)\s+", RegexOptions.IgnoreCase)
+            If top.Success Then
+                sql = top.Groups(1).Value & sql.Substring(top.Length).TrimEnd().TrimEnd(";"c) & " LIMIT " & top.Groups(2).Value
+            End If
+            Return Regex.Replace(sql, "\bCONVERT\s*\(\s*INT\s*,", "CINT(", RegexOptions.IgnoreCase)
+        End Function
+
+        Private Sub RegisterFunctions()
+            If _registered Then Return
+            SqliteFunction.RegisterFunction(GetType(NowFunction))
+            SqliteFunction.RegisterFunction(GetType(GetDateFunction))
+            SqliteFunction.RegisterFunction(GetType(CIntFunction))
+            _registered = True
+        End Sub
+
+        ''' <summary>Copies a result into a DataTable (columns added as the result names them).</summary>
+        Public Function Load(ByVal reader As DbDataReader, ByVal table As DataTable) As Integer
+            Dim columns As New List(Of DataColumn)
+            For i As Integer = 0 To reader.FieldCount - 1
+                Dim name As String = reader.GetName(i)
+                Dim column As DataColumn = table.Columns(name)
+                If column Is Nothing OrElse columns.Contains(column) Then
+                    Dim unique As String = name
+                    Dim n As Integer = 0
+                    Do While table.Columns.Contains(unique)
+                        n += 1
+                        unique = name & n
+                    Loop
+                    column = table.Columns.Add(unique, FieldType(reader, i))
+                End If
+                columns.Add(column)
+            Next
+            Dim count As Integer = 0
+            While reader.Read()
+                Dim values(columns.Count - 1) As Object
+                For i As Integer = 0 To columns.Count - 1
+                    values(i) = ValueOf(reader, i, columns(i).DataType)
+                Next
+                table.Rows.Add(values)
+                count += 1
+            End While
+            table.AcceptChanges()
+            Return count
+        End Function
+
+        Private Function FieldType(ByVal reader As DbDataReader, ByVal i As Integer) As Type
+            Try
+                Return reader.GetFieldType(i)
+            Catch
+                Return GetType(Object)
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' A cell as the column's type. Dates are read from their text, which the code writes as
+        ''' yyyy/MM/dd or yyyy-MM-dd (with or without the time) or yyyyMMddHHmmss.
+        ''' </summary>
+        Private Function ValueOf(ByVal reader As DbDataReader, ByVal i As Integer, ByVal type As Type) As Object
+            If reader.IsDBNull(i) Then Return DBNull.Value
+            If type Is GetType(DateTime) Then Return ParseDate(reader.GetString(i))
+            Dim value As Object = reader.GetValue(i)
+            If type Is GetType(Object) OrElse value.GetType() Is type Then Return value
+            Return Convert.ChangeType(value, type, CultureInfo.InvariantCulture)
+        End Function
+
+        Private ReadOnly DateFormats As String() = {"yyyy/MM/dd HH:mm:ss.FFFFFFF", "yyyy/MM/dd HH:mm:ss", "yyyy/MM/dd HH:mm", "yyyy/MM/dd",
+            "yyyy-MM-dd HH:mm:ss.FFFFFFF", "yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd HH:mm", "yyyy-MM-dd", "yyyy-MM-ddTHH:mm:ss.FFFFFFF",
+            "yyyyMMddHHmmss", "yyyyMMdd", "yyyy/M/d H:mm:ss", "yyyy/M/d"}
+
+        Public Function ParseDate(ByVal text As String) As DateTime
+            Return DateTime.ParseExact(text.Trim(), DateFormats, CultureInfo.InvariantCulture, DateTimeStyles.AllowWhiteSpaces)
+        End Function
+
+        ''' <summary>The OLE DB schema rowsets Tables, Columns and Primary_Keys, in their column order.</summary>
+        Public Function SchemaTable(ByVal con As SqliteConnection, ByVal schema As Guid, ByVal restrictions As Object()) As DataTable
+            Dim r(3) As String
+            If restrictions IsNot Nothing Then
+                For i As Integer = 0 To Math.Min(restrictions.Length, 4) - 1
+                    If restrictions(i) IsNot Nothing AndAlso Not IsDBNull(restrictions(i)) Then r(i) = restrictions(i).ToString()
+                Next
+            End If
+            Dim result As New DataTable(schema.ToString())
+            If schema = OleDbSchemaGuid.Tables Then
+                For Each name As String In {"TABLE_CATALOG", "TABLE_SCHEMA", "TABLE_NAME", "TABLE_TYPE", "TABLE_GUID", "DESCRIPTION", "TABLE_PROPID", "DATE_CREATED", "DATE_MODIFIED"}
+                    result.Columns.Add(name, GetType(Object))
+                Next
+                For Each row As DataRow In Catalogue(con).Rows
+                    Dim kind As String = If(row("type").ToString() = "view", "VIEW", "TABLE")
+                    If Matches(r(2), row("name")) AndAlso Matches(r(3), kind) Then
+                        result.Rows.Add(DBNull.Value, DBNull.Value, row("name"), kind)
+                    End If
+                Next
+            ElseIf schema = OleDbSchemaGuid.Columns OrElse schema = OleDbSchemaGuid.Primary_Keys Then
+                Dim names As String() = If(schema = OleDbSchemaGuid.Columns,
+                    {"TABLE_CATALOG", "TABLE_SCHEMA", "TABLE_NAME", "COLUMN_NAME", "COLUMN_GUID", "COLUMN_PROPID", "ORDINAL_POSITION", "COLUMN_HASDEFAULT", "COLUMN_DEFAULT", "COLUMN_FLAGS", "IS_NULLABLE", "DATA_TYPE", "TYPE_GUID", "CHARACTER_MAXIMUM_LENGTH", "CHARACTER_OCTET_LENGTH", "NUMERIC_PRECISION", "NUMERIC_SCALE", "DATETIME_PRECISION", "CHARACTER_SET_CATALOG", "CHARACTER_SET_SCHEMA", "CHARACTER_SET_NAME", "COLLATION_CATALOG", "COLLATION_SCHEMA", "COLLATION_NAME", "DOMAIN_CATALOG", "DOMAIN_SCHEMA", "DOMAIN_NAME", "DESCRIPTION"},
+                    {"TABLE_CATALOG", "TABLE_SCHEMA", "TABLE_NAME", "COLUMN_NAME", "COLUMN_GUID", "COLUMN_PROPID", "ORDINAL", "PK_NAME"})
+                For Each name As String In names
+                    result.Columns.Add(name, GetType(Object))
+                Next
+                For Each table As DataRow In Catalogue(con).Rows
+                    If table("type").ToString() <> "table" OrElse Not Matches(r(2), table("name")) Then Continue For
+                    Dim info As New DataTable
+                    Using cmd As New SqliteCommand("PRAGMA table_info(" & Quote(table("name").ToString()) & ")", con)
+                        Using reader As SqliteDataReader = cmd.ExecuteReader()
+                            info.Load(reader)
+                        End Using
+                    End Using
+                    Dim pkName As Match = Regex.Match(table("sql").ToString(), "CONSTRAINT\s+\[?(\w+)\]?\s+PRIMARY\s+KEY", RegexOptions.IgnoreCase)
+                    For Each col As DataRow In info.Rows
+                        If schema = OleDbSchemaGuid.Columns Then
+                            If Not Matches(r(3), col("name")) Then Continue For
+                            Dim length As Match = Regex.Match(col("type").ToString(), "\(\s*(\d+)\s*\)")
+                            result.Rows.Add(DBNull.Value, DBNull.Value, table("name"), col("name"), DBNull.Value, DBNull.Value,
+                                CLng(col("cid")) + 1, Not IsDBNull(col("dflt_value")), col("dflt_value"), DBNull.Value,
+                                CLng(col("notnull")) = 0, col("type").ToString(), DBNull.Value,
+                                If(length.Success, CObj(CLng(length.Groups(1).Value)), DBNull.Value))
+                        ElseIf CLng(col("pk")) > 0 Then
+                            result.Rows.Add(DBNull.Value, DBNull.Value, table("name"), col("name"), DBNull.Value, DBNull.Value,
+                                CLng(col("pk")), If(pkName.Success, pkName.Groups(1).Value, "PrimaryKey"))
+                        End If
+                    Next
+                Next
+            Else
+                Throw New NotSupportedException("Schema rowset " & schema.ToString() & " is not kept by the SQLite stand-in.")
+            End If
+            Return result
+        End Function
+
+        Private Function Catalogue(ByVal con As SqliteConnection) As DataTable
+            Dim dt As New DataTable
+            Using cmd As New SqliteCommand("SELECT type, name, IFNULL(sql, '') AS sql FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%' ORDER BY name", con)
+                Using reader As SqliteDataReader = cmd.ExecuteReader()
+                    dt.Load(reader)
+                End Using
+            End Using
+            Return dt
+        End Function
+
+        Private Function Matches(ByVal restriction As String, ByVal value As Object) As Boolean
+            Return restriction Is Nothing OrElse String.Equals(restriction, value.ToString(), StringComparison.OrdinalIgnoreCase)
+        End Function
+
+        Private Function Quote(ByVal name As String) As String
+            Return """" & name.Replace("""", """""") & """"
+        End Function
+
+    End Module
+
+    ''' <summary>Jet's Now() and T-SQL's GETDATE(): the local date and time.</summary>
+    <SqliteFunction(Name:="NOW", Arguments:=0, FuncType:=FunctionType.Scalar)>
+    Friend Class NowFunction
+        Inherits SqliteFunction
+        Public Overrides Function Invoke(ByVal args As Object()) As Object
+            Return DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss")
+        End Function
+    End Class
+
+    <SqliteFunction(Name:="GETDATE", Arguments:=0, FuncType:=FunctionType.Scalar)>
+    Friend Class GetDateFunction
+        Inherits NowFunction
+    End Class
+
+    ''' <summary>Jet's CINT(x) (and T-SQL's CONVERT(INT, x), rewritten to it): x as a whole number.</summary>
+    <SqliteFunction(Name:="CINT", Arguments:=1, FuncType:=FunctionType.Scalar)>
+    Friend Class CIntFunction
+        Inherits SqliteFunction
+        Public Overrides Function Invoke(ByVal args As Object()) As Object
+            If args(0) Is Nothing OrElse IsDBNull(args(0)) Then Return DBNull.Value
+            Return CLng(Math.Round(CDbl(args(0)), MidpointRounding.ToEven))
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,2 @@
+-- Stand-in for the hospital records ("karte") database, an outside system that DBCommonKarte callers read:
+-- the tables they read, in SQLite. Make it with: sqlite3 bin/KARTE.db < stubs/karte.sql
