@@ -70,6 +70,7 @@ Public Class MainWindow
             DB = New Common.DBCommon
             ' Shared, so each Display call replaces the connection seen through MainWindow.DB.
             DB.Connect()
+            Common.BaseDao.DB = DB
 
             '-----ViewModelクラス生成-----
             Dim viewModel As New TimezonePatternListViewModel

@@ -7,6 +7,11 @@ Public Class BaseDao
 
     Public _TableName As String
     Public Property ErrMessage As String
+    ''' <summary>
+    ''' The connection every DAO of this library uses; MainWindow.Display connects it and hands it on.
+    ''' Shared, like MainWindow.DB.
+    ''' </summary>
+    Public Shared Property DB As DBCommon
 
 #End Region
 
