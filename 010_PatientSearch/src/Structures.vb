@@ -70,6 +70,14 @@ Public Class Structures
         Unread = 1
     End Enum
 
+    ''' <summary>
+    ''' COMPLETE_STATUS of an order (OrderRegist compares it as text).
+    ''' </summary>
+    Public Enum OrderComplete
+        未完了 = 0
+        完了 = 1
+    End Enum
+
     Public Enum OrderFlgDiv
         Insert = 1
         Update = 2

@@ -23,6 +23,15 @@ Public Class Structures
         Sended = 1              '再送済
         Unsend_Sended = 8       '送信済
         UnTarget = 9            '対象外
+        Skip = 2                '処理対象外
+        ''' <summary>
+        ''' Names the resend checks use for the flag MeasExport leaves: sent (1), sent after an
+        ''' earlier failure (8), or still unsent (0).
+        ''' </summary>
+        Send = Sended
+        SendError = Unsend_Sended
+        [Error] = UnSend
+        Disable = UnSend
     End Enum
 #End Region
 
@@ -52,6 +61,7 @@ Public Class Structures
         LateNight = 8                   '深夜
         None = 0                        'なし
         All = 9
+        Reserve9 = All                  '検索条件：すべて
 
         ''' <summary>
         ''' Min and Max span 0 to 9, so a range check lets None and All through; Min shares 0 with
@@ -75,6 +85,8 @@ Public Class Structures
         Enabled = 1
         UnEnabled = 2
         All = 0
+        Ordered = Enabled               'オーダー済(ORDER_STATUSの登録値)
+        Delete = UnEnabled              '削除済
 
         Min = 0
         Max = 2
@@ -89,6 +101,7 @@ Public Class Structures
         Auto = 0        '自動
         Hand = 1        '手動
         All = 2
+        Manual = All    '検索条件の既定値：すべて
 
         Min = 0
         Max = 2
@@ -98,6 +111,9 @@ Public Class Structures
         Ng = 0
         Ok = 1
         All = 2
+        CompleteStatusOff = Ng          'COMPLETE_STATUS：未完了
+        CompleteStatusOn = Ok           'COMPLETE_STATUS：完了
+        Wait = All                      '検索条件の既定値：すべて
 
         Min = 0
         Max = 2

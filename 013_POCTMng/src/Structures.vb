@@ -142,6 +142,11 @@ Public Class Structures
         ''' before them.
         ''' </summary>
         NO
+        ''' <summary>
+        ''' SV側の状態。GetAuthType(測定器の認証結果)からは返らない。
+        ''' </summary>
+        SVNoLock = 5
+        SVLock = 6
     End Enum
     Structure POCTAuth
         ''' <summary>

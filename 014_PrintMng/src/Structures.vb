@@ -136,6 +136,13 @@ Public Class Structures
         ''' <summary>削除ソフト 履歴で取り込んだデータを参照用として表示する(Smartレグレ対応)</summary>
         SoftDel = 9
 
+        ''' <summary>
+        ''' Names the report rows use for the rows they shade as deleted: Delete and SoftDel.
+        ''' </summary>
+        data_del = Delete
+        UC_SKIP_DELETE = SoftDel
+        selected = SoftDel
+
     End Enum
 
 

@@ -51,6 +51,41 @@ Namespace Common
         End Sub
 
         ''' <summary>
+        ''' エラーログ出力.
+        ''' </summary>
+        ''' <param name="ex">発生した例外</param>
+        ''' <param name="strText">付加する文字列</param>
+        ''' <remarks>ログファイルは実行ファイルと同じフォルダのErrLog\yyyyMMdd.logとする。</remarks>
+        Public Shared Sub AddErrLog(ByVal ex As Exception, Optional ByVal strText As String = "")
+            ' Like Output_LocalLogMsg, a failure to write is swallowed.
+            Try
+                Dim logFolder As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ErrLog")
+                IO.Directory.CreateDirectory(logFolder)
+                Using sw As New IO.StreamWriter(IO.Path.Combine(logFolder, Now.ToString("yyyyMMdd") & ".log"), True, System.Text.Encoding.UTF8)
+                    sw.WriteLine("[" & Format(Now, "yyyy/MM/dd HH:mm:ss") & "]" & Space(1) & ex.Message & Space(1) & strText)
+                    sw.WriteLine(ex.StackTrace)
+                End Using
+            Catch
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' 未送信ログ出力(PoctUnsendフォルダ).
+        ''' </summary>
+        ''' <param name="strText">出力文字列</param>
+        ''' <param name="strDir">未送信フォルダ</param>
+        ''' <remarks>ログファイルは未送信フォルダのPoctUnsend.logとする。</remarks>
+        Public Shared Sub AddPoctunsendLog(ByVal strText As String, ByVal strDir As String)
+            Try
+                IO.Directory.CreateDirectory(strDir)
+                Using sw As New IO.StreamWriter(IO.Path.Combine(strDir, "PoctUnsend.log"), True, System.Text.Encoding.UTF8)
+                    sw.WriteLine("[" & Format(Now, "yyyy/MM/dd HH:mm:ss") & "]" & Space(1) & strText)
+                End Using
+            Catch
+            End Try
+        End Sub
+
+        ''' <summary>
         ''' VB6.0 Left関数同等.
         ''' </summary>
         ''' <param name="stTarget">対象文字列</param>

@@ -10,7 +10,7 @@ Public Class SoftKeyBoard
     ''' </summary>
     ''' <remarks></remarks>
     Public Shared Sub Open()
-        Process.Start("C:\Program Files\Common Files\microsoft shared\ink\TabTip.exe")
+        System.Diagnostics.Process.Start("C:\Program Files\Common Files\microsoft shared\ink\TabTip.exe")
     End Sub
 
     ''' <summary>
@@ -19,8 +19,8 @@ Public Class SoftKeyBoard
     ''' <remarks></remarks>
     Public Shared Sub Close()
         ' Kills every process named TabTip, not only one started by Open.
-        Dim ps As Process() = Process.GetProcessesByName("TabTip")
-        For Each p As Process In ps
+        Dim ps As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("TabTip")
+        For Each p As System.Diagnostics.Process In ps
             p.Kill()
         Next
     End Sub

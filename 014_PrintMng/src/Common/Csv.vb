@@ -8,6 +8,11 @@ Public Class Csv
     Public Shared DefEncoding As System.Text.Encoding = Nothing
 
     ''' <summary>
+    ''' 文字列項目の囲み文字
+    ''' </summary>
+    Public Const TextQuot As String = """"
+
+    ''' <summary>
     ''' Any failure reading the setting gives "", which selects Shift_JIS below.
     ''' </summary>
     Private Shared Function GetPoctEncodingValue() As String

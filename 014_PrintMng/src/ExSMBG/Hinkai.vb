@@ -3,7 +3,7 @@ Namespace ExSMBG
 ''' 比較に関する共通処理等を提供するクラス
 ''' </summary>
 ''' <remarks></remarks>
-Friend Class Hinkai
+Partial Friend Class Hinkai
 
     Public Shared Function GetHLDiv(ByVal prmGlucose As Integer) As String
         If IsNothing(prmGlucose) Then
@@ -38,23 +38,55 @@ Friend Class Hinkai
     End Function
 
     ''' <summary>
+    ''' 判定区分(H/L)の名称(GetHLFlgNameと同じ)
+    ''' </summary>
+    Public Shared Function GetHLName(ByVal prmHlFlg As String) As String
+        Return GetHLFlgName(prmHlFlg)
+    End Function
+
+    ''' <summary>
+    ''' マーク区分の名称
+    ''' </summary>
+    ''' <param name="prmDiv">マーク区分</param>
+    ''' <param name="prmIsNormalName">True=通常も名称を返す、False=通常は空文字</param>
+    Public Shared Function GetDivName(ByVal prmDiv As Structures.MarkDiv, ByVal prmIsNormalName As Boolean) As String
+        Dim Name As String = ""
+        Select Case prmDiv
+            Case Structures.MarkDiv.Normal
+                If prmIsNormalName Then
+                    Name = "Normal"
+                End If
+            Case Structures.MarkDiv.Control
+                Name = "Control"
+            Case Structures.MarkDiv.Delete, Structures.MarkDiv.SoftDel
+                Name = "Delete"
+            Case Structures.MarkDiv.TmpErr
+                Name = "Temp. error"
+            Case Structures.MarkDiv.AfterMeal
+                Name = "After meal"
+            Case Else
+        End Select
+        Return Name
+    End Function
+
+    ''' <summary>
     ''' Delete and SoftDel both show as "Del", and Normal shows as empty. Any other value, such as
     ''' TzChanged, returns the initial string of 20 spaces.
     ''' </summary>
-    Public Shared Function GetDivNameShort(ByVal prmDiv As PrintMng.Structures.MarkDiv) As String
+    Public Shared Function GetDivNameShort(ByVal prmDiv As Structures.MarkDiv) As String
         Dim Name As String = "                    "
         Select Case prmDiv
-            Case PrintMng.Structures.MarkDiv.Normal
+            Case Structures.MarkDiv.Normal
                 Name = ""
-            Case PrintMng.Structures.MarkDiv.Control
+            Case Structures.MarkDiv.Control
                 Name = "Con"
-            Case PrintMng.Structures.MarkDiv.Delete
+            Case Structures.MarkDiv.Delete
                 Name = "Del"
-            Case PrintMng.Structures.MarkDiv.TmpErr
+            Case Structures.MarkDiv.TmpErr
                 Name = "Tmp"
-            Case PrintMng.Structures.MarkDiv.AfterMeal
+            Case Structures.MarkDiv.AfterMeal
                 Name = "Meal"
-            Case PrintMng.Structures.MarkDiv.SoftDel
+            Case Structures.MarkDiv.SoftDel
                 Name = "Del"
             Case Else
         End Select
@@ -64,19 +96,38 @@ Friend Class Hinkai
     ''' <summary>
     ''' UnSend and Skip share the label "Not sent". An unlisted value returns 20 spaces.
     ''' </summary>
-    Public Shared Function GetHostSendFlgName(ByVal prmSendFlg As PrintMng.Structures.KarteSendDiv) As String
+    Public Shared Function GetHostSendFlgName(ByVal prmSendFlg As Structures.KarteSendDiv) As String
         Dim Name As String = "                    "
         Select Case prmSendFlg
-            Case PrintMng.Structures.KarteSendDiv.UnSend
+            Case Structures.KarteSendDiv.UnSend
                 Name = "Not sent"
-            Case PrintMng.Structures.KarteSendDiv.Sended
+            Case Structures.KarteSendDiv.Sended
                 Name = "It is already sent"
-            Case PrintMng.Structures.KarteSendDiv.Unsend_Sended
+            Case Structures.KarteSendDiv.Unsend_Sended
                 Name = "Dilayed sent"
-            Case PrintMng.Structures.KarteSendDiv.UnTarget
+            Case Structures.KarteSendDiv.UnTarget
                 Name = "Not for sending process"
-            Case PrintMng.Structures.KarteSendDiv.Skip
+            Case Structures.KarteSendDiv.Skip
                 Name = "Not sent"
+            Case Else
+        End Select
+        Return Name
+    End Function
+
+    ''' <summary>
+    ''' カルテ送信フラグの略称(一覧表示用)
+    ''' </summary>
+    Public Shared Function GetHostSendFlgShortName(ByVal prmSendFlg As Structures.KarteSendDiv) As String
+        Dim Name As String = ""
+        Select Case prmSendFlg
+            Case Structures.KarteSendDiv.UnSend, Structures.KarteSendDiv.Skip
+                Name = "Unsent"
+            Case Structures.KarteSendDiv.Sended
+                Name = "Sent"
+            Case Structures.KarteSendDiv.Unsend_Sended
+                Name = "Delayed"
+            Case Structures.KarteSendDiv.UnTarget
+                Name = "N/A"
             Case Else
         End Select
         Return Name
