@@ -369,27 +369,31 @@ Namespace Common
         ''' <summary>
         '''   時間帯の名称(Structures.TimeZoneDiv: 0=None … 8=LateNight, 9=All)
         ''' </summary>
-        Public Shared Function GetTimezoneAllNameByID(ByVal prmTimeZoneId As Integer) As String
+        ''' <remarks>
+        ''' The name functions below take the code as text, as the DB columns hold it; a number or an
+        ''' enum value passed in converts to its digits. An empty or unknown code gives "".
+        ''' </remarks>
+        Public Shared Function GetTimezoneAllNameByID(ByVal prmTimeZoneId As String) As String
             Select Case prmTimeZoneId
-                Case 0
+                Case "0"
                     Return "None"
-                Case 1
+                Case "1"
                     Return "Before breakfast"
-                Case 2
+                Case "2"
                     Return "After breakfast"
-                Case 3
+                Case "3"
                     Return "Before lunch"
-                Case 4
+                Case "4"
                     Return "After lunch"
-                Case 5
+                Case "5"
                     Return "Before dinner"
-                Case 6
+                Case "6"
                     Return "After dinner"
-                Case 7
+                Case "7"
                     Return "Before bed"
-                Case 8
+                Case "8"
                     Return "Nighttime"
-                Case 9
+                Case "9"
                     Return "All"
             End Select
             Return ""
@@ -429,13 +433,13 @@ Namespace Common
         ''' <summary>
         '''   処理状態の名称(Structures.OrderStatusDiv: 0=All、1=Ordered、2=Delete)
         ''' </summary>
-        Public Shared Function GetOrderStatusName(ByVal prmOrderStatus As Integer) As String
+        Public Shared Function GetOrderStatusName(ByVal prmOrderStatus As String) As String
             Select Case prmOrderStatus
-                Case 0
+                Case "0"
                     Return "All"
-                Case 1
+                Case "1"
                     Return "Valid"
-                Case 2
+                Case "2"
                     Return "Deleted"
             End Select
             Return ""
@@ -444,13 +448,13 @@ Namespace Common
         ''' <summary>
         '''   オーダーフラグ(ORDER_STATUS、Structures.OrderFlgDiv)の名称
         ''' </summary>
-        Public Shared Function GetOrderFlgName(ByVal prmOrderFlg As Integer) As String
+        Public Shared Function GetOrderFlgName(ByVal prmOrderFlg As String) As String
             Select Case prmOrderFlg
-                Case 1
+                Case "1"
                     Return "Registered"
-                Case 2
+                Case "2"
                     Return "Changed"
-                Case 3
+                Case "3"
                     Return "Deleted"
             End Select
             Return ""
@@ -459,13 +463,13 @@ Namespace Common
         ''' <summary>
         '''   完了区分の名称(Structures.OrderCompleteStatusDiv: 0=未完了、1=完了、2=すべて)
         ''' </summary>
-        Public Shared Function GetOrderCompleteStatusName(ByVal prmCompleteStatus As Integer) As String
+        Public Shared Function GetOrderCompleteStatusName(ByVal prmCompleteStatus As String) As String
             Select Case prmCompleteStatus
-                Case 0
+                Case "0"
                     Return "Incomplete"
-                Case 1
+                Case "1"
                     Return "Complete"
-                Case 2
+                Case "2"
                     Return "All"
             End Select
             Return ""
@@ -474,13 +478,13 @@ Namespace Common
         ''' <summary>
         '''   登録区分の名称(Structures.OrderEntryTypeDiv: 0=通常、1=手動設定、2=すべて)
         ''' </summary>
-        Public Shared Function GetOrderEntryTypeName(ByVal prmRegistKbn As Integer) As String
+        Public Shared Function GetOrderEntryTypeName(ByVal prmRegistKbn As String) As String
             Select Case prmRegistKbn
-                Case 0
+                Case "0"
                     Return "Auto"
-                Case 1
+                Case "1"
                     Return "Manual"
-                Case 2
+                Case "2"
                     Return "All"
             End Select
             Return ""
@@ -489,13 +493,13 @@ Namespace Common
         ''' <summary>
         '''   オーダー有無の名称(Structures.OrderRegistDiv: 0=登録済、1=未登録、2=すべて)
         ''' </summary>
-        Public Shared Function GetOrderRegistName(ByVal prmOrderRegist As Integer) As String
+        Public Shared Function GetOrderRegistName(ByVal prmOrderRegist As String) As String
             Select Case prmOrderRegist
-                Case 0
+                Case "0"
                     Return "Registered"
-                Case 1
+                Case "1"
                     Return "Unregistered"
-                Case 2
+                Case "2"
                     Return "All"
             End Select
             Return ""
