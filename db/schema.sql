@@ -16,3 +16,16 @@ CREATE TABLE IF NOT EXISTS INF_TIMEZONE_PATTERN (
   ZONE_08 VARCHAR(4),
   CONSTRAINT PK_INF_TIMEZONE_PATTERN PRIMARY KEY (PATTERN_ID)
 );
+
+-- 016_TimezonePatternRegist: the master's default time zones, which the default pattern copies
+-- (INF_MASTER's other columns and its start row belong with the other parts' INF_MASTER block).
+CREATE TABLE IF NOT EXISTS INF_MASTER (
+  TZ_TIME1_0 TEXT(4),
+  TZ_TIME1_1 TEXT(4),
+  TZ_TIME1_2 TEXT(4),
+  TZ_TIME1_3 TEXT(4),
+  TZ_TIME1_4 TEXT(4),
+  TZ_TIME2_0 TEXT(4),
+  TZ_TIME2_1 TEXT(4),
+  TZ_TIME2_2 TEXT(4)
+);
