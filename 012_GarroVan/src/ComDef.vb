@@ -88,3 +88,32 @@ Public Module ComFuncGL
 
 
 End Module
+
+''' <summary>
+''' 動作モード等の定義（PGRFID.config RfidSetting）
+''' </summary>
+Public Class ComDef
+
+    ''' <summary>
+    ''' 動作モード（PGMode）
+    ''' </summary>
+    Public Enum PG_MODE
+        ''' <summary>SVモード（既定）</summary>
+        SVMODE = 0
+        ''' <summary>Norvozo連携（TCP）</summary>
+        NORVOZO51 = 1
+        ''' <summary>Norvozo連携（UDP）</summary>
+        NORVOZO52UPPER = 2
+    End Enum
+
+    ''' <summary>
+    ''' 測定器の時刻が未来の場合の動作（TimeSetMode）
+    ''' </summary>
+    Public Enum IniTimeSetMode
+        ''' <summary>メッセージで知らせるのみ（既定）</summary>
+        Notification = 0
+        ''' <summary>測定器の時計を設定する</summary>
+        TimeSet = 1
+    End Enum
+
+End Class

@@ -181,10 +181,9 @@ Public Class frmMainGL
             mFrmMessageShowDelegate = New FrmMessageShowDelegate(AddressOf FrmMessageShow)
             mResetGUIDelegate = New ResetGUIDelegate(AddressOf ResetGUI)
             mUpdateChkStatusDelegate = New UpdateChkStatusDelegate(AddressOf UpdateChkStatus)
-            ' EndInvoke waits until ResetGUI has created mDeviceMemory, before the rest of
-            ' start-up runs.
-            Dim result As IAsyncResult = Me.BeginInvoke(mResetGUIDelegate) 'GUI Reset
-            Me.EndInvoke(result)
+            ' Invoke waits until ResetGUI has created mDeviceMemory, before the rest of
+            ' start-up runs (on the UI thread it runs at once; EndInvoke there waits forever under Mono).
+            Me.Invoke(mResetGUIDelegate) 'GUI Reset
             ' InitSocket returns at once when no server port was given.
             InitSocket()
             '設定ファイルのバージョン確認

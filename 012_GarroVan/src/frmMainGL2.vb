@@ -169,10 +169,9 @@ Public Class frmMainGL2
             mResetGUIDelegate = New ResetGUIDelegate(AddressOf ResetGUI)
             mUpdateChkStatusDelegate = New UpdateChkStatusDelegate(AddressOf UpdateChkStatus)
 
-            ' BeginInvoke followed by EndInvoke waits until ResetGUI has finished, so
-            ' mDeviceMemory exists when this method goes on.
-            Dim hand As IAsyncResult = BeginInvoke(mResetGUIDelegate, Nothing)
-            EndInvoke(hand)
+            ' Invoke waits until ResetGUI has finished, so mDeviceMemory exists when this method
+            ' goes on (on the UI thread it runs at once; EndInvoke there waits forever under Mono).
+            Invoke(mResetGUIDelegate)
             InitSocket()
 
             'ファイルバージョンアップ
