@@ -8,17 +8,7 @@ Imports Xunit
 ' loops send and take are built and read here with the code's own Command*/Recv*/BaseCmd rules.
 Public Class GarroVanTests
 
-    Private Shared ReadOnly PgRfidConfig As String
-
-    Shared Sub New()
-        ' The programs find their settings at BaseDirectory & "PGRFID.config". Mono gives the runner's
-        ' test domain the folder without its closing separator; a started program gets it with one.
-        Dim setup As AppDomainSetup = CType(GetType(AppDomain).GetProperty("SetupInformationNoCopy", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(AppDomain.CurrentDomain), AppDomainSetup)
-        If Not setup.ApplicationBase.EndsWith(Path.DirectorySeparatorChar) Then
-            setup.ApplicationBase &= Path.DirectorySeparatorChar
-        End If
-        PgRfidConfig = AppDomain.CurrentDomain.BaseDirectory & "PGRFID.config"
-    End Sub
+    Private Shared ReadOnly PgRfidConfig As String = AppDomain.CurrentDomain.BaseDirectory & "PGRFID.config"
 
 #Region "helpers"
 
@@ -214,6 +204,8 @@ Public Class GarroVanTests
 
     <Fact>
     Public Sub MeterMemory_ChunksOfTheNewestRecordsDecodeToRecordsAndQc()
+        TestDb.Create()
+        TestDb.Exec("INSERT INTO METER_POCT_UNAME (SERIAL_NO, USER_ID) VALUES ('GV0000000001', '0U01')")
         Dim image As Byte() = MeterMemory("GV0000000001", 3, 3)
         Dim dm As New GarroVan.DeviceMemory
         Dim length As Integer
@@ -248,9 +240,75 @@ Public Class GarroVanTests
         Assert.Equal(502, rec.MeasNoNotReset)
         Assert.StartsWith("102,240510090200,", rec.GetCSVData())
         Assert.Contains(",3,3," & "U01".PadRight(15) & ",2," & "P2".PadRight(15) & ",", rec.GetCSVData())
+        ' SV mode ends with the never-reset number and the operator / patient checks against the meter's lists.
+        Assert.EndsWith(",502,OK,NG", rec.GetCSVData())
         Assert.Equal("", dm.mem_meas_data(0).GetCSVData())
         Assert.StartsWith("300,240509000000,4," & "QC01".PadRight(15) & ",", dm.mem_meas_kekka_high.GetCSVData())
         Assert.Equal("V1.2,GV0000000001", dm.GetHeaderCSVData(False))
+    End Sub
+
+    <Fact>
+    Public Sub NewDataIndexAndWardMove_ComeFromTheDatabase()
+        TestDb.Create()
+        Dim frm As New GarroVan.frmMainGL
+        Try
+            ' The last measurement imported: INF_POCT_DEVICE in SV mode, PGRFIDDIFFMAS in the Norvozo modes.
+            Assert.Equal(-1, CInt(CallPrivate(frm, "GetDBReadIndex", "GV1")))
+            TestDb.Exec("INSERT INTO INF_POCT_DEVICE (SERIAL_NO, LAST_MEAS_SEQ) VALUES ('GV1', '498')")
+            Assert.Equal(498, CInt(CallPrivate(frm, "GetDBReadIndex", "GV1")))
+            WithPgRfid("<add Key=""PGMode"" Value=""1"" />",
+                Sub()
+                    Assert.Equal(-1, CInt(CallPrivate(frm, "GetDBReadIndex", "GV1")))
+                    TestDb.Exec("INSERT INTO PGRFIDDIFFMAS (SERIALNO, LASTMEASSEQ) VALUES ('GV1', '65530')")
+                    Assert.Equal(65530, CInt(CallPrivate(frm, "GetDBReadIndex", "GV1")))
+                End Sub)
+        Finally
+            frm.Dispose()
+        End Try
+
+        ' The data file's header says 1 when wards are in use and the meter's ward is not this PC's.
+        Dim dm As New GarroVan.DeviceMemory
+        dm.SetRecvData(MeterMemory("GV1", 0, 0), 0, 80, 0)
+        dm.CalcHeaderData()
+        Assert.Equal("V1.2,GV1,0", dm.GetHeaderCSVData())
+        TestDb.Exec("INSERT INTO INF_POCT_MASTER (BYOTO_USE_KBN) VALUES ('1');" &
+                    "INSERT INTO INF_POCT_TERM_LOCATION (TERM_ID, BYOTO_ID) VALUES ('" & Environment.MachineName & "', '1');" &
+                    "INSERT INTO INF_POCT_METER_LOCATION (SERIAL_NO, BYOTO_ID) VALUES ('GV1', '2')")
+        Assert.Equal("V1.2,GV1,1", dm.GetHeaderCSVData())
+        TestDb.Exec("UPDATE INF_POCT_METER_LOCATION SET BYOTO_ID = '1'")
+        Assert.Equal("V1.2,GV1,0", dm.GetHeaderCSVData())
+    End Sub
+
+    <Fact>
+    Public Sub DataFiles_NumberedDatFilesInRfidPathsAndNorvozoTextPerPort()
+        Dim smbg As String = AppDomain.CurrentDomain.BaseDirectory & "SMBG.config"
+        Dim saved As String = File.ReadAllText(smbg)
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "GarroVan" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+        Dim norvozo As String = Path.Combine(Application.StartupPath, "..", "LogComm", "COM(7)")
+        Try
+            TestDb.SetConfig("SMBG.config", "poct", "RFIDPath", dir)
+            TestDb.SetConfig("SMBG.config", "poct", "RFIDQcPath", dir & "QC" & Path.DirectorySeparatorChar)
+            Dim lines As New List(Of String) From {"102,240510090200,患者[CR][LF]2", "101,240510090100"}
+            Assert.True(New GarroVan.FileCreater().MakeDatFile("V1.2,GV1,0", lines))
+            Assert.True(New GarroVan.FileCreater().MakeDatFile("V1.2,GV1,0", lines.Take(1).ToList()))
+            Assert.True(New GarroVan.FileCreaterQC().MakeDatFile("V1.2,GV1", New List(Of String) From {"300,240509000000"}))
+
+            Assert.Equal({"000001.DAT", "000002.DAT"}, Directory.GetFiles(dir).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+            Assert.Equal("V1.2,GV1,0" & vbCrLf & "102,240510090200,患者" & vbCrLf & "2" & vbCrLf & "101,240510090100",
+                         File.ReadAllText(dir & "000001.DAT", Encoding.GetEncoding("shift_jis")))
+            Assert.Equal("V1.2,GV1" & vbCrLf & "300,240509000000", File.ReadAllText(dir & "QC" & Path.DirectorySeparatorChar & "000001.DAT"))
+
+            ' Norvozo modes: one yyyyMMddHHmmss.txt per import under ..\LogComm\COM(port)\MEAS.
+            Assert.True(New GarroVan.FileCreaterNorvozo().MakeDatFile(7, "V1.2,GV1", lines.Skip(1).ToList()))
+            Dim txt As String = Directory.GetFiles(Path.Combine(norvozo, "MEAS")).Single()
+            Assert.Matches("^\d{14}\.txt$", Path.GetFileName(txt))
+            Assert.Equal("V1.2,GV1" & vbCrLf & "101,240510090100", File.ReadAllText(txt))
+        Finally
+            File.WriteAllText(smbg, saved)
+            If Directory.Exists(dir) Then Directory.Delete(dir, True)
+            If Directory.Exists(norvozo) Then Directory.Delete(norvozo, True)
+            If Not Directory.EnumerateFileSystemEntries(Path.GetDirectoryName(norvozo)).Any() Then Directory.Delete(Path.GetDirectoryName(norvozo))
+        End Try
     End Sub
 
     <Fact>
@@ -287,22 +345,23 @@ Public Class GarroVanTests
             Sub()
                 Using dlg As New GarroVan.frmGLSetting
                     dlg.Show()
-                    Find(Of CheckBox)(dlg, "chkBuzzarOnConnected").Checked = False
+                    Find(Of CheckBox)(dlg, "chkBuzzarOnConnected").Checked = True
                     Find(Of CheckBox)(dlg, "chkBuzzarOnDisconnected").Checked = True
                     Find(Of TrackBar)(dlg, "trkVolume").Value = 30
                     Find(Of Button)(dlg, "btnUpdate").PerformClick()
                 End Using
-                Assert.Equal(0, GarroVan.ComFunc.getIniBuzzarOnConnected())
+                Assert.Equal(1, GarroVan.ComFunc.getIniBuzzarOnConnected())
                 Assert.Equal(1, GarroVan.ComFunc.getIniBuzzarOnDisconnected())
+                Assert.Equal(0, GarroVan.ComFunc.getIniBuzzarOnErrDisconnected())
                 Assert.Equal("30", GarroVan.PgRfidexeXML.GetValueBySettingConfig("RfidSetting", "BuzzarVol"))
 
                 Using dlg As New GarroVan.frmTakayaSetting
                     dlg.Show()
-                    Assert.False(Find(Of CheckBox)(dlg, "chkBuzzarOnConnected").Checked)
-                    Find(Of CheckBox)(dlg, "chkBuzzarOnErrDisconnected").Checked = False
+                    Assert.True(Find(Of CheckBox)(dlg, "chkBuzzarOnConnected").Checked)
+                    Find(Of CheckBox)(dlg, "chkBuzzarOnErrDisconnected").Checked = True
                     Find(Of Button)(dlg, "btnUpdate").PerformClick()
                 End Using
-                Assert.Equal(0, GarroVan.ComFunc.getIniBuzzarOnErrDisconnected())
+                Assert.Equal(1, GarroVan.ComFunc.getIniBuzzarOnErrDisconnected())
             End Sub)
     End Sub
 
