@@ -28,6 +28,8 @@ CREATE TABLE IF NOT EXISTS INF_MASTER (
   TZ_TIME2_0 TEXT(4),
   TZ_TIME2_1 TEXT(4),
   TZ_TIME2_2 TEXT(4)
+);
+
 -- 012_GarroVan (RFID reader): meters and the last measurement imported, ward move check, ID lists.
 CREATE TABLE IF NOT EXISTS INF_POCT_DEVICE (
   SERIAL_NO VARCHAR(20) PRIMARY KEY,
