@@ -24,6 +24,16 @@ Public Class BaseProcess
     Private Shared _pCount As Integer = 0
     Private Shared _allCount As Integer = 0
 
+    ''' <summary>
+    ''' Values for _ExecFlg and _ErrFlg: Complete (not running) and Success read back as False,
+    ''' Error_Cable_OffLine as True.
+    ''' </summary>
+    Public Enum StatusCode As Integer
+        Complete = 0
+        Success = 0
+        Error_Cable_OffLine = -1
+    End Enum
+
 
 #Region "処理制御フラグ"
     ''' <summary>

@@ -377,6 +377,8 @@ Public Class DataReciver
         bBuffer = Nothing
         result = Send("W001" & dateFromPc & "00|")
         reciveStr = Read(bBuffer)
+        ' The meter's earlier clock is not read here, so the AutoClockSync log gets the new value only.
+        OutputLog.OutPutAutoSyncLog(pcNow.ToString("yyyyMMdd"), pcNow.ToString("HHmm"), _serialNo, _frm.GetPatientID(_serialNo), "", "")
     End Sub
 
 

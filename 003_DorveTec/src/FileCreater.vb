@@ -302,6 +302,11 @@ Public Class FileCreater : Implements IDisposable
 End Class
 Public Class DeviceManagement
 
+    Public Const WM_DEVICECHANGE As Integer = SVHIDConstants.WM_DEVICECHANGE
+    Public Const DBT_DEVTYP_DEVICEINTERFACE As Integer = SVHIDConstants.DBT_DEVTYP_DEVICEINTERFACE
+    Public Const DIGCF_PRESENT As Integer = SVHIDConstants.DIGCF_PRESENT
+    Public Const DIGCF_DEVICEINTERFACE As Integer = SVHIDConstants.DIGCF_DEVICEINTERFACE
+
     <System.Runtime.InteropServices.DllImport("setupapi.dll", CharSet:=System.Runtime.InteropServices.CharSet.Auto, SetLastError:=True)>
     Public Shared Function SetupDiGetClassDevs(ByRef ClassGuid As Guid, ByVal Enumerator As IntPtr, ByVal hwndParent As IntPtr, ByVal Flags As Integer) As IntPtr
     End Function

@@ -246,9 +246,10 @@ Public Class SVHID
         '-------------------------------------------------------------------------
         ' Get HID Class GUID
         '-------------------------------------------------------------------------
-        Hid.HidD_GetHidGuid(HidGuid)
-        ' Any exception ends the scan with bRtnValue as it stood at that moment.
+        ' Any exception ends the scan with bRtnValue as it stood at that moment. Where hid.dll cannot
+        ' be loaded that is at once, and the meter counts as not connected.
         Try
+            Hid.HidD_GetHidGuid(HidGuid)
             '-------------------------------------------------------------------------
             ' Get Device Info Set
             '-------------------------------------------------------------------------
@@ -418,7 +419,7 @@ Public Class SVHID
     ' Create        : 
     ' Change        : 
     '---------------------------------------------------------------------------------
-    Public Function Write(ByVal nReportNo As Integer, ByVal bBuffer() As Byte) As Boolean
+    Public Overridable Function Write(ByVal nReportNo As Integer, ByVal bBuffer() As Byte) As Boolean
         '-------------------------------------------------------------------------
         ' Declare Variable
         '-------------------------------------------------------------------------
@@ -476,7 +477,7 @@ Public Class SVHID
     ' Create        : 
     ' Change        : 
     '---------------------------------------------------------------------------------
-    Public Function Read(ByVal nReportNo As Integer, ByRef bBuffer() As Byte) As Boolean
+    Public Overridable Function Read(ByVal nReportNo As Integer, ByRef bBuffer() As Byte) As Boolean
         '-------------------------------------------------------------------------
         ' Declare Variable
         '-------------------------------------------------------------------------
@@ -583,8 +584,8 @@ Public Class SVHID
         '-------------------------------------------------------------------------
         ' Get HID Class GUID
         '-------------------------------------------------------------------------
-        Hid.HidD_GetHidGuid(HidGuid)    'Get HID Class GUID
         Try
+            Hid.HidD_GetHidGuid(HidGuid)    'Get HID Class GUID
             '-------------------------------------------------------------------------
             ' Get BufferSize
             '-------------------------------------------------------------------------

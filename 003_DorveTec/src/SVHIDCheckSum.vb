@@ -17,7 +17,7 @@ Public Class SVHIDCheckSum
     ''' Lookup table for a 16-bit CRC with polynomial &amp;H1021. Init must run before
     ''' CRC16_Calculate; until then every entry reads 0.
     ''' </summary>
-    Private Shared CRC_CCITT_TABLE(255) As Integer
+    Friend Shared CRC_CCITT_TABLE(255) As Integer
     Private Shared mInitFlg As Boolean = False
 #End Region
 

@@ -550,8 +550,8 @@ Public Class frmMain
             CloseMsgForm()
             Exit Sub
         End If
-        ' Kept for StartWriteSetting, which compares the serial and passes mReadSetting to
-        ' WriteStart; Nothing becomes "".
+        ' Kept for StartWriteSetting, which loads the row of this terminal and serial and compares
+        ' the serial; Nothing becomes "".
         mReadTermID = SettingReader.GetTermID
         If mReadTermID Is Nothing Then
             mReadTermID = ""
@@ -625,7 +625,7 @@ Public Class frmMain
         ' Step 1 of 25 marks the database load as done before the meter write starts.
         BaseProcess.SetProcessCount(1)
         SettingWriter.ExecFlg = True
-        SettingWriter.WriteStart(mReadSetting)
+        SettingWriter.WriteStart(dtSetting)
         Do While SettingWriter.ExecFlg
             System.Threading.Thread.Sleep(50)
             UpdateWriteMsgForm(BaseProcess.GetProcessCount)
