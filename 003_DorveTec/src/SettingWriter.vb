@@ -4,8 +4,9 @@ Imports System.Threading
 ''' The reverse of SettingReader. GetSettingData loads the terminal's WORK_METER_SETUP row (filled
 ''' by SettingReader, edited by the meter setting program); WriteStart sends it to the meter on its
 ''' own worker thread, one command and reply per step, in the same framing the reader reads:
-''' W001 clock, W000 meter setting, W010 alarms, W009 glucose lower limit. Every path that ends the
-''' write sets _ExecFlg to Complete, and _ErrFlg separates success from failure.
+''' W001 clock, W000 meter setting (over the current R000 value), W010 alarms, W009 glucose lower
+''' limit. Every path that ends the write sets _ExecFlg to Complete, and _ErrFlg separates success
+''' from failure.
 ''' </summary>
 Public Class SettingWriter
     Inherits BaseProcess
@@ -158,8 +159,9 @@ Public Class SettingWriter
             processCnt += 1
             SetProcessCount(processCnt)
 
-            ' 測定器設定
-            Call SendCommand("W000" & GetMeterSetting() & "|")
+            ' 測定器設定（今の設定を読み、ここで扱わないビットはそのまま残す）
+            Call SendCommand("R000|")
+            Call SendCommand("W000" & GetMeterSetting(reciveStr.Substring(0, reciveStr.IndexOf("|"))) & "|")
             processCnt += 1
             SetProcessCount(processCnt)
 
@@ -226,14 +228,14 @@ Public Class SettingWriter
     End Sub
 
     ''' <summary>
-    ''' The reverse of SettingReader.SetMeterSetting: a 16-character bit string, index 0 the highest
-    ''' bit, with average at 5-7, FormatTime at 10, FormatDate at 12, Hypo at 13 and the buzzer at
-    ''' 14-15, sent as 4 hex digits. For example buzzer "1", Hypo "1", FormatDate "0", FormatTime
-    ''' "1" and average "1" give "01A5".
+    ''' The reverse of SettingReader.SetMeterSetting over the meter's current value (hex, as R000
+    ''' answers it): in its 16-character bit string, index 0 the highest bit, average goes to 5-7,
+    ''' FormatTime to 10, FormatDate to 12, Hypo to 13 and the buzzer to 14-15; the other bits stay.
+    ''' Sent as 4 hex digits: current "01A5" with buzzer "3" and Hypo "0" gives "01A3".
     ''' </summary>
-    Private Function GetMeterSetting() As String
+    Private Function GetMeterSetting(ByVal prmCurrent As String) As String
 
-        Dim strBinary As Char() = New String("0"c, 16).ToCharArray
+        Dim strBinary As Char() = Convert.ToString(Convert.ToInt32(prmCurrent, 16), 2).PadLeft(16, "0"c).ToCharArray
 
         With tSetting
             Convert.ToString(CInt(.AverageDisp), 2).PadLeft(3, "0"c).CopyTo(0, strBinary, 5, 3)
