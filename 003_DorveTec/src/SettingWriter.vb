@@ -70,37 +70,41 @@ Public Class SettingWriter
                 prmTermID = System.Environment.MachineName
             End If
 
-            Dim dt As DataTable = dba.GetDataTable("SELECT * FROM WORK_METER_SETUP")
+            Dim strSql As String = "SELECT * FROM WORK_METER_SETUP WHERE TERM_ID = ?"
+            Dim prms As New List(Of Object) From {prmTermID}
+            If prmSerialNo <> "" Then
+                strSql &= " AND SERIAL_NO = ?"
+                prms.Add(prmSerialNo)
+            End If
+            Dim dt As DataTable = dba.GetDataTable(strSql, prms.ToArray)
 
-            For Each row As DataRow In dt.Rows
-                If NullConvert(row("TERM_ID")) = prmTermID AndAlso (prmSerialNo = "" OrElse NullConvert(row("SERIAL_NO")) = prmSerialNo) Then
-                    With tSetting
-                        .TermID = NullConvert(row("TERM_ID"))
-                        .SerialNo = NullConvert(row("SERIAL_NO"))
-                        .ReadDateTime = NullConvert(row("READ_DATETIME"))
-                        .writeDateTime = NullConvert(row("WRITE_DATETIME"))
-                        .Status = NullConvert(row("STATUS"))
-                        .ProductCode = NullConvert(row("PRODUCT_CODE"))
-                        ' The table holds yyyyMMdd; the meter takes yyMMdd, as SettingReader reads it.
-                        .MeterDate = Right(NullConvert(row("METER_DATE")), 6)
-                        .MeterTime = NullConvert(row("METER_TIME"))
-                        .FormatTime = NullConvert(row("TIME_DISP"))
-                        .FormatDate = NullConvert(row("YYMM_DISP"))
-                        .BuzzerVolume = NullConvert(row("BUZZER_VOLUME"))
-                        .AverageDisp = NullConvert(row("AVERAGE_DISP"))
-                        .Alarm_1 = NullConvert(row("ALARM2_1"))
-                        .Alarm_2 = NullConvert(row("ALARM2_2"))
-                        .Alarm_3 = NullConvert(row("ALARM2_3"))
-                        .Alarm_4 = NullConvert(row("ALARM2_4"))
-                        .Alarm_5 = NullConvert(row("ALARM2_5"))
-                        ' TARGET_VAL_LOWER is Hypo and the lower limit joined, e.g. "1070".
-                        Dim strLower As String = NullConvert(row("TARGET_VAL_LOWER"))
-                        .Hypo = Left(strLower, 1)
-                        .TargetValLower = Mid(strLower, 2, 3)
-                    End With
-                    Exit For
-                End If
-            Next
+            If dt.Rows.Count > 0 Then
+                Dim row As DataRow = dt.Rows(0)
+                With tSetting
+                    .TermID = NullConvert(row("TERM_ID"))
+                    .SerialNo = NullConvert(row("SERIAL_NO"))
+                    .ReadDateTime = NullConvert(row("READ_DATETIME"))
+                    .writeDateTime = NullConvert(row("WRITE_DATETIME"))
+                    .Status = NullConvert(row("STATUS"))
+                    .ProductCode = NullConvert(row("PRODUCT_CODE"))
+                    ' The table holds yyyyMMdd; the meter takes yyMMdd, as SettingReader reads it.
+                    .MeterDate = Right(NullConvert(row("METER_DATE")), 6)
+                    .MeterTime = NullConvert(row("METER_TIME"))
+                    .FormatTime = NullConvert(row("TIME_DISP"))
+                    .FormatDate = NullConvert(row("YYMM_DISP"))
+                    .BuzzerVolume = NullConvert(row("BUZZER_VOLUME"))
+                    .AverageDisp = NullConvert(row("AVERAGE_DISP"))
+                    .Alarm_1 = NullConvert(row("ALARM2_1"))
+                    .Alarm_2 = NullConvert(row("ALARM2_2"))
+                    .Alarm_3 = NullConvert(row("ALARM2_3"))
+                    .Alarm_4 = NullConvert(row("ALARM2_4"))
+                    .Alarm_5 = NullConvert(row("ALARM2_5"))
+                    ' TARGET_VAL_LOWER is Hypo and the lower limit joined, e.g. "1070".
+                    Dim strLower As String = NullConvert(row("TARGET_VAL_LOWER"))
+                    .Hypo = Left(strLower, 1)
+                    .TargetValLower = Mid(strLower, 2, 3)
+                End With
+            End If
 
             If IsNothing(tSetting.TermID) Then
                 Message = "No setting data for " & prmTermID & "."
