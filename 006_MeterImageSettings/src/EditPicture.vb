@@ -671,7 +671,7 @@ Public Class EditPicture
             MessageBoxButtons.YesNo, MessageBoxIcon.Question) = _
             Windows.Forms.DialogResult.Yes Then
             Dim ext As String = LCase(txtFilePath.Text.Substring(txtFilePath.Text.LastIndexOf(".") + 1))
-            Dim filename As String = LCase(txtFilePath.Text.Substring(txtFilePath.Text.LastIndexOf("\") + 1))
+            Dim filename As String = LCase(Path.GetFileName(txtFilePath.Text))
             ' The output name is the source name up to its last '.', lowercased, e.g. Dial.JPG
             ' becomes dial.png. Sources that differ only in case or extension write to the same
             ' PNG and overwrite it.
@@ -697,7 +697,7 @@ Public Class EditPicture
             End If
 
 
-            filename = ModuleDemo.ImageSaveDirectory & "\" & filenamewoe & ".png"
+            filename = Path.GetFullPath(ModuleDemo.ImageSaveDirectory & "\" & filenamewoe & ".png")
 
             'ImageオブジェクトのSaveメソッドにより、PNG形式で保存する
             canvas.Save(filename, ImageFormat.Png)

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.IO
-Imports MyCommon
+Imports MeterImageSettings.MyCommon
 
 ''' <summary>
 ''' Main window for the custom screen and name images. It registers their paths in
@@ -198,7 +198,7 @@ Public Class FrmMain
             Txt4BitName.Text = My.Settings.IMG_NAME_TEXT_4Bit
             ' Field 0 is the font name, field 1 the size, field 2 the style and field 3 the
             ' colour as #RRGGBB.
-            Txt4BitFont.Font = New Font(My.Settings.IMG_NAME_FONT_4Bit.Split(",")(0), My.Settings.IMG_NAME_FONT_4Bit.Split(",")(1), My.Settings.IMG_NAME_FONT_4Bit.Split(",")(2))
+            Txt4BitFont.Font = New Font(My.Settings.IMG_NAME_FONT_4Bit.Split(",")(0), CType(My.Settings.IMG_NAME_FONT_4Bit.Split(",")(1), Single), CType(My.Settings.IMG_NAME_FONT_4Bit.Split(",")(2), FontStyle))
             Txt4BitFont.Text = My.Settings.IMG_NAME_FONT_4Bit.Split(",")(0) & "," & My.Settings.IMG_NAME_FONT_4Bit.Split(",")(1) & "pt," & GetFontStyleName(My.Settings.IMG_NAME_FONT_4Bit.Split(",")(2)) & "," & My.Settings.IMG_NAME_FONT_4Bit.Split(",")(3)
             Txt4BitFont.ForeColor = System.Drawing.ColorTranslator.FromHtml(My.Settings.IMG_NAME_FONT_4Bit.Split(",")(3))
             Pnl4BitFontColor.BackColor = System.Drawing.ColorTranslator.FromHtml(My.Settings.IMG_NAME_FONT_4Bit.Split(",")(3))
@@ -289,7 +289,7 @@ Public Class FrmMain
                 ' type.
                 mBmp16Bit = New Bitmap(Pic16Bit.Width, Pic16Bit.Height, Imaging.PixelFormat.Format24bppRgb)
                 bitExt = LCase(strPath.Substring(strPath.LastIndexOf(".") + 1))
-                pic16BitName = LCase(strPath.Substring(strPath.LastIndexOf("\") + 1))
+                pic16BitName = LCase(Path.GetFileName(strPath))
                 newpath = LCase(pic16BitName.Substring(0, pic16BitName.LastIndexOf(".")))
 
                 ' The stream is closed right away, so the source file stays free to be
@@ -307,7 +307,7 @@ Public Class FrmMain
 
                 ' The copy keeps the lower-cased original name inside the work folder. If a
                 ' file of that name already exists, it is kept as is and referenced.
-                pic16BitName = workdir & "\" & newpath & "." & bitExt
+                pic16BitName = Path.GetFullPath(workdir & "\" & newpath & "." & bitExt)
                 If Not File.Exists(pic16BitName) Then
                     mBmp16Bit.Save(pic16BitName, GetImageFormat(bitExt))
                 End If
@@ -348,9 +348,9 @@ Public Class FrmMain
                 ' extension picks the format.
                 newpath = My.Settings.IMG_PATH_16Bit.Replace("<%APP_PATH%>", Application.StartupPath) & "\default."
                 bitExt = LCase(mImgPath16Bit.Substring(mImgPath16Bit.LastIndexOf(".") + 1))
-                newpath = newpath & bitExt
+                newpath = Path.GetFullPath(newpath & bitExt)
                 mBmp16Bit.Save(newpath, GetImageFormat(bitExt))
-                filenames = IO.Directory.GetFiles(My.Settings.IMG_PATH_16Bit.Replace("<%APP_PATH%>", Application.StartupPath))
+                filenames = IO.Directory.GetFiles(Path.GetFullPath(My.Settings.IMG_PATH_16Bit.Replace("<%APP_PATH%>", Application.StartupPath)))
                 If Not IsNothing(filenames) Then
                     For i = 0 To filenames.Length - 1
                         ' Deletes every other "default." file, so Set16BitImage finds only the
@@ -871,10 +871,10 @@ Public Class FrmMain
                 ' The time stamp is the base file name. Two conversions within the same second
                 ' reuse the same names and overwrite the earlier files.
                 strImagePath = DateTime.Now.ToString("yyyyMMddHHmmss")
-                strImagePathPng = My.Settings.IMG_PATH_4Bit.Replace("<%APP_PATH%>", Application.StartupPath) & "\" & strImagePath & "_w.png"
+                strImagePathPng = Path.GetFullPath(My.Settings.IMG_PATH_4Bit.Replace("<%APP_PATH%>", Application.StartupPath) & "\" & strImagePath & "_w.png")
                 mBmp4Bit.Save(strImagePathPng, Imaging.ImageFormat.Png)
 
-                strImagePathGif = My.Settings.IMG_PATH_4Bit.Replace("<%APP_PATH%>", Application.StartupPath) & "\" & strImagePath & ".gif"
+                strImagePathGif = Path.GetFullPath(My.Settings.IMG_PATH_4Bit.Replace("<%APP_PATH%>", Application.StartupPath) & "\" & strImagePath & ".gif")
                 rtn = myBitmap.Create4bppIndexedGifBy24RGB(strImagePathPng, strImagePathGif)
                 If Not rtn Then
                     MsgBox("[M-30]名前画像のインデックスカラー画像変換処理でエラーが発生しました。" & vbCrLf & myBitmap.Message, MsgBoxStyle.Critical, "エラー")

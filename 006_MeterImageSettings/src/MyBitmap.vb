@@ -179,13 +179,13 @@ Public Class MyBitmap
 			data = newImage.LockBits(myRectangle, ImageLockMode.WriteOnly, PixelFormat.Format8bppIndexed)
 
 			Dim ptr As IntPtr = data.Scan0
-			Dim pos As Integer
+			Dim pos As IntPtr
 			' With a negative stride the rows run bottom-up, so the copy starts at the last row,
 			' which is the lowest address.
 			If data.Stride > 0 Then
-				pos = ptr.ToInt32()
+				pos = ptr
 			Else
-				pos = ptr.ToInt32() + data.Stride * (height - 1)
+				pos = IntPtr.Add(ptr, data.Stride * (height - 1))
 			End If
 
 			' Each buffer row is the absolute stride long, so the padding bytes after the width
@@ -251,10 +251,12 @@ Public Class MyBitmap
 				Next
 			Next
 
-			' The whole buffer is copied to the locked bits in one call, using the Int32 address.
+			' The whole buffer is copied to the locked bits in one call.
 			MyBitmap.Win32API.CopyArrayTo(pos, b2, height * w)
 
 			newImage.UnlockBits(data)
+
+			newImage.Save(filename, ImageFormat.Gif)
 
 			newImage32.Dispose()
 			newImage.Dispose()
@@ -342,21 +344,15 @@ Public Class MyBitmap
     End Sub
 
 	''' <summary>
-	''' RtlMoveMemory is declared with the destination as an Int32 address and the source as a byte
-	''' array.
+	''' Copies cbCopy bytes of the byte array to the destination address (Marshal.Copy, which also
+	''' takes a 64-bit address).
 	''' </summary>
 	Public Class Win32API
-		' Why ? : CopyMemory() は、System.Runtime.InteropServices.Marshal クラスの Copy メソッドに
-		'         置き換えられるが、CopyMemory() の方が「200～300」倍速い。
-		' Note : Function引数のCbCopyは、RtlMoveMemory Functionの場合のみ
-		'        Arrayの要素数と合致しなければならない。合致しない場合、"0"がセットされる
-		'        ( つまり、Bitmapに反映されない・・・)
-		' Add : SetLastErrorを追加した。
-		' Error : A general access problem occurred. って Error 09 が GetLastError で得られたケース。
-		Declare Auto Sub CopyArrayTo Lib "KERNEL32.DLL" Alias "RtlMoveMemory" _
-			(ByVal hpvDest As System.Int32, _
+		Public Shared Sub CopyArrayTo(ByVal hpvDest As IntPtr, _
 			 ByVal hpvSource As Byte(), _
 			 ByVal cbCopy As Integer)
+			Marshal.Copy(hpvSource, 0, hpvDest, cbCopy)
+		End Sub
 	End Class
 
 

@@ -393,4 +393,17 @@ Namespace My
 End Namespace
 
 Namespace My
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.MeterImageSettings.My.MySettings
+            Get
+                Return Global.MeterImageSettings.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
