@@ -571,7 +571,7 @@ Partial Class FrmMain
         'FrmMain
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(790, 585)
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.BtnClose)

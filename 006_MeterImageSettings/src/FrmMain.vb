@@ -764,12 +764,13 @@ Public Class FrmMain
         Return True
     End Function
     ''' <summary>
-    ''' Application.Exit still raises FormClosing, so the confirmation and the work-table
-    ''' cleanup apply here too.
+    ''' Closing the main form ends the program and raises FormClosing and FormClosed, so the
+    ''' confirmation and the work-table cleanup apply here too (Mono's Application.Exit skips
+    ''' FormClosed).
     ''' </summary>
     Private Sub BtnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.Click
         '終了時の処理
-        Application.Exit()
+        Close()
     End Sub
 
     Private Function SetActionNum(ByVal nNum As Integer) As Boolean
