@@ -1,6 +1,5 @@
 Imports System.Windows.Controls
 Imports POCTMng.Common
-Imports PatientSearch.PatientDataTableAdapters
 Imports PatientRegist.DataRegistTableAdapters
 
 
