@@ -93,7 +93,34 @@ Public Class PatientSearchModel
         ' 再検索で行が重ならないよう先にクリアする
         PatientList.Clear()
         SelectedPatient = Nothing
-        'TODO search
+
+        Dim sql As String = "SELECT PATIENT_ID, PATIENT_NM FROM INF_PATIENT"
+        Dim wkWhere As String = String.Empty
+        Dim prms As New List(Of Object)
+        If Trim(_SearchPatientId) <> String.Empty Then
+            wkWhere &= " PATIENT_ID LIKE ?"
+            prms.Add("%" & Trim(_SearchPatientId) & "%")
+        End If
+        If Trim(_SearchPatientName) <> String.Empty Then
+            ' 両方入力時は両方を満たす患者
+            If wkWhere <> String.Empty Then
+                wkWhere &= " AND "
+            End If
+            wkWhere &= " PATIENT_NM LIKE ?"
+            prms.Add("%" & Trim(_SearchPatientName) & "%")
+        End If
+        If wkWhere <> String.Empty Then
+            sql &= " WHERE " & wkWhere
+        End If
+        sql &= " ORDER BY PATIENT_ID"
+
+        Dim dt As DataTable = _DB.GetDataTable(sql, prms.ToArray)
+        For Each dr As DataRow In dt.Rows
+            Dim rec As New PatientSearchResult
+            rec.PatientId = Common.Text.NullConvert(dr.Item("PATIENT_ID")).ToString
+            rec.PatientName = Common.Text.NullConvert(dr.Item("PATIENT_NM")).ToString
+            PatientList.Add(rec)
+        Next
     End Sub
 
     ''' <summary>
