@@ -234,6 +234,8 @@ Public Class mainForm
                     SettingForm.TabControl1.TabPages.RemoveAt(0)
 
                     SettingForm.ShowDialog()
+                    ' The settings dialog is the whole of this mode: the hidden main form closes with it.
+                    Me.Close()
 
                 Case Mode.Auto
 
@@ -306,6 +308,9 @@ Public Class mainForm
     Private Sub InitForm()
         Try
             rdoAll.Checked = True
+            ' The period and the output button stay off in the designer until a patient's mode sets them up.
+            GroupBox1.Enabled = True
+            btnOutPut.Enabled = True
             dtStDate.Value = Now()
             dtEdDate.Value = Now()
 
