@@ -246,7 +246,7 @@ Public Class PatientRegistModel
         Dim returnValue As Boolean = False
 
         Try
-
+            SetPadZeroPatientId()
             If InputCheck() = False Then
                 Return returnValue
             End If

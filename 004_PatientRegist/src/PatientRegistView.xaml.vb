@@ -9,7 +9,7 @@ Public Class PatientRegistView
     ''' The instance passed to the constructor replaces this one, so all calls go to the caller's
     ''' view model.
     ''' </summary>
-    Dim vm As New PatientRegistViewModel()
+    Dim vm As New PatientRegistModel()
 
     ''' <summary>
     ''' Runs after the first render, which comes after Loaded, so focus is set again once the
@@ -24,7 +24,7 @@ Public Class PatientRegistView
     ''' </summary>
     ''' <param name="prmvm"></param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal prmvm As PatientRegistViewModel)
+    Public Sub New(ByVal prmvm As PatientRegistModel)
 
         ' この呼び出しは、デザイナで必要です。
         InitializeComponent()
@@ -56,7 +56,7 @@ Public Class PatientRegistView
                               e As System.Windows.RoutedEventArgs) Handles btnSave.Click
         ' DialogResult is set only on a successful save. Closing any other way leaves it unset,
         ' which ShowDialog reports as False.
-        If vm.IsDataSave() = True Then
+        If vm.DataSave() = True Then
             Me.DialogResult = True
             Me.Close() 'データ登録成功の場合
         End If

@@ -1,6 +1,5 @@
 Imports System.Windows.Controls
 Imports POCTMng.Common
-Imports PatientRegist.DataRegistTableAdapters
 
 
 Public Class VisitHistMng
