@@ -27,7 +27,6 @@ Public Class MainWindow
             '-----データベース接続-----
             DB = New Common.DBCommon
             DB.Connect()
-            Common.BaseDao.DB = DB
 
             '-----ViewModelクラス生成（渡されたIDを初期表示）-----
             Dim viewModel As New PatientRegistModel
