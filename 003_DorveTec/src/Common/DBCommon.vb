@@ -702,6 +702,41 @@ Namespace Common
     End Function
 
     ''' <summary>
+    '''   データテーブル取得（値は ? のパラメータで順に渡す）
+    ''' </summary>
+    Public Function GetDataTable(ByVal sql As String, ByVal prms As Object()) As DataTable
+      Dim dt As New DataTable
+      Using cmd As New OleDbCommand(sql, Me._con, Me._trn)
+        For Each prm As Object In prms
+          cmd.Parameters.AddWithValue("?", prm)
+        Next
+        Using adp As New OleDbDataAdapter(cmd)
+          adp.Fill(dt)
+        End Using
+      End Using
+      Return dt
+    End Function
+
+    ''' <summary>
+    '''   sql文の実行（値は ? のパラメータで順に渡す）
+    ''' </summary>
+    Public Function ExecuteSQL(ByVal sql As String, ByVal prms As Object()) As Boolean
+      Try
+        Using cmd As New OleDbCommand(sql, Me._con, Me._trn)
+          For Each prm As Object In prms
+            cmd.Parameters.AddWithValue("?", prm)
+          Next
+          _ExecuteSQLCount = cmd.ExecuteNonQuery()
+        End Using
+        Return True
+      Catch ex As Exception
+        ' As ExecuteSQL(sql): the current transaction is rolled back before rethrowing.
+        Me.RollbackTransaction()
+        Throw
+      End Try
+    End Function
+
+    ''' <summary>
     '''   直前の ExecuteSQL で更新された行数
     ''' </summary>
     Public ReadOnly Property ExecuteSQLCount As Integer

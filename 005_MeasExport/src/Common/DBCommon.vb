@@ -263,6 +263,52 @@ Public Class DBCommon
         End Try
     End Function
 
+    ''' <summary>
+    ''' データテーブル取得（値は ? のパラメータで順に渡す）
+    ''' </summary>
+    Public Function GetDataTable(ByVal sql As String, ByVal prms As Object()) As DataTable
+        Dim dt As New DataTable
+
+        Try
+            Using cmd As New OleDbCommand(sql, _con, _trn)
+                For Each prm As Object In prms
+                    cmd.Parameters.AddWithValue("?", prm)
+                Next
+                Using da As New OleDbDataAdapter(cmd)
+                    da.Fill(dt)
+                End Using
+            End Using
+
+            Return dt
+        Catch ex As Exception
+            Call Log.Output_LocalLogMsg("GetDataTable ex.Message:" & ex.Message)
+            MsgBox("Data import error:GetDataTable")
+            Throw
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' sql文の実行（値は ? のパラメータで順に渡す）
+    ''' </summary>
+    Public Function ExecuteSQL(ByVal sql As String, ByVal prms As Object()) As Boolean
+        Try
+            Using cmd As New OleDbCommand(sql, _con, _trn)
+                For Each prm As Object In prms
+                    cmd.Parameters.AddWithValue("?", prm)
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
+
+            Return True
+        Catch ex As Exception
+            Call Log.Output_LocalLogMsg("ExecuteSQL ex.Message:" & ex.Message)
+            '  トランザクション処理中なら、ロールバックにて解放する。
+            RollbackTransaction()
+            MsgBox("Data update error:ExecuteSQL" & ex.Message & ControlChars.CrLf & sql)
+            Throw
+        End Try
+    End Function
+
     Public Sub BeginTransaction()
         Try
             _trn = _con.BeginTransaction()

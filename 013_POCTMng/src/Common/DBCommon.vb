@@ -544,6 +544,52 @@ Public Class DBCommon
         Return _DbType
     End Function
 
+    ''' <summary>
+    ''' SQL文からDataTable生成（値は ? のパラメータで順に渡す）
+    ''' </summary>
+    Public Function GetDataTable(ByVal sql As String, ByVal prms As Object()) As DataTable
+        Dim dt As New DataTable
+        Try
+            Using dc As New OleDbCommand(sql, _con, _trn)
+                dc.CommandTimeout = _TimeOutSecond
+                For Each prm As Object In prms
+                    dc.Parameters.AddWithValue("?", prm)
+                Next
+                Using da As New OleDbDataAdapter(dc)
+                    da.Fill(dt)
+                End Using
+            End Using
+        Catch exp As Exception
+            ' As GetDataTable(sql): logged, reconnected and rethrown.
+            LogWriter.WriteActionLog(LogWriter.OccuerdPointID.COMMONLOG, CLASS_NAME, System.Diagnostics.EventLogEntryType.Error, exp.Message)
+            My.Application.ErrMsg("DBCommon." + System.Reflection.MethodBase.GetCurrentMethod.Name + " Error:", exp, True)
+            Call DBReConnect()
+            Throw
+        End Try
+        Return dt
+    End Function
+
+    ''' <summary>
+    ''' 実行（値は ? のパラメータで順に渡す）
+    ''' </summary>
+    Public Function ExecuteSQL(ByVal sql As String, ByVal prms As Object()) As Boolean
+        Try
+            Using cmd As New OleDbCommand(sql, _con, _trn)
+                For Each prm As Object In prms
+                    cmd.Parameters.AddWithValue("?", prm)
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
+            Return True
+        Catch exp As Exception
+            ' As ExecuteSQL(sql): logged, the current transaction rolled back, and False returned.
+            LogWriter.WriteActionLog(LogWriter.OccuerdPointID.COMMONLOG, CLASS_NAME, System.Diagnostics.EventLogEntryType.Error, exp.Message)
+            My.Application.ErrMsg("DBCommon." + System.Reflection.MethodBase.GetCurrentMethod.Name + " sql:" + sql + " Error:", exp, True)
+            RollbackTransaction()
+            Return False
+        End Try
+    End Function
+
 #Region "非同期処理用デリゲート"
     ''' <summary>
     ''' These delegates exist only so the methods can run through BeginInvoke/EndInvoke.

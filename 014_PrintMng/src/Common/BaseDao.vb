@@ -6,6 +6,23 @@ Namespace Common
 Public Class BaseDao : Implements IDisposable
     Public _TableName As String
     Private _ErrMessage As String
+    Private _DB As DBCommon
+
+    ''' <summary>
+    ''' The connection the DAO works through: the one a constructor hands in, or else
+    ''' My.Application.DB.
+    ''' </summary>
+    Public Property DB() As DBCommon
+        Get
+            If _DB Is Nothing Then
+                Return My.Application.DB
+            End If
+            Return _DB
+        End Get
+        Set(ByVal value As DBCommon)
+            _DB = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' Error message
