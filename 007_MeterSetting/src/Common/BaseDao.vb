@@ -8,6 +8,11 @@ Namespace Common
 
         Public DB As DBCommon
 
+        ''' <summary>
+        ''' Set by subclass constructors to the table they work on.
+        ''' </summary>
+        Public _TableName As String
+
         Public Sub Dispose() Implements System.IDisposable.Dispose
         End Sub
 

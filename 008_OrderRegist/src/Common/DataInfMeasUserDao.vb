@@ -64,7 +64,7 @@ Public Class DataInfMeasUserDao
         sql = "SELECT *"
         sql &= " FROM INF_MEAS_USER"
 
-        dt = MainWindow.DB.GetDataTable(sql, False)
+        dt = DB.GetDataTable(sql, False)
 
         LoadDataTable(dt)
     End Sub
@@ -78,7 +78,7 @@ Public Class DataInfMeasUserDao
         sql &= " FROM INF_MEAS_USER"
         sql &= " WHERE USER_ID = '" & EscapeSql(prmMeasUserId) & "'"
 
-        dt = MainWindow.DB.GetDataTable(sql, False)
+        dt = DB.GetDataTable(sql, False)
 
         LoadDataTable(dt)
     End Sub
@@ -97,7 +97,7 @@ Public Class DataInfMeasUserDao
         sql &= " FROM INF_MEAS_USER"
         sql &= " WHERE USER_ID = '" & EscapeSql(prmMeasUserId) & "'"
 
-        dt = MainWindow.DB.GetDataTable(sql, False)
+        dt = DB.GetDataTable(sql, False)
 
         '存圚する
 
@@ -124,7 +124,7 @@ Public Class DataInfMeasUserDao
         sql &= " FROM INF_MEAS_USER"
         sql &= " WHERE USER_ID = '" & EscapeSql(prmMeasUserId) & "'"
 
-        dt = MainWindow.DB.GetDataTable(sql, False)
+        dt = DB.GetDataTable(sql, False)
 
         ' _List is reloaded only when a row is found. With no match it keeps its earlier contents
         ' and the caller gets "".
@@ -181,7 +181,7 @@ Public Class DataInfMeasUserDao
             sql &= " WHERE " & wkWhere
         End If
 
-        dt = MainWindow.DB.GetDataTable(sql, False)
+        dt = DB.GetDataTable(sql, False)
 
         LoadDataTable(dt)
     End Sub
@@ -285,7 +285,7 @@ Public Class DataInfMeasUserDao
             sql &= ", UPDATE_DATE='" & Now.ToString("yyyyMMdd") & "'"
             sql &= " WHERE USER_ID ='" & EscapeSql(prmUserId) & "'"
 
-            BlRet = MainWindow.DB.ExecuteSQL(sql)
+            BlRet = DB.ExecuteSQL(sql)
 
         Catch ex As Exception
             Return False
@@ -319,7 +319,7 @@ Public Class DataInfMeasUserDao
             sql &= " )"
         End With
 
-        Return MainWindow.DB.ExecuteSQL(sql)
+        Return DB.ExecuteSQL(sql)
     End Function
 
     Public Class Record

@@ -488,6 +488,12 @@ Public Class DataOrderDao
         ''' オーダーあり(未完了),同一測定日なし
         ''' </summary>
         OrderNo_Complete_NG_Aru = 4
+        ''' <summary>
+        ''' The names OrderRegistModel gives the case where the order number stands only on other dates,
+        ''' all complete: registering the new date is allowed.
+        ''' </summary>
+        OrderNo_Complete_NG = OrderNo_Complete_NG_Nai
+        OrderDate_Complete_NG = OrderNo_Complete_NG_Nai
         ''' <summary>エラー</summary>
         Order_Error = -1
     End Enum

@@ -446,6 +446,11 @@ Public Class DataMasterDao
                     .LogbookLayoutBothprint = "0"
                 End If
 
+                'Ultra quick 下限値
+                .UltraMin1 = CStr(Text.NullConvert(DbData.Rows(i).Item("ULTRA_MIN1")))
+                .UltraMin2 = CStr(Text.NullConvert(DbData.Rows(i).Item("ULTRA_MIN2")))
+                .UltraMin3 = CStr(Text.NullConvert(DbData.Rows(i).Item("ULTRA_MIN3")))
+
 
             End With
             ' The record is added only after every default above is applied, so listed records
@@ -458,6 +463,50 @@ Public Class DataMasterDao
 #End Region
 
 #Region "独自メソッド"
+    ''' <summary>
+    ''' 時間帯の高値（マスタの既定）：朝・昼・夕食前（1,3,5）と不明は NORMAL_MAX1、就寝前・深夜（7,8）は NORMAL_MAX2、食後（2,4,6）は NORMAL_MAX3
+    ''' </summary>
+    ''' <param name="prmTimeZoneId">時間帯ID（1～8）</param>
+    Public Function GetTimeZoneHighValue(ByVal prmTimeZoneId As Integer) As String
+        With DataMasters(0)
+            Return SelectByTimeZone(prmTimeZoneId, .NormalMax1, .NormalMax2, .NormalMax3)
+        End With
+    End Function
+
+    ''' <summary>
+    ''' 時間帯の低値（マスタの既定）：組の分け方は GetTimeZoneHighValue と同じ
+    ''' </summary>
+    ''' <param name="prmTimeZoneId">時間帯ID（1～8）</param>
+    Public Function GetTimeZoneLowValue(ByVal prmTimeZoneId As Integer) As String
+        With DataMasters(0)
+            Return SelectByTimeZone(prmTimeZoneId, .NormalMin1, .NormalMin2, .NormalMin3)
+        End With
+    End Function
+
+    ''' <summary>
+    ''' 解析期間（KAISEKI_KIKAN：月数）から、終了日までの解析開始日を求める
+    ''' </summary>
+    ''' <param name="prmEndDate">終了日</param>
+    ''' <returns>終了日の解析期間の月数前の翌日。月数でない期間（"9"：前回の測定から等）は終了日。</returns>
+    ''' <remarks>With 1 month and an end date of 15 June, the period starts on 16 May.</remarks>
+    Public Function GetStartDateByKaisekiKikan(ByVal prmEndDate As Date) As Date
+        Dim months As Integer
+        If Not Integer.TryParse(DataMasters(0).KaisekiKikan, months) OrElse months = 9 OrElse months <= 0 Then
+            Return prmEndDate
+        End If
+        Return prmEndDate.AddMonths(-months).AddDays(1)
+    End Function
+
+    Private Shared Function SelectByTimeZone(ByVal prmTimeZoneId As Integer, ByVal prmValue1 As String, ByVal prmValue2 As String, ByVal prmValue3 As String) As String
+        Select Case prmTimeZoneId
+            Case 2, 4, 6
+                Return prmValue3
+            Case 7, 8
+                Return prmValue2
+        End Select
+        Return prmValue1
+    End Function
+
     ''' <summary>
     ''' DBから最新のデータマスタ情報を取得します。
     ''' </summary>
@@ -739,6 +788,10 @@ Public Class DataMasterDao
         Public LogbookCommentOutput As String
         ''' <summary>ログブックの書式_両面印刷</summary>
         Public LogbookLayoutBothprint As String
+        ''' <summary>Ultra quick 下限値 1～3</summary>
+        Public UltraMin1 As String
+        Public UltraMin2 As String
+        Public UltraMin3 As String
 
     End Class
 #End Region

@@ -58,6 +58,8 @@ Namespace Common
 
         Public Sub New()
             MyBase.New()
+            ' The connection BaseDao gives when none is handed in.
+            _DB = DB
         End Sub
 
         Public Sub New(prmDb As DBCommon)
@@ -154,6 +156,27 @@ Namespace Common
             Else
                 Return 1
             End If
+
+        End Function
+
+        ''' <summary>
+        ''' オーダーNo.・オーダー日付の次の INDEX_NO（その日付の履歴がなければ 1）
+        ''' </summary>
+        Public Function GetMaxIndexNo(ByVal prmOrderNo As String, ByVal prmOrderDate As String) As Integer
+
+            Dim strSQL As String
+            If _DB.GetDbType.ToUpper = "ACCESS" Then
+                strSQL = "SELECT MAX(CINT(INDEX_NO)) AS MAX_INDEX_NO FROM " & TableName
+            Else
+                strSQL = "SELECT MAX(CONVERT(INT,INDEX_NO)) AS MAX_INDEX_NO FROM " & TableName
+            End If
+            strSQL = strSQL & " WHERE ORDER_NO = ? AND ORDER_DATE = ?"
+
+            Dim tbl As DataTable = _DB.GetDataTable(strSQL, New Object() {prmOrderNo, prmOrderDate})
+            If tbl.Rows.Count > 0 AndAlso Not IsDBNull(tbl.Rows(0).Item("MAX_INDEX_NO")) Then
+                Return CInt(tbl.Rows(0).Item("MAX_INDEX_NO")) + 1
+            End If
+            Return 1
 
         End Function
 

@@ -545,6 +545,18 @@ Public Class DBCommon
     End Function
 
     ''' <summary>
+    ''' SQL文からDataTable生成（NonMessage=True のときは失敗しても空のデータテーブルを返す）
+    ''' </summary>
+    Public Function GetDataTable(ByVal sql As String, ByVal NonMessage As Boolean) As DataTable
+        Try
+            Return GetDataTable(sql)
+        Catch ex As Exception
+            If Not NonMessage Then Throw
+            Return New DataTable
+        End Try
+    End Function
+
+    ''' <summary>
     ''' SQL文からDataTable生成（値は ? のパラメータで順に渡す）
     ''' </summary>
     Public Function GetDataTable(ByVal sql As String, ByVal prms As Object()) As DataTable

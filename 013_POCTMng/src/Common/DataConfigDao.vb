@@ -153,7 +153,7 @@ Public Class DataConfigDao
     ''' <summary>
     ''' 時間帯の値を選ぶ：朝・昼・夕食前（1,3,5）と不明は組1、就寝前・深夜（7,8）は組2、食後（2,4,6）は組3
     ''' </summary>
-    Public Shared Function SelectByTimeZone(ByVal prmTimeZoneId As Integer, ByVal prmValue1 As String, ByVal prmValue2 As String, ByVal prmValue3 As String) As String
+    Private Shared Function SelectByTimeZone(ByVal prmTimeZoneId As Integer, ByVal prmValue1 As String, ByVal prmValue2 As String, ByVal prmValue3 As String) As String
         Select Case prmTimeZoneId
             Case 2, 4, 6
                 Return prmValue3

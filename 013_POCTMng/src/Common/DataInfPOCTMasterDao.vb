@@ -87,16 +87,13 @@ Public Class DataInfPOCTMasterDao
     End Class
 
     ''' <summary>
-    ''' My.Application.DB is left as it is, so a connection must already be set before load is
-    ''' called.
+    ''' Uses BaseDao's connection, so one must already be set before load is called.
     ''' </summary>
     Public Sub New()
     End Sub
 
     Public Sub New(ByVal dba As DBCommon)
-        ' This replaces the application-wide connection, so every later use of My.Application.DB
-        ' goes through dba, not just this object.
-        My.Application.DB = dba
+        DB = dba
     End Sub
 
     ''' <summary>
@@ -291,7 +288,7 @@ Public Class DataInfPOCTMasterDao
 
         ' All columns are read. Every column named in LoadDataTable must exist in the table, or
         ' the row lookup fails.
-        dt = My.Application.DB.GetDataTable(SQL)
+        dt = DB.GetDataTable(SQL)
         LoadDataTable(dt)
 
     End Sub
@@ -306,7 +303,7 @@ Public Class DataInfPOCTMasterDao
         ' further.
         SQL &= " SET INIT_USER_ID = 'BRIDETEC'"
         SQL &= " WHERE INIT_USER_ID IS NULL"
-        Return My.Application.DB.ExecuteSQL(SQL)
+        Return DB.ExecuteSQL(SQL)
     End Function
 
     '2014/02/20 Add Start
@@ -320,7 +317,7 @@ Public Class DataInfPOCTMasterDao
         ' one filled by LoadDataTable hold the same value.
         SQL &= " SET FUTURE_MINUTE = '3'"
         SQL &= " WHERE FUTURE_MINUTE IS NULL"
-        Return My.Application.DB.ExecuteSQL(SQL)
+        Return DB.ExecuteSQL(SQL)
     End Function
     '2014/02/20 Add End
 
@@ -336,7 +333,7 @@ Public Class DataInfPOCTMasterDao
         ' Only the patient flag is tested. Both padding columns are set to '0' on rows where it is
         ' null, and a row where it is set keeps its READ_MEAS_ID_PADDING_DEL as it is.
         SQL &= " WHERE READ_PATIENT_ID_PADDING_DEL IS NULL"
-        Return My.Application.DB.ExecuteSQL(SQL)
+        Return DB.ExecuteSQL(SQL)
     End Function
     '2014/02/21 Add End
 
@@ -360,7 +357,7 @@ Public Class DataInfPOCTMasterDao
         ' values.
         SQL &= " WHERE WRITE_PATIENT_ID_DIGIT_USE IS NULL"
         SQL &= " OR WRITE_PATIENT_ID_DIGIT_USE = ''"
-        Return My.Application.DB.ExecuteSQL(SQL)
+        Return DB.ExecuteSQL(SQL)
     End Function
 
     '2014/03/14 Add End
@@ -376,7 +373,7 @@ Public Class DataInfPOCTMasterDao
         Dim mySQL As String = ""
 
         mySQL = "SELECT ORDER_NOREGIST_KARTE_SEND FROM INF_POCT_MASTER"
-        dt = My.Application.DB.GetDataTable(mySQL)
+        dt = DB.GetDataTable(mySQL)
 
         If dt.Rows.Count > 0 Then
             ' Only the first row is read. A null or empty column falls back to the same default

@@ -49,7 +49,7 @@ Namespace Common
                    & " ,PATIENT_ID   TEXT(15) " _
                    & " ,CONSTRAINT PrimaryKey PRIMARY KEY (ORDER_NO) " _
                    & ")"
-            My.Application.DB.ExecuteSQL(strSql)
+            DB.ExecuteSQL(strSql)
 
 
         End Sub
@@ -82,7 +82,7 @@ Namespace Common
             ' results are already gone.
             _List.Clear()
 
-            dt = My.Application.DB.GetDataTable(strSql)
+            dt = DB.GetDataTable(strSql)
 
             If dt.Rows.Count() > 0 Then
                 For i = 0 To dt.Rows.Count - 1
@@ -142,7 +142,7 @@ Namespace Common
 
             _List.Clear()
 
-            dt = My.Application.DB.GetDataTable(strSql)
+            dt = DB.GetDataTable(strSql)
 
             If dt.Rows.Count() > 0 Then
                 For i = 0 To dt.Rows.Count - 1
@@ -280,7 +280,7 @@ Namespace Common
             strSql &= "  ORDER_NO ='" & EscapeSql(prmRecord.OrderNo) & "'"
             strSql &= " AND ORDER_DATE ='" & EscapeSql(prmRecord.OrderDate) & "'"
 
-            dt = My.Application.DB.GetDataTable(strSql)
+            dt = DB.GetDataTable(strSql)
             If dt.Rows.Count > 0 Then
                 ret = True
             End If
@@ -336,7 +336,7 @@ Namespace Common
             strSql &= "  ORDER_NO ='" & EscapeSql(prmOrderNo) & "'"
             strSql &= " AND ORDER_DATE = '" & EscapeSql(prmOrderDate) & "'"
 
-            Return My.Application.DB.ExecuteSQL(strSql)
+            Return DB.ExecuteSQL(strSql)
 
         End Function
 
@@ -372,7 +372,7 @@ Namespace Common
                 'SQL文（全取得：全日付）--------------------------------------------------------------------------------------------
                 strSql = "SELECT * FROM " & _TableName
                 strSql &= " WHERE ORDER_NO = '" & EscapeSql(prmOrderNo) & "'"
-                dt = My.Application.DB.GetDataTable(strSql)
+                dt = DB.GetDataTable(strSql)
                 '---------------------------------------------------------------------------------------------------------------
 
                 If dt.Rows.Count > 0 Then                                       '該当データ数有り
@@ -452,7 +452,7 @@ Namespace Common
                 'SQL文（検索）--------------------------------------------------------------------------------------------
                 strSql = "SELECT * FROM " & _TableName
                 strSql &= " WHERE ORDER_NO = '" & EscapeSql(prmOrderNo) & "'"
-                dt = My.Application.DB.GetDataTable(strSql)
+                dt = DB.GetDataTable(strSql)
                 '---------------------------------------------------------------------------------------------------------
 
                 If dt.Rows.Count > 0 Then
@@ -464,7 +464,7 @@ Namespace Common
                         strSqlComplete &= " WHERE ORDER_NO = '" & EscapeSql(prmOrderNo) & "'"
                         ' This "0" is the value of DefCompleteStatusOff.
                         strSqlComplete &= " AND COMPLETE_STATUS = '" & 0 & "'"
-                        dtComplete = My.Application.DB.GetDataTable(strSqlComplete)
+                        dtComplete = DB.GetDataTable(strSqlComplete)
                         '------------------------------------------------------------------------------------------------------
 
                         If dtComplete.Rows.Count > 0 Then
@@ -480,7 +480,7 @@ Namespace Common
                             ' while every value has the same fixed-width digit form.
                             strSqlPrevdate &= " AND ORDER_DATE = (SELECT MAX(ORDER_DATE) FROM " & _TableName
                             strSqlPrevdate &= " WHERE ORDER_NO = '" & EscapeSql(prmOrderNo) & "')"
-                            dtOrderDate = My.Application.DB.GetDataTable(strSqlPrevdate)
+                            dtOrderDate = DB.GetDataTable(strSqlPrevdate)
                             '---------------------------------------------------------------------------------------
 
                             If dtOrderDate.Rows.Count > 0 Then
@@ -506,6 +506,24 @@ Namespace Common
 
         End Function
         'add 2014/08/20 依頼番号 181の対応　オーダエントリ機能　--- ---
+
+        ''' <summary>
+        ''' オーダーNo.の患者ID（日付が複数あれば最新のオーダー日付の行、なければ空文字）
+        ''' </summary>
+        Public Function GetPatientIdbyOrderId(ByVal prmOrderNo As String) As String
+            Dim strSql As String = "SELECT PATIENT_ID FROM " & _TableName & " WHERE ORDER_NO = ? ORDER BY ORDER_DATE DESC"
+            Try
+                Dim dt As DataTable = DB.GetDataTable(strSql, New Object() {prmOrderNo})
+                If dt.Rows.Count = 0 Then
+                    Return ""
+                End If
+                Return NullConvert(dt.Rows(0)("PATIENT_ID"))
+            Catch ex As Exception
+                LogWriter.WriteActionLog(LogWriter.OccuerdPointID.Logic, CLASS_NAME, EventLogEntryType.Error, ex.Message)
+                Log.AddErrLog(ex, "")
+                Return ""
+            End Try
+        End Function
 
         ''' <summary>
         ''' SQL文字列リテラル用エスケープ

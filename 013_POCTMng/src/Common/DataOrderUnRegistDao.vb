@@ -281,7 +281,7 @@ Public Class DataOrderUnRegistDao
         sql &= " AND MEAS_SEQ = '" & EscapeSql(prmMeasSeq) & "'"
         sql &= " AND GLUCOSE =  " & ToSqlNumber(prmGlucose)
 
-        Dim dt As DataTable = My.Application.DB.GetDataTable(sql)
+        Dim dt As DataTable = DB.GetDataTable(sql)
         LoadDataTable(dt)
 
     End Sub
@@ -300,7 +300,7 @@ Public Class DataOrderUnRegistDao
         sql &= " WHERE TERM_ID = '" & EscapeSql(prmTermId) & "'"
         sql &= " ORDER BY TERM_ID,SERIAL_NO,MEAS_DAY,MEAS_TIME,MEAS_SEQ,GLUCOSE"
 
-        Dim dt As DataTable = My.Application.DB.GetDataTable(sql)
+        Dim dt As DataTable = DB.GetDataTable(sql)
         LoadDataTable(dt)
 
     End Sub
@@ -317,7 +317,7 @@ Public Class DataOrderUnRegistDao
         Try
             sql = "DELETE FROM " & Me._TableName
             sql &= " WHERE ORDER_NO = '" & EscapeSql(prmOrderNo) & "'"
-            My.Application.DB.ExecuteSQL(sql)
+            DB.ExecuteSQL(sql)
             isSuccess = True
             Return isSuccess
 
@@ -326,6 +326,27 @@ Public Class DataOrderUnRegistDao
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.E004, CLASS_NAME, EventLogEntryType.Error, ex.Message)
             Log.AddErrLog(ex, "")
             Return isSuccess
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' オーダーNo.のオーダー日付の空いたデータにオーダー日付をセットする
+    ''' </summary>
+    ''' <param name="prmOrderNo">オーダーNo.</param>
+    ''' <param name="prmOrderDate">オーダー日付</param>
+    ''' <remarks>
+    ''' The counterpart of clearing the order date: readings of this order number that no order
+    ''' date joins yet are joined to the order just registered.
+    ''' </remarks>
+    Public Function updateOrderDate(ByVal prmOrderNo As String, ByVal prmOrderDate As String) As Boolean
+        Dim sql As String = "UPDATE " & Me._TableName & " SET ORDER_DATE = ?"
+        sql &= " WHERE ORDER_NO = ? AND (ORDER_DATE IS NULL OR ORDER_DATE = '')"
+        Try
+            Return DB.ExecuteSQL(sql, New Object() {prmOrderDate, prmOrderNo})
+        Catch ex As Exception
+            LogWriter.WriteActionLog(LogWriter.OccuerdPointID.E004, CLASS_NAME, EventLogEntryType.Error, ex.Message)
+            Log.AddErrLog(ex, "")
+            Return False
         End Try
     End Function
 
@@ -343,7 +364,7 @@ Public Class DataOrderUnRegistDao
         strSQL &= " AND MEAS_SEQ = '" & EscapeSql(rec.MeasSeq) & "'"
         strSQL &= " AND GLUCOSE =  " & ToSqlNumber(rec.Glucose)
 
-        Dim dt As DataTable = My.Application.DB.GetDataTable(strSQL)
+        Dim dt As DataTable = DB.GetDataTable(strSQL)
 
         Return (dt.Rows.Count > 0)
 
@@ -372,7 +393,7 @@ Public Class DataOrderUnRegistDao
     ''' </summary>
     Public Function Regist(ByVal prmList As List(Of Record)) As Boolean
 
-        My.Application.DB.BeginTransaction()
+        DB.BeginTransaction()
         Try
             For i = 0 To prmList.Count - 1
                 If (isExist(prmList(i))) Then
@@ -384,12 +405,12 @@ Public Class DataOrderUnRegistDao
 
             ' Commit only after the whole list succeeds; moving it inside the loop would break the
             ' all-or-nothing rollback.
-            My.Application.DB.CommitTransaction()
+            DB.CommitTransaction()
             Return True
         Catch ex As Exception
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.E004, CLASS_NAME, EventLogEntryType.Error, ex.Message)
             Log.AddErrLog(ex, "")
-            My.Application.DB.RollbackTransaction()
+            DB.RollbackTransaction()
         End Try
 
         Return False
@@ -427,7 +448,7 @@ Public Class DataOrderUnRegistDao
         Sql &= " AND MEAS_SEQ = '" & EscapeSql(rec.MeasSeq) & "'"
         Sql &= " AND GLUCOSE =  " & ToSqlNumber(rec.Glucose)
 
-        My.Application.DB.ExecuteSQL(Sql)
+        DB.ExecuteSQL(Sql)
     End Sub
 
     ''' <summary>
@@ -480,7 +501,7 @@ Public Class DataOrderUnRegistDao
             sql &= ",'" & EscapeSql(prmRec.HostSendFlg) & "'"           'IN  送信FLG
             sql &= ",'" & EscapeSql(prmRec.OrderDate) & "'"           'IN  取得日
             sql &= ") "
-            My.Application.DB.ExecuteSQL(sql)
+            DB.ExecuteSQL(sql)
 
         Catch ex As Exception
             ' The message is kept on the DAO before rethrowing, so Regist's catch still runs its
@@ -507,7 +528,7 @@ Public Class DataOrderUnRegistDao
         Sql &= "  AND MEAS_TIME = '" & EscapeSql(MeasTime) & "'"
         Sql &= "  AND GLUCOSE = " & ToSqlNumber(Glucose)
         Sql &= "  AND SERIAL_NO = '" & EscapeSql(SerialNo) & "'"
-        Return My.Application.DB.ExecuteSQL(Sql)
+        Return DB.ExecuteSQL(Sql)
 
     End Function
 End Class

@@ -127,7 +127,7 @@ Namespace Common
 
             Dim dt As DataTable = DB.GetDataTable(sql)
             If dt.Rows.Count > 0 Then
-                patientName = CStr(NullConvertNothing(dt.Rows(0).Item("PATIENT_NM")))
+                patientName = CStr(Text.NullConvertNothing(dt.Rows(0).Item("PATIENT_NM")))
 
                 Return patientName
             End If
