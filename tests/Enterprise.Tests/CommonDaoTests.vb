@@ -149,6 +149,20 @@ Public Class CommonDaoTests
     End Sub
 
     <Fact>
+    Public Sub OrderHistory_IsNumberedPerOrderDate_AndKeepsEachDate()
+        Using db As DBCommon = Connected()
+            Dim dao As New DataOrderRirekiDao(db)
+            For Each orderDate As String In {"20240301", "20240302", "20240302"}
+                Dim rec As New DataOrderRirekiDao.Record With {.OrderNo = "ORD9", .OrderDate = orderDate, .PatientId = "P9"}
+                rec.IndexNo = CStr(dao.GetMaxIndexNo("ORD9", orderDate))
+                Assert.True(dao.Regist(rec))
+            Next
+            Dim rows As DataTable = TestDb.Table("SELECT ORDER_DATE || '/' || INDEX_NO FROM DATA_ORDER_RIREKI ORDER BY 1")
+            Assert.Equal({"20240301/1", "20240302/1", "20240302/2"}, rows.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CauseName_ByMeterThenCommon_ByHighLowDivision()
         Using db As DBCommon = Connected()
             TestDb.Exec("INSERT INTO INF_CAUSE VALUES ('0000', 'H', '1', 'After meal');" &

@@ -97,7 +97,7 @@ Namespace Common
 
             strSQL = "SELECT *  FROM " & TableName
             strSQL = strSQL + " WHERE ORDER_NO = '" & EscapeSql(prmOrderNo) & "'"
-            ' Matches the same column pair that isExist and update use to find a single row.
+            ' isExist and update also match ORDER_DATE, which the table's key holds between the two.
             strSQL = strSQL + "  AND INDEX_NO ='" & EscapeSql(prmIndexNo) & "'"
 
             strSQL = strSQL + " ORDER BY ORDER_NO,INDEX_NO"
@@ -165,7 +165,8 @@ Namespace Common
         Public Function GetMaxIndexNo(ByVal prmOrderNo As String, ByVal prmOrderDate As String) As Integer
 
             Dim strSQL As String
-            If _DB.GetDbType.ToUpper = "ACCESS" Then
+            ' UCase takes the type that DBCommon.Connect leaves unset as "" (not Access).
+            If UCase(_DB.GetDbType) = "ACCESS" Then
                 strSQL = "SELECT MAX(CINT(INDEX_NO)) AS MAX_INDEX_NO FROM " & TableName
             Else
                 strSQL = "SELECT MAX(CONVERT(INT,INDEX_NO)) AS MAX_INDEX_NO FROM " & TableName
@@ -249,6 +250,7 @@ Namespace Common
 
                 strSQL = "SELECT * FROM " & TableName
                 strSQL = strSQL & " WHERE ORDER_NO = '" & EscapeSql(prmRecord.OrderNo) & "'"
+                strSQL = strSQL & "  AND ORDER_DATE ='" & EscapeSql(prmRecord.OrderDate) & "'"
                 strSQL = strSQL & "  AND INDEX_NO ='" & EscapeSql(prmRecord.IndexNo) & "'"
 
                 If _DB.GetDataTable(strSQL).Rows.Count > 0 Then
@@ -313,12 +315,12 @@ Namespace Common
 
                 Dim strSQL As String = ""
 
-                ' ORDER_NO and INDEX_NO appear only in the WHERE clause, so the key never changes.
-                ' Every other column is overwritten, with '' for properties left as Nothing.
+                ' ORDER_NO, ORDER_DATE and INDEX_NO (the table's key) appear only in the WHERE clause,
+                ' so the key never changes. Every other column is overwritten, with '' for properties
+                ' left as Nothing.
                 strSQL = "UPDATE " & TableName & " SET "
 
-                strSQL = strSQL & "  ORDER_DATE ='" & EscapeSql(prmRec.OrderDate) & "'"
-                strSQL = strSQL & ", PATIENT_ID= '" & EscapeSql(prmRec.PatientId) & "'"
+                strSQL = strSQL & "  PATIENT_ID= '" & EscapeSql(prmRec.PatientId) & "'"
                 strSQL = strSQL & ", ORDER_STATUS= '" & EscapeSql(prmRec.OrderStatus) & "'"
                 strSQL = strSQL & ", ORDER_TZ= '" & EscapeSql(prmRec.OrderTz) & "'"
                 strSQL = strSQL & ", COMPLETE_STATUS= '" & EscapeSql(prmRec.CompleteStatus) & "'"
@@ -328,6 +330,7 @@ Namespace Common
 
                 strSQL = strSQL & " WHERE "
                 strSQL = strSQL & "  ORDER_NO ='" & EscapeSql(prmRec.OrderNo) & "'"
+                strSQL = strSQL & "  AND ORDER_DATE ='" & EscapeSql(prmRec.OrderDate) & "'"
                 strSQL = strSQL & "  AND INDEX_NO ='" & EscapeSql(prmRec.IndexNo) & "'"
 
 
