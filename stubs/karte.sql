@@ -1,2 +1,10 @@
 -- Stand-in for the hospital records ("karte") database, an outside system that DBCommonKarte callers read:
 -- the tables they read, in SQLite. Make it with: sqlite3 bin/KARTE.db < stubs/karte.sql
+
+-- Patients of the hospital records (DataKartePatientDao 011, 011's MyPUSetting): 004 copies birthday, ward and room.
+CREATE TABLE IF NOT EXISTS KARTE_PATIENT (
+  PATIENT_ID VARCHAR(15) NOT NULL,
+  PATIENT_NM TEXT, NAME_KANA TEXT, SEIBETU TEXT(1), BIRTHDAY TEXT(8), NYUIN_DATE TEXT(8), TAIIN_DATE TEXT(8),
+  BYOTO_CODE TEXT, ROOM_NO TEXT, LAST_ACCESS_DATETIME TEXT(14),
+  CONSTRAINT PK_KARTE_PATIENT PRIMARY KEY (PATIENT_ID)
+);

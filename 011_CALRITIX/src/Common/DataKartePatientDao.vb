@@ -212,5 +212,40 @@ Public Class DataKartePatientDao
 
     End Function
 
+	''' <summary>
+	''' 患者IDに一致するカルテ患者を読み込む（EASCKJ_EATBKJ は KJID と KJ* の列、それ以外は KARTE_PATIENT）
+	''' </summary>
+	Public Sub LoadByPatientId(ByVal prmPatientId As String)
+		Dim isKj As Boolean = (TableName.ToUpper = "EASCKJ_EATBKJ")
+		Dim SQLSTR As String = If(isKj, "SELECT * FROM EASCKJ_EATBKJ WHERE KJID = ?", "SELECT * FROM KARTE_PATIENT WHERE PATIENT_ID = ?")
+		Dim dt As DataTable = DB.GetDataTable(SQLSTR, New Object() {prmPatientId})
+
+		DataPatients = New List(Of DataPatient)
+		For Each row As DataRow In dt.Rows
+			Dim rec As New DataPatient
+			rec.PatientId = prmPatientId
+			rec.PatientNm = Text.NullConvert(row(If(isKj, "KJNM", "PATIENT_NM")))
+			rec.NameKana = Text.NullConvert(row(If(isKj, "KJKNM", "NAME_KANA")))
+			rec.NameKanji = rec.PatientNm
+			rec.Seibetu = Text.NullConvert(row(If(isKj, "KJSEX", "SEIBETU")))
+			rec.Birthday = Text.NullConvert(row(If(isKj, "KJBIRTH", "BIRTHDAY")))
+			If Not isKj Then
+				rec.NyuinDate = Text.NullConvert(row("NYUIN_DATE"))
+				rec.TaiinDate = Text.NullConvert(row("TAIIN_DATE"))
+			End If
+			rec.ByotoCode = Text.NullConvert(row(If(isKj, "KJBYTCD", "BYOTO_CODE")))
+			rec.RoomNo = Text.NullConvert(row(If(isKj, "ROOM", "ROOM_NO")))
+			DataPatients.Add(rec)
+		Next
+	End Sub
+
+	Public Function GetRecordCount() As Integer
+		Return DataPatients.Count
+	End Function
+
+	Public Function GetRecord(ByVal index As Integer) As DataPatient
+		Return DataPatients(index)
+	End Function
+
 End Class
 End Namespace

@@ -220,6 +220,23 @@ Public Class DBCommonKarte
         End Try
     End Function
 
+    ''' <summary>
+    ''' データテーブル取得（値は ? のパラメータで順に渡す）
+    ''' </summary>
+    Public Function GetDataTable(ByVal sql As String, ByVal prms As Object()) As DataTable
+        Dim dt As New DataTable
+        Using dc As New OleDbCommand(sql, _con, _trn)
+            dc.CommandTimeout = _TimeOutSecond
+            For Each prm As Object In prms
+                dc.Parameters.AddWithValue("?", prm)
+            Next
+            Using da As New OleDbDataAdapter(dc)
+                da.Fill(dt)
+            End Using
+        End Using
+        Return dt
+    End Function
+
     Public Function ExecuteSQL(ByVal sql As String, Optional ByVal NonMessage As Boolean = False) As Boolean
         Try
             Using dc As New OleDbCommand(sql, _con, _trn)
