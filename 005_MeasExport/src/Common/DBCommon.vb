@@ -268,6 +268,7 @@ Public Class DBCommon
     ''' </summary>
     Public Function GetDataTable(ByVal sql As String, ByVal prms As Object()) As DataTable
         Dim dt As New DataTable
+
         Try
             Using cmd As New OleDbCommand(sql, _con, _trn)
                 For Each prm As Object In prms
@@ -277,15 +278,17 @@ Public Class DBCommon
                     da.Fill(dt)
                 End Using
             End Using
+
             Return dt
         Catch ex As Exception
             Call Log.Output_LocalLogMsg("GetDataTable ex.Message:" & ex.Message)
+            MsgBox("Data import error:GetDataTable")
             Throw
         End Try
     End Function
 
     ''' <summary>
-    ''' sql文の実行（値は ? のパラメータで順に渡す）。失敗時はExecuteSQL(sql)と同じくロールバックする
+    ''' sql文の実行（値は ? のパラメータで順に渡す）
     ''' </summary>
     Public Function ExecuteSQL(ByVal sql As String, ByVal prms As Object()) As Boolean
         Try
@@ -295,10 +298,13 @@ Public Class DBCommon
                 Next
                 cmd.ExecuteNonQuery()
             End Using
+
             Return True
         Catch ex As Exception
             Call Log.Output_LocalLogMsg("ExecuteSQL ex.Message:" & ex.Message)
+            '  トランザクション処理中なら、ロールバックにて解放する。
             RollbackTransaction()
+            MsgBox("Data update error:ExecuteSQL" & ex.Message & ControlChars.CrLf & sql)
             Throw
         End Try
     End Function
