@@ -280,6 +280,9 @@ Public Class mainForm
                 Case Mode.Import
                     InitForm()
                     TabImport.Select()
+                    ' The Import page is made the shown one before the page in front of it goes (Mono
+                    ' leaves a page that was never selected hidden).
+                    TabControl1.SelectedTab = TabImport
                     ' Tab 0 is Export and tab 1 is Import, so removing tab 0 leaves only the
                     ' Import page.
                     TabControl1.TabPages.RemoveAt(0)
