@@ -1,4 +1,3 @@
-Imports PatientRegist.Common
 
 ''' <summary>
 ''' POCT共通クラス

@@ -32,6 +32,14 @@ Public Class OrderRegistView
         End If
     End Sub
 
+    Private Sub btnPatientSearch_Click(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles btnPatientSearch.Click
+        vm.SearchPatientUser()
+    End Sub
+
+    Private Sub btnPatientRegist_Click(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles btnPatientRegist.Click
+        vm.DataRegistPatientUser()
+    End Sub
+
     Private Sub OrderRegistView_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         SetFocus()
     End Sub

@@ -121,6 +121,16 @@ Public Class Structures
         Max = All
     End Enum
 
+    ''' <summary>
+    ''' Mode of the order registration dialog (OrderRegist.MainWindow.Display): 0 registers a new
+    ''' order, Update changes the order of the given date, Add_Existing gives a date to an order
+    ''' number that readings already carry.
+    ''' </summary>
+    Public Enum TransDiv
+        Update = 1
+        Add_Existing = 2
+    End Enum
+
     Public Enum InputFlgDiv
         Normal = 0
         Input = 1

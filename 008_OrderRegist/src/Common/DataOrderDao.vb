@@ -505,7 +505,7 @@ Public Class DataOrderDao
     ''' <param name="prmOrderDate">オーダー測定日</param>
     ''' <returns>オーダー登録とキーの重複チェックの戻り値</returns>
     ''' <remarks></remarks>
-    Public Function GetOrderEntryDiv(ByVal prmOrderNo As String, ByVal prmOrderDate As String) As Integer
+    Public Function GetOrderEntryDiv(ByVal prmOrderNo As String, ByVal prmOrderDate As String) As OrderEntryDiv
         Dim ret As OrderEntryDiv = OrderEntryDiv.Order_Error
         Try
             Dim sql As String = "SELECT * FROM " & Me._TableName
@@ -542,7 +542,7 @@ Public Class DataOrderDao
             Else
                 ret = OrderEntryDiv.OrderNo_Nothing
             End If
-            Return CInt(ret)
+            Return ret
         Catch ex As Exception
             Return -1
         End Try
