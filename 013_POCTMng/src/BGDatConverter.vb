@@ -110,7 +110,7 @@ Public Class BGDatConverter
                             ' Blank and "0" both map to zone 0, whose name comes from the Tz0Name
                             ' resource. Other values are looked up by ID.
                             .TimeZoneId = 0
-                            .TimeZoneName = Application.Current.Resources("Tz0Name")
+                            .TimeZoneName = My.Application.Resources("Tz0Name")
                         Else
                             .TimeZoneId = .TimeZone
                             .TimeZoneName = Common.DataTimeZoneDao.GetTimezoneShortNameByID(.TimeZoneId)
@@ -383,7 +383,7 @@ Public Class BGDatConverter
                         'タイムゾーン
                         If .TimeZone = "" Or .TimeZone = "0" Then
                             .TimeZoneId = 0
-                            .TimeZoneName = Application.Current.Resources("Tz0Name")
+                            .TimeZoneName = My.Application.Resources("Tz0Name")
                         Else
                             .TimeZoneId = .TimeZone
                             .TimeZoneName = Common.DataTimeZoneDao.GetTimezoneShortNameByID(.TimeZoneId)
@@ -499,9 +499,9 @@ Public Class BGDatConverter
                 If targetRow(numRfidDetail.MarkTmpErr) = "1" Then
                     mark = Structures.MarkDiv.TmpErr
                 End If
-                ' This item name comes from application resources, so Application.Current must be
-                ' set. The other item names are fixed English text.
-                setItemName = Application.Current.Resources("MarkDivControl")
+                ' This item name comes from the application resources. The other item names are
+                ' fixed English text.
+                setItemName = My.Application.Resources("MarkDivControl")
                 If targetRow(numRfidDetail.MarkControl) = "1" Then
                     ' Control is checked last, so it overrides a delete or temperature flag on the
                     ' same row, as GetMark does.
@@ -1769,7 +1769,7 @@ Public Class BGDatConverter
                 If targetRow(numRfidDetail.MarkTmpErr) = "1" Then
                     mark = Structures.MarkDiv.TmpErr
                 End If
-                setItemName = Application.Current.Resources("MarkDivControl")
+                setItemName = My.Application.Resources("MarkDivControl")
                 If targetRow(numRfidDetail.MarkControl) = "1" Then
                     mark = Structures.MarkDiv.Control
                 End If

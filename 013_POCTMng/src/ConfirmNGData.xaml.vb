@@ -100,7 +100,7 @@ Public Class ConfirmNGData
             ' the close goes ahead.
             If Me.IsFormClose Then
                 ' 値が変わっていた場合、変更確認メッセージをだして確認する
-                If Not Me.Messager.Show("Q035", Application.Resources("TitleConfirmNGData")) = Forms.DialogResult.Yes Then
+                If Not Me.Messager.Show("Q035", My.Application.Resources("TitleConfirmNGData")) = Forms.DialogResult.Yes Then
                     ' いいえ押された場合、閉じるのをやめる
                     e.Cancel = True
                 End If
@@ -188,7 +188,7 @@ Public Class ConfirmNGData
 
             ' For example, CurrentCount 2 and ToTalCount 5 give the resource title followed by "(
             ' 2 / 5 )".
-            Me.Title = Application.Resources("TitleConfirmNGData") & "( " & Me.CurrentCount & " / " & Me.ToTalCount & " )"
+            Me.Title = My.Application.Resources("TitleConfirmNGData") & "( " & Me.CurrentCount & " / " & Me.ToTalCount & " )"
             Me.lblCalcDate.Text = BGDataUnitDetail.CalcDateValue.GetDateYMDKanji & " " & BGDataUnitDetail.CalcTimeValue.GetFormatTimeKanji
             Me.lblCalcUserNo.Text = BGDataUnitDetail.CalcUserId
             Me.lblCalcUserName.Text = BGDataUnitDetail.MeasUserName
@@ -235,7 +235,7 @@ Public Class ConfirmNGData
 
         Catch ex As Exception
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.Exception, CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            Application.ErrMsg(CLASS_NAME & "." & System.Reflection.MethodInfo.GetCurrentMethod.Name & " Error:", ex, False)
+            My.Application.ErrMsg(CLASS_NAME & "." & System.Reflection.MethodInfo.GetCurrentMethod.Name & " Error:", ex, False)
         Finally
             Mouse.OverrideCursor = Nothing
         End Try
@@ -259,15 +259,15 @@ Public Class ConfirmNGData
         ' 1. NG_OK only changes the colour and weight. Delete and Reserve always stay enabled.
         Select Case BGDataUnitDetail.MeasUserAuthType
             Case POCTAuthType.NO
-                CalcUserForeColor = Application.Resources("NODataColor")
+                CalcUserForeColor = My.Application.Resources("NODataColor")
                 isEnabled = False
                 Me.lblCalcUserName.FontWeight = FontWeights.Bold
             Case POCTAuthType.NG
                 isEnabled = False
-                CalcUserForeColor = Application.Resources("NGDataColor")
+                CalcUserForeColor = My.Application.Resources("NGDataColor")
                 Me.lblCalcUserName.FontWeight = FontWeights.Bold
             Case POCTAuthType.NG_OK
-                CalcUserForeColor = Application.Resources("NGDataColor")
+                CalcUserForeColor = My.Application.Resources("NGDataColor")
                 Me.lblCalcUserName.FontWeight = FontWeights.Bold
         End Select
 
@@ -277,14 +277,14 @@ Public Class ConfirmNGData
         Select Case BGDataUnitDetail.PatientAuthType
             Case POCTAuthType.NO
                 isEnabled = False
-                PatientForeColor = Application.Resources("NODataColor")
+                PatientForeColor = My.Application.Resources("NODataColor")
                 Me.lblPatientName.FontWeight = FontWeights.Bold
             Case POCTAuthType.NG
                 isEnabled = False
-                PatientForeColor = Application.Resources("NGDataColor")
+                PatientForeColor = My.Application.Resources("NGDataColor")
                 Me.lblPatientName.FontWeight = FontWeights.Bold
             Case POCTAuthType.NG_OK
-                PatientForeColor = Application.Resources("NGDataColor")
+                PatientForeColor = My.Application.Resources("NGDataColor")
                 Me.lblPatientName.FontWeight = FontWeights.Bold
         End Select
 

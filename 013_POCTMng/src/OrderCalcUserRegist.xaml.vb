@@ -66,7 +66,7 @@ Partial Public Class OrderCalcUserRegist
     Private Sub OrderCalcUserRegist_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
             If IsFormClose Then
-                If Not Messager.Show("Q035", Application.Resources("TitleCalcUserRegist")) = System.Windows.Forms.DialogResult.Yes Then
+                If Not Messager.Show("Q035", My.Application.Resources("TitleCalcUserRegist")) = System.Windows.Forms.DialogResult.Yes Then
                     e.Cancel = True
                 End If
             End If
@@ -115,7 +115,7 @@ Partial Public Class OrderCalcUserRegist
 
     Private Sub BtnCancel_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles BtnCancel.Click
         Try
-            If Messager.Show("Q035", Application.Resources("TitleCalcUserRegist")) = System.Windows.Forms.DialogResult.Yes Then
+            If Messager.Show("Q035", My.Application.Resources("TitleCalcUserRegist")) = System.Windows.Forms.DialogResult.Yes Then
                 IsFormClose = False
                 Me.Close()
                 POCTCom.OrderViewOpen()
@@ -145,7 +145,7 @@ Partial Public Class OrderCalcUserRegist
 
         Catch ex As Exception
             LogWriter.WriteActionLog(OccuerdPointID.Method, CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            Application.ErrMsg(CLASS_NAME & "." & MethodBase.GetCurrentMethod().Name & " Error:", ex, False)
+            My.Application.ErrMsg(CLASS_NAME & "." & MethodBase.GetCurrentMethod().Name & " Error:", ex, False)
         End Try
     End Sub
 
@@ -218,13 +218,13 @@ Partial Public Class OrderCalcUserRegist
         Else
             Select Case Trim(txtMeasUserName.Text)
                 Case "Unread data"
-                    brush = CType(Application.Resources("NODataColor"), SolidColorBrush)
+                    brush = CType(My.Application.Resources("NODataColor"), SolidColorBrush)
                     txtMeasUserName.FontWeight = FontWeights.Bold
                 Case "SV not registered data"
-                    brush = CType(Application.Resources("ErrDataColor"), SolidColorBrush)
+                    brush = CType(My.Application.Resources("ErrDataColor"), SolidColorBrush)
                     txtMeasUserName.FontWeight = FontWeights.Bold
                 Case "SV not registered data"
-                    brush = CType(Application.Resources("NGDataColor"), SolidColorBrush)
+                    brush = CType(My.Application.Resources("NGDataColor"), SolidColorBrush)
                     txtMeasUserName.FontWeight = FontWeights.Bold
                 Case Else
                     msg = "この測定者で登録してよければ、「登録」ボタンを押してください"

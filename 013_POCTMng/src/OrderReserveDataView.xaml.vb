@@ -39,7 +39,7 @@ Public Class OrderReserveDataView
         ''位置情報保存・連動フラグが立っていない場合または、
         ''対象メニューの位置情報を保持していない場合は処理をしない。
         If prmDisplayMode.PositionSaveFlg <> "0" AndAlso Common.Form.IsLoadFormInfo(Me) Then
-            Dim prmSize As Drawing.Size    'サイズ設定値を受け取るための変数
+            Dim prmSize As System.Drawing.Size    'サイズ設定値を受け取るための変数
             Dim prmLocation As Collections.Specialized.StringCollection 'ウィンドウ座標を受け取るための変数
 
             ''ウィンドウサイズ取得

@@ -1336,7 +1336,7 @@ Public Class POCTCommon
         If My.Application.DB.GetDBType.ToUpper = "ACCESS" Then
             ' The delay runs before the DataSeq check, so it also happens when every row was
             ' deleted.
-            Threading.Thread.Sleep(2000)
+            System.Threading.Thread.Sleep(2000)
         End If
 
         ' When nothing was inserted, PrintMng is not started.

@@ -37,7 +37,7 @@ Public Class POCTReserveDataView
         If prmDisplayMode.PositionSaveFlg <> "0" AndAlso Common.Form.IsLoadFormInfo(Me) = True Then
 
             '画面のサイズと位置を復元する
-            Dim sz As Drawing.Size
+            Dim sz As System.Drawing.Size
             Dim sl As System.Collections.Specialized.StringCollection
 
             'サイズ復元

@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.Windows.Input
-Imports POCTQCDao
+Imports POCTMng.POCTQCDao
 
 ''' <summary>
 ''' QCDataView.xaml の相互作用ロジック

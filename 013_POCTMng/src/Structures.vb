@@ -1,4 +1,4 @@
-Imports POCTQCDao
+Imports POCTMng.POCTQCDao
 
 ''' <summary>構造体・列挙体定義一覧
 ''' </summary>

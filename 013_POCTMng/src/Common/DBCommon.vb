@@ -520,7 +520,7 @@ Public Class DBCommon
                 dr = tb.Rows.Item(i)
                 ' A column declared with length 50 matches only prmColumnLength = 50. A missing
                 ' column returns no rows, so the result stays False.
-                If prmColumnLength = dr.ItemArray.Item(numColumnsOfTable) Then
+                If prmColumnLength = dr.ItemArray(numColumnsOfTable) Then
                     retRes = True
                     Exit For
                 End If

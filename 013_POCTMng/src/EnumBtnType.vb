@@ -1,0 +1,3 @@
+Public Enum EnumBtnType
+    Chk
+End Enum

@@ -1,0 +1,2 @@
+Public Class MeasUserSearchView
+End Class

@@ -1,0 +1,2 @@
+Public Class OrderSearchView
+End Class

@@ -1,0 +1,2 @@
+Public Class RegistMeasUserView
+End Class
