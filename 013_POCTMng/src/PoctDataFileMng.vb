@@ -6,6 +6,7 @@
 ''' BGHidPath (HID glucose), BGHidQCPath (HID QC), RFIDPath (RFID glucose), RFIDQcPath (RFID QC). The
 ''' folder a file lies in gives its FileType. A file once read is moved to the matching *LogPath folder
 ''' (BGHidLogPath, BGHidQcLogPath, RFIDLogPath, RFIDQcLogPath), so that it is not read again.
+''' LoadPoctData / LoadQcData read a file the way the start hands it on to the review windows.
 ''' </remarks>
 Public Class PoctDataFileMng
 
@@ -109,6 +110,49 @@ Public Class PoctDataFileMng
         If System.IO.Path.GetExtension(prmFileName).ToUpper() <> DAT_FILE_EXTENSION Then Return False
         Dim strName As String = System.IO.Path.GetFileNameWithoutExtension(prmFileName)
         Return strName.Length = FILE_NAME_LENGTH AndAlso strName.All(Function(c) Char.IsDigit(c))
+    End Function
+
+    ''' <summary>
+    ''' オーダー（バーコード）モードか（INF_MASTER.BAR_CORD_ID = "1"）
+    ''' </summary>
+    Public Shared Function IsOrderMode() As Boolean
+        Using dao As New Common.DataMasterDao
+            dao.Load()
+            Return dao.GetRecord(0).BarCordId = "1"
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' 血糖データファイルを読み込み、DBと照合する（オーダーモードではオーダーとして）
+    ''' </summary>
+    ''' <param name="prmFile">血糖データファイル（HidDat / RFidDat）</param>
+    ''' <returns>読み込んだデータ（読めなければ Nothing）</returns>
+    Public Shared Function LoadPoctData(ByVal prmFile As DataFile) As POCTDataDao
+        Dim dao As New POCTDataDao
+        If IsOrderMode() Then
+            If Not dao.LoadOrder(prmFile.FilePath, prmFile.Type) Then Return Nothing
+            dao.ConvertOrderDataUnitWithDB(prmFile.Type)
+        Else
+            If Not dao.Load(prmFile.FilePath, prmFile.Type) Then Return Nothing
+            dao.ConvertBGDataUnitWithDB(prmFile.Type)
+        End If
+        Return dao
+    End Function
+
+    ''' <summary>
+    ''' QCデータファイルを読み込み、DATA_QC に登録する
+    ''' </summary>
+    ''' <param name="prmFile">QCデータファイル（HidQcDat / RFidQcDat）</param>
+    ''' <returns>読み込んだデータ（読めなければ Nothing）</returns>
+    Public Shared Function LoadQcData(ByVal prmFile As DataFile) As POCTQCDao
+        Dim dao As New POCTQCDao
+        If Not dao.Load(prmFile.FilePath, prmFile.Type) OrElse Not dao.ConvertQCDataUnitWithDB(prmFile.Type) Then
+            Return Nothing
+        End If
+        Using qcDao As New Common.DataQCDataDao
+            If Not qcDao.Regist(dao.GetRegistData()) Then Return Nothing
+        End Using
+        Return dao
     End Function
 
     ''' <summary>
