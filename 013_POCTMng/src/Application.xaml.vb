@@ -5,8 +5,8 @@ Imports POCTMng.Common
 ''' POCTMng のアプリケーション（起動）
 ''' </summary>
 ''' <remarks>
-''' Start: the text resources, the DB of SMBG.config (My.Application.DB), its upgrade (POCTDBVersionUp), this
-''' terminal's display mode; then every meter data file waiting in the folders of SMBG.config poct
+''' Start: the text resources, the upgrade of the DB of SMBG.config (POCTDBVersionUp), the connection
+''' (My.Application.DB), this terminal's display mode; then every meter data file waiting in the folders of SMBG.config poct
 ''' (PoctDataFileMng) is reviewed in turn and moved to its log folder. A QC file opens the QC list; a
 ''' glucose file opens the HCP registration (CalcUserRegist / OrderCalcUserRegist in order mode) while
 ''' readings lack their HCP, else the name check (ConfirmNGData) and the reading list (POCTDataView /
@@ -23,13 +23,14 @@ Class Application
                 Resources(res.Key) = res.Value
             Next
 
-            My.Application.DB = New DBCommon
-            My.Application.DB.Connect()
-
+            ' The upgrade first: its DAOs put its own connection in My.Application.DB for its transaction.
             Dim verUp As New POCTDBVersionUp
             If Not verUp.DBVersionUp() Then
                 Return
             End If
+
+            My.Application.DB = New DBCommon
+            My.Application.DB.Connect()
 
             POCTCommon.DisplayMode = GetDisplayMode()
 

@@ -1908,12 +1908,21 @@ Public Class POCTCommon
 #End Region
 
     Public Shared Sub WindowClose()
-        Dim MainWin As System.Windows.Window = System.Windows.Application.Current.Windows.OfType(Of System.Windows.Window)().SingleOrDefault(Function(w) w.IsActive)
+        Dim MainWin As System.Windows.Window = System.Windows.Application.Current.Windows.OfType(Of System.Windows.Window)().SingleOrDefault(AddressOf IsActiveWindow)
         ' アクティブな画面を閉じる
         If MainWin IsNot Nothing Then
             MainWin.Close()
         End If
     End Sub
+
+    ''' <summary>
+    ''' アクティブな画面か
+    ''' </summary>
+    ''' <remarks>A method, not a lambda: the class's shared lambda cache would then hold a WPF type, and none of
+    ''' POCTCommon's queries could load where WPF can't (the tests under Mono).</remarks>
+    Private Shared Function IsActiveWindow(ByVal w As System.Windows.Window) As Boolean
+        Return w.IsActive
+    End Function
 
     ''' <summary>
     ''' Empty and "0" both mean no time zone and are returned as "0".

@@ -39,12 +39,48 @@ Namespace Global.System.Data.OleDb
         ''' column to a time column (MEAS_DAY + MEAS_TIME, text joined as text; SQLite's "+" only adds numbers).
         ''' </summary>
         Public Function Rewrite(ByVal sql As String) As String
+            Dim alter As Match = Regex.Match(sql, "^\s*ALTER\s+TABLE\s+(\[?\w+\]?)\s+(.*)$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            If alter.Success Then
+                Return RewriteAlter(alter.Groups(1).Value, alter.Groups(2).Value.Trim())
+            End If
             Dim top As Match = Regex.Match(sql, "^(\s*SELECT\s+(?:DISTINCT\s+)?)TOP\s+(\d+)\s+", RegexOptions.IgnoreCase)
             If top.Success Then
                 sql = top.Groups(1).Value & sql.Substring(top.Length).TrimEnd().TrimEnd(";"c) & " LIMIT " & top.Groups(2).Value
             End If
             sql = Regex.Replace(sql, "\b(\w+_DAY)\s*\+\s*(\w+_TIME)\b", "$1 || $2", RegexOptions.IgnoreCase)
             Return Regex.Replace(sql, "\bCONVERT\s*\(\s*INT\s*,", "CINT(", RegexOptions.IgnoreCase)
+        End Function
+
+        ''' <summary>
+        ''' Jet / T-SQL ALTER TABLE forms that SQLite lacks: ALTER COLUMN (SQLite keeps no column sizes: nothing
+        ''' to change), ADD / DROP CONSTRAINT (SQLite can't change a table's keys: the keys stay as created),
+        ''' both answered by a statement that does nothing; ADD of several columns at once (one ADD COLUMN each).
+        ''' </summary>
+        Private Function RewriteAlter(ByVal table As String, ByVal action As String) As String
+            If Regex.IsMatch(action, "^(ALTER\s+COLUMN|ADD\s+CONSTRAINT|DROP\s+CONSTRAINT)\b", RegexOptions.IgnoreCase) Then
+                Return "SELECT 0"
+            End If
+            Dim add As Match = Regex.Match(action, "^ADD\s+(?:COLUMN\s+)?(.*)$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            If Not add.Success Then
+                Return "ALTER TABLE " & table & " " & action
+            End If
+            Dim columns As New List(Of String)
+            Dim depth As Integer = 0
+            Dim start As Integer = 0
+            Dim list As String = add.Groups(1).Value
+            For i As Integer = 0 To list.Length - 1
+                Select Case list(i)
+                    Case "("c : depth += 1
+                    Case ")"c : depth -= 1
+                    Case ","c
+                        If depth = 0 Then
+                            columns.Add(list.Substring(start, i - start))
+                            start = i + 1
+                        End If
+                End Select
+            Next
+            columns.Add(list.Substring(start))
+            Return String.Join("; ", columns.Select(Function(c) "ALTER TABLE " & table & " ADD COLUMN " & Regex.Replace(c.Trim(), "\s+DEFAULT$", "", RegexOptions.IgnoreCase)))
         End Function
 
         Private Sub RegisterFunctions()
