@@ -398,7 +398,7 @@ Partial Public Class FrmQCGraph
             ' 外枠内の区切り線
             '2列の場合
             If iMaxSerialNo = 2 Then
-                g.DrawLine(PenGraphGuide, PicGraph.Width / iImageCnt, 0, PicGraph.Width / iImageCnt, PicGraph.Height)
+                g.DrawLine(PenGraphGuide, CSng(PicGraph.Width / iImageCnt), 0, CSng(PicGraph.Width / iImageCnt), CSng(PicGraph.Height))
 
             ElseIf iMaxSerialNo > 2 Then
                 '3列の場合

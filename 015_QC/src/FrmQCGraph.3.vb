@@ -23,7 +23,7 @@ Partial Public Class FrmQCGraph
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub FrmQCGraph_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmQCGraph_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         Select Case e.KeyCode
             Case Keys.Escape
                 Me.Close()
@@ -36,7 +36,7 @@ Partial Public Class FrmQCGraph
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub lblBtnClose_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lblBtnClose_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblBtnClose.MouseDown
         lblBtnClose.Image = My.Resources.btnPress
     End Sub
 
@@ -46,7 +46,7 @@ Partial Public Class FrmQCGraph
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub lblBtnClose_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblBtnClose_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblBtnClose.MouseEnter
         lblBtnClose.Image = My.Resources.btnOn
     End Sub
 
@@ -56,7 +56,7 @@ Partial Public Class FrmQCGraph
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub lblBtnClose_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblBtnClose_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblBtnClose.MouseLeave
         lblBtnClose.Image = My.Resources.btnNormal
     End Sub
 
@@ -66,7 +66,7 @@ Partial Public Class FrmQCGraph
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub lblBtnClose_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lblBtnClose_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblBtnClose.MouseUp
         lblBtnClose.Image = My.Resources.btnNormal
         ' MouseUp fires even when the button is released outside the label, so closing only
         ' happens if the pointer is still over it, as with a normal button.
@@ -101,7 +101,7 @@ Partial Public Class FrmQCGraph
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub PicGraphDisp_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PicGraphDisp_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PicGraphDisp.DoubleClick
 
         ' Return to the overview; the print button was hidden while a graph was enlarged.
         PnlGraph.Visible = True
@@ -115,7 +115,7 @@ Partial Public Class FrmQCGraph
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub PicGraph_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PicGraph_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PicGraph.DoubleClick
         '　1999.11.09 1グラフの場合拡大しない
         If _graphNum = 1 Then Exit Sub
 

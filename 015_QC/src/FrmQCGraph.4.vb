@@ -1,7 +1,6 @@
 Imports LogLib
 Imports QC.Common
-Imports QC.Common.QCCommon
-Imports QC.DB
+Imports QC.QCCommon
 
 Partial Public Class FrmQCGraph
     Inherits Form

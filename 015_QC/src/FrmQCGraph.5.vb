@@ -32,7 +32,7 @@ Partial Public Class FrmQCGraph
     Private QCChartImageCount As Integer
     Private QCChartImageFiles As System.Collections.ArrayList
 #End Region
-    Private Sub PicGraph_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PicGraph_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PicGraph.MouseDown
         _mouseX = e.X
         _mouseY = e.Y
     End Sub
@@ -41,19 +41,19 @@ Partial Public Class FrmQCGraph
     Private QCChartByotoId As String
     Private QCChartSetMeter As String
     Private QCChartSerialNo As String
-    Private Sub lblBtnPrint_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lblBtnPrint_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblBtnPrint.MouseDown
         lblBtnPrint.Image = My.Resources.btnPress
     End Sub
 
-    Private Sub lblBtnPrint_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblBtnPrint_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblBtnPrint.MouseEnter
         lblBtnPrint.Image = My.Resources.btnOn
     End Sub
 
-    Private Sub lblBtnPrint_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblBtnPrint_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblBtnPrint.MouseLeave
         lblBtnPrint.Image = My.Resources.btnNormal
     End Sub
 
-    Private Sub lblBtnPrint_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lblBtnPrint_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblBtnPrint.MouseUp
         lblBtnPrint.Image = My.Resources.btnNormal
         ' Printing runs only if the cursor is still over the label when the button is released, so
         ' dragging off the label before releasing cancels the click.
@@ -201,7 +201,7 @@ Partial Public Class FrmQCGraph
 
     Private Function GetSetMeter() As String
         If Len(TxtSerialNo.Text) > 3 Then
-            Dim SelectedSerialNo As String = Microsoft.VisualBasic.Left(TxtSerialNo.Text, 4)
+            Dim SelectedSerialNo As String = Microsoft.VisualBasic.Left(TxtSerialNo.Text, 8)
             If SelectedSerialNo = "Show all" Then
                 Return "ALL"
             Else

@@ -157,6 +157,16 @@ Public Class QCConstants
 End Class
 
 ''' <summary>
+''' 操作ログ(LogWriter.WriteActionLog)の発生箇所
+''' </summary>
+Public Class CommonConst
+
+    ' DBエラー
+    Public Const OP_ERROR_DB As LogLib.LogWriter.OccuerdPointID = LogLib.LogWriter.OccuerdPointID.DataBase
+
+End Class
+
+''' <summary>
 ''' Shared formatting and logging helpers. The formatters return their input unchanged instead
 ''' of throwing when it cannot be parsed.
 ''' </summary>
@@ -396,6 +406,13 @@ Public Class QCCommon
     End Sub
 
 #Region "Enum"
+    ''' <summary>
+    ''' ログレベル(OutputLog の LogLevel)
+    ''' </summary>
+    Public Enum Log_Level As Short
+        [ERROR] = LOG_LEVEL_ERROR
+    End Enum
+
     ''' <summary>
     ''' QCマスタ
     ''' </summary>
