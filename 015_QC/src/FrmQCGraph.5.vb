@@ -11,7 +11,9 @@ Partial Public Class FrmQCGraph
 #Region "CONSTANTS"
 
 #End Region
-    Private Const QCChartImage As String = "QCChartImage\"
+    ' The separator of this system: the chart images are saved by GDI+ itself, which takes the
+    ' path as given.
+    Private Shared ReadOnly QCChartImage As String = "QCChartImage" & Path.DirectorySeparatorChar
     Private QCChartImageDir As String
 #Region "private member"
     Private _byotoID As Integer
