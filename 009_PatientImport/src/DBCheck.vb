@@ -32,7 +32,8 @@ Public Class DBCheck
 
             Dim DB As New Common.DBCommon
             DB.SetMdb(ObjDbPath)
-            DB.Connect()
+            ' ConnectNew opens the SetMdb path (Connect opens only SMBG.config's dbPath).
+            DB.ConnectNew()
             '状態の更新を確認
 
             Dim cmd_CState As String = GetDBStatus(DB)

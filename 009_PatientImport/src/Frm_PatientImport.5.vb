@@ -779,7 +779,7 @@ Partial Public Class Frm_PatientImport
         Try
             ' Both records are reset before each row so that no field from the previous row
             ' carries over.
-            G_PatientInf = New Global_Variable_2.TypePatientInf
+            G_PatientInf = New TypePatientInf
             With G_PatientInf
                 .ID = String.Empty
                 .NameKana = String.Empty

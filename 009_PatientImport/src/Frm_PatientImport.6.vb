@@ -206,7 +206,7 @@ Partial Public Class Frm_PatientImport
 
             strFullPath = logFolder & "Temp.log"
 
-            Me.BeginInvoke(New D_AddtxtActivity(AddressOf AddtxtActivity))
+            Me.BeginInvoke(New D_AddtxtActivity(AddressOf AddtxtActivity), strFullPath, strLog)
 
             Output_LocalLogInvestigationAll(strText)
 
@@ -244,7 +244,7 @@ Partial Public Class Frm_PatientImport
 
             strFullPath = logFolder & "TempAll.log"
 
-            Me.BeginInvoke(New D_AddtxtActivity(AddressOf AddtxtActivityAll))
+            Me.BeginInvoke(New D_AddtxtActivity(AddressOf AddtxtActivityAll), strFullPath, strLog)
 
         Catch ex As Exception
             AddErrorTotxtErrorLog(strText, ex.Message)
@@ -257,6 +257,36 @@ Partial Public Class Frm_PatientImport
     ''' </summary>
     Public Sub AddErrorTotxtErrorLog(strText As String, exMessage As String)
         Me.BeginInvoke(New D_AddErrortoTXT(AddressOf AddErrorTotxttxtError), exMessage, Me, strText)
+    End Sub
+
+    Public Delegate Sub D_AddtxtActivity(ByVal strFullPath As String, ByVal strLog As String)
+    Public Delegate Sub D_AddErrortoTXT(ByVal exMessage As String, ByVal frm As Frm_PatientImport, ByVal strText As String)
+
+    ''' <summary>
+    ''' 調査用ログ(Temp.log)に1行追記する（UIスレッドで実行）
+    ''' </summary>
+    Public Sub AddtxtActivity(ByVal strFullPath As String, ByVal strLog As String)
+        Try
+            Using sw As New System.IO.StreamWriter(strFullPath, True, System.Text.Encoding.UTF8)
+                sw.WriteLine(strLog)
+            End Using
+        Catch ex As Exception
+            AddErrorTotxttxtError(ex.Message, Me, strLog)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 調査用ログ(TempAll.log)に1行追記する（UIスレッドで実行）
+    ''' </summary>
+    Public Sub AddtxtActivityAll(ByVal strFullPath As String, ByVal strLog As String)
+        AddtxtActivity(strFullPath, strLog)
+    End Sub
+
+    ''' <summary>
+    ''' ログ出力に失敗した内容をエラーログ欄(txtErrorLog)に追記する（UIスレッドで実行）
+    ''' </summary>
+    Public Sub AddErrorTotxttxtError(ByVal exMessage As String, ByVal frm As Frm_PatientImport, ByVal strText As String)
+        frm.txtErrorLog.AppendText("[" & Format(Now, MC_YYYYMMDDHHMMSS) & "]" & Space(1) & strText & Space(1) & exMessage & vbCrLf)
     End Sub
 
     ''' <summary>
@@ -481,8 +511,7 @@ Partial Public Class Frm_PatientImport
     End Sub
 
     ''' <summary>
-    ''' Connect and Disconnect are called on the DBCommon class, not on _dbSS. _dbSS only records
-    ''' whether this form has called them.
+    ''' Connects only when _dbSS is Nothing, so repeated calls reuse the connection.
     ''' </summary>
     Private Sub ConnectDb()
         Try
@@ -490,7 +519,7 @@ Partial Public Class Frm_PatientImport
                 _dbSS = New DBCommon
 
                 _dbSS.SetMdb("")
-                DBCommon.Connect()
+                _dbSS.Connect()
             End If
 
         Catch ex As Exception
@@ -523,7 +552,7 @@ Partial Public Class Frm_PatientImport
         Try
 
             If _dbSS IsNot Nothing Then
-                DBCommon.Disconnect()
+                _dbSS.Disconnect()
             End If
 
             _dbSS = Nothing
@@ -584,8 +613,9 @@ Partial Public Class Frm_PatientImport
         Try
             '22:55 2015/08/05(古いバージョンのJRO「System.Runtime.InteropServices.COMException PROGID:'JRO.JetEngine' と CLSID:'{18343062-7F31-46E0-9314-A4A19432CE69}' によって示されるコンポーネントが見つかりませんでした」対応)
             'JRO.JetEngineの呼び出し方変更
-            Dim clsid As New Guid("DE88C160-FF2C-11D1-BB6F-00C04FAE22DA")
-            Dim Jro As JRO.JetEngine = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(clsid)), JRO.JetEngine)
+            ' The class JRO.JetEngine carries the CLSID DE88C160-FF2C-11D1-BB6F-00C04FAE22DA and is made
+            ' directly: by CLSID Mono gives System.__ComObject, whose activation aborts the runtime.
+            Dim Jro As New JRO.JetEngine
 
             Dim prov As String = "Provider=Microsoft.Jet.OLEDB.4.0;"
 

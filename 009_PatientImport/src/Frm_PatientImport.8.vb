@@ -435,7 +435,7 @@ Partial Public Class Frm_PatientImport
                 strSQL += "  TAIIN_DATE = " & " '" & _dbMdb.ConvertStrTrim(.Taiin_Date) & "',"                     'TAIIN_DATE
                 strSQL += "  BYOTO_CODE = " & " " & Common.Text.GetStringDBConvert(.Byoto_Cd, _dbMdb.GetDbType()) & ","                     'BYOTO_CODE
                 strSQL += "  ROOM_NO = " & " " & Common.Text.GetStringDBConvert(.Room_No, _dbMdb.GetDbType()) & ","                     'ROOM_NO
-                strSQL += "  UPDATE_PCNAME = " & " '" & _dbMdb.ConvertStrTrim(Global_Variable_1.G_GTermName) & "',"                     'UPDATE_PCNAME
+                strSQL += "  UPDATE_PCNAME = " & " '" & _dbMdb.ConvertStrTrim(Global_Variable.G_GTermName) & "',"                     'UPDATE_PCNAME
                 ' mstrNow is written verbatim and must be set before this method runs.
                 strSQL += "  UPDATE_DATETIME = " & " '" & _dbMdb.ConvertStrTrim(mstrNow) & "'"                     'UPDATE_DATETIME
                 If (.Last_Access_Datetime <> String.Empty) Then

@@ -167,7 +167,7 @@ Partial Public Class Frm_PatientImport
 
     Private P_CsvSavePath As String
 
-    Private G_PatientInf As Global_Variable_2.TypePatientInf
+    Private G_PatientInf As TypePatientInf
 
     Private P_PatientKarte As TypePatientKarte
 
