@@ -109,9 +109,11 @@ Partial Public Class Frm_PatientImport
                 btnDelPatient.Enabled = False
             End If
 
-            ' With no taskbar button, the form is reached through the tray icon.
-            Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
+            ' With no taskbar button, the form is reached through the tray icon. The taskbar button
+            ' goes first: changing ShowInTaskbar remakes the window, which Mono waits for forever on a
+            ' minimized one.
             Me.ShowInTaskbar = False
+            Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
 
         Catch ex As Exception
             Output_LocalLogMsg(System.Reflection.MethodBase.GetCurrentMethod().Name + " Error:" + ex.Message)

@@ -181,9 +181,10 @@ Partial Public Class Frm_PatientImport
             ) Handles Cmd_Close.Click
 
         Try
-            ' Closing only hides the form to the tray, and both timers keep running.
-            Me.WindowState = FormWindowState.Minimized
+            ' Closing only hides the form to the tray, and both timers keep running. The taskbar
+            ' button goes first, as in Load.
             Me.ShowInTaskbar = False
+            Me.WindowState = FormWindowState.Minimized
         Catch ex As Exception
             Output_LocalLogMsg(System.Reflection.MethodBase.GetCurrentMethod().Name + " Error:" + ex.Message)
         End Try
