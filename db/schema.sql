@@ -278,9 +278,6 @@ CREATE TABLE IF NOT EXISTS INF_KARTE_OPTION (
   CONSTRAINT PK_INF_KARTE_OPTION PRIMARY KEY (TERM_ID)
 );
 
--- 009_PatientImport: the start row's link modes (the patient link on, the Omron link off).
-UPDATE INF_MASTER SET PATIENT_INFO_LINK = '1', OMRON_SC_SYSTEM = '0' WHERE PATIENT_INFO_LINK IS NULL;
-
 -- 009_PatientImport: the other tables a discharged patient without data is deleted from (by PATIENT_ID).
 CREATE TABLE IF NOT EXISTS DATA_POCT_UNREGIST (
   PRODUCT_CD VARCHAR(20), SERIAL_NO VARCHAR(20), PATIENT_ID VARCHAR(15), MEAS_USERID VARCHAR(15),

@@ -643,7 +643,7 @@ Partial Public Class Frm_PatientImport
         ' the next year.
         For Each dirYYYY In Directory.GetDirectories(saveDirPath)
             Try
-                dirYYYYArr = Split(dirYYYY, "\")
+                dirYYYYArr = Split(dirYYYY, Path.DirectorySeparatorChar)
                 dirName = dirYYYYArr(UBound(dirYYYYArr))
                 '年
                 If dirName < b1YearsAgoYYYY Then
@@ -653,7 +653,7 @@ Partial Public Class Frm_PatientImport
                     '1年前の年と同じ場合は月を確認
                     For Each dirMM As String In Directory.GetDirectories(dirYYYY)
                         Try
-                            dirYYYYArr = Split(dirMM, "\")
+                            dirYYYYArr = Split(dirMM, Path.DirectorySeparatorChar)
                             dirName = dirYYYYArr(UBound(dirYYYYArr))
                             ' If the current month is "03", last year's "01" and "02" are deleted
                             ' and "03" to "12" stay, which keeps twelve months plus the current
