@@ -74,11 +74,11 @@ Public Class KeyMessage
         Dim msg As Item = New Item()
         Try
 
-            Dim ds As New Data.DataSet()
+            Dim ds As New System.Data.DataSet()
             ' AppDomain BaseDirectory normally ends with a path separator, which is why the file
             ' name is appended directly.
-            ds.ReadXml(System.AppDomain.CurrentDomain.BaseDirectory() & "Message.xml", Data.XmlReadMode.Auto)
-            Dim dt As Data.DataTable = ds.Tables("Message")
+            ds.ReadXml(System.AppDomain.CurrentDomain.BaseDirectory() & "Message.xml", System.Data.XmlReadMode.Auto)
+            Dim dt As System.Data.DataTable = ds.Tables("Message")
             For i As Integer = 0 To dt.Rows.Count - 1
                 ' Keys match by exact, case-sensitive text.
                 If key = dt.Rows(i).Item("MsgKey").ToString Then

@@ -6,6 +6,8 @@ Imports System.Drawing
 Imports System.Drawing.Printing
 Imports LogLib
 Imports PrintMng.Common
+Imports PrintMng.Common.Print
+Imports LogLib.LogWriter
 
 
 Partial Public Class R001Report

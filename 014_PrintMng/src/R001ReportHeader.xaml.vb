@@ -4,6 +4,7 @@ Imports System.Drawing
 Imports System.Drawing.Printing
 Imports LogLib
 Imports PrintMng.Common
+Imports LogLib.LogWriter
 
 Public Class R001ReportHeader
     Inherits System.Windows.Controls.UserControl

@@ -5,7 +5,6 @@ Imports LogLib
 '''  ヘッダー　UserControl
 ''' </summary>
 ''' <remarks></remarks>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Public Partial Class R005ReportHeader
     Inherits UserControl
 

@@ -9,7 +9,6 @@ Imports PrintMng.Common.Text
 '''  データ行　UserControl
 ''' </summary>
 ''' <remarks></remarks>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Public Partial Class R005Row
     Inherits UserControl
 

@@ -3,7 +3,6 @@ Imports System.Windows.Controls
 ''' R010ヘッダー　UserControl
 ''' </summary>
 ''' <remarks></remarks>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Public Partial Class R010Header
     Inherits UserControl
 

@@ -25,7 +25,7 @@ Partial Public Class R011Row
             mclsPatientDao = prmPatientDao
 
         Catch ex As Exception
-            WriteActionLog(OccuerdPointID.Unc03001, CLASS_NAME, Diagnostics.EventLogEntryType.Error, ex.Message)
+            WriteActionLog(OccuerdPointID.Unc03001, CLASS_NAME, System.Diagnostics.EventLogEntryType.Error, ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -66,7 +66,7 @@ Partial Public Class R011Row
             End If
 
         Catch ex As Exception
-            WriteActionLog(OccuerdPointID.Unc03001, CLASS_NAME, Diagnostics.EventLogEntryType.Error, ex.Message)
+            WriteActionLog(OccuerdPointID.Unc03001, CLASS_NAME, System.Diagnostics.EventLogEntryType.Error, ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -82,7 +82,7 @@ Partial Public Class R011Row
             '印刷用プレビューに追加するためデータcanvasを返す
             Return rowCanvas
         Catch ex As Exception
-            WriteActionLog(OccuerdPointID.Unc03001, CLASS_NAME, Diagnostics.EventLogEntryType.Error, ex.Message)
+            WriteActionLog(OccuerdPointID.Unc03001, CLASS_NAME, System.Diagnostics.EventLogEntryType.Error, ex.Message)
             Return Nothing
         End Try
     End Function

@@ -634,6 +634,13 @@ Public Class R013Report
         End If
     End Function
 
+    ''' <summary>
+    ''' 集計期間の表示 (yyyy/MM/dd ～ yyyy/MM/dd), as the QC summary screen shows it.
+    ''' </summary>
+    Private Function GetDispTerm(StartDate As String, EndDate As String) As String
+        Return StartDate & " ～ " & EndDate
+    End Function
+
     Private Function GetSetMeter(SetMeter As String, SetByotoId As String, SerialNo As String, MachineName As String) As String
         Select Case SetMeter
             Case "ALL"

@@ -1,5 +1,5 @@
-Imports PrintMng.Common.Print_function
-Imports PrintMng.Common.LogicUtil
+Imports PrintMng.Common.Print
+Imports PrintMng.Common.Text
 
 
 Namespace Common

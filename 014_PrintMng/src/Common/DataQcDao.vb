@@ -1,4 +1,5 @@
 Imports LogLib
+Imports PrintMng.Common.DataQcRpt001Dao
 Namespace Common
 
     ''' <summary>
@@ -69,6 +70,25 @@ Namespace Common
         Public Const DB_RET_OK As Integer = 1
         Public Const DB_RET_ERR As Integer = 2
         Public Const DB_RET_NO_REC As Integer = 3
+
+        ''' <summary>
+        ''' The DB_RET_* codes as an enum, for the callers that compare against it.
+        ''' </summary>
+        Public Enum ReturnCode As Integer
+            Success = DB_RET_OK
+            Fail = DB_RET_ERR
+            NoRecord = DB_RET_NO_REC
+        End Enum
+
+        ''' <summary>
+        ''' 試験紙種類 (REAGENT_TYPE), the values of PrintMngConst.REAGENT_TYPE_*
+        ''' </summary>
+        Public Enum ReagentType As Integer
+            NONE = PrintMngConst.REAGENT_TYPE_NONE
+            LOW = PrintMngConst.REAGENT_TYPE_LOW
+            NORMAL = PrintMngConst.REAGENT_TYPE_NORMAL
+            HIGH = PrintMngConst.REAGENT_TYPE_HIGH
+        End Enum
 
         '------------------------------------------
         '   定数定義
@@ -450,6 +470,36 @@ Namespace Common
             End Try
 
         End Sub
+
+        ''' <summary>
+        ''' 日付表示フォーマット (yyyyMMdd → yyyy/MM/dd; bZeroFlg False: yyyy/M/d), as 015's QCCommon.
+        ''' Text that does not fit is returned unchanged.
+        ''' </summary>
+        Private Shared Function DateConvert(ByVal strDate As String, Optional ByVal bZeroFlg As Boolean = True) As String
+            Try
+                If bZeroFlg = False Then
+                    Return strDate.Substring(0, 4) & "/" & CInt(strDate.Substring(4, 2)).ToString & "/" & CInt(strDate.Substring(6, 2)).ToString
+                End If
+                Return strDate.Substring(0, 4) & "/" & strDate.Substring(4, 2) & "/" & strDate.Substring(6, 2)
+            Catch ex As Exception
+            End Try
+            Return strDate
+        End Function
+
+        ''' <summary>
+        ''' 時間表示フォーマット (HHmm → HH:mm; bZeroFlg False: H:m), as 015's QCCommon.
+        ''' Text that does not fit is returned unchanged.
+        ''' </summary>
+        Private Shared Function TimeConvert(ByVal strTime As String, Optional ByVal bZeroFlg As Boolean = True) As String
+            Try
+                If bZeroFlg = False Then
+                    Return (CInt(strTime.Substring(0, 2))).ToString & ":" & CInt(strTime.Substring(2, 2)).ToString
+                End If
+                Return strTime.Substring(0, 2).PadLeft(2, "0"c) & ":" & strTime.Substring(2, 2)
+            Catch ex As Exception
+            End Try
+            Return strTime
+        End Function
 
     End Class
 

@@ -1,5 +1,5 @@
-Imports PrintMng.Common.SystemUtil
-Imports PrintMng.Common.Print_function
+Imports PrintMng.Common.Text
+Imports PrintMng.Common.Print
 Imports LogLib.LogWriter
 
 

@@ -621,7 +621,7 @@ BREAK_LOOP2:
         ' fails. The dialog is created after the switch so it picks up the new default. If
         ' PrintName matches no printer, the document goes to the current default.
         Try
-            Dim PrintDoc = New Drawing.Printing.PrintDocument
+            Dim PrintDoc = New System.Drawing.Printing.PrintDocument
             Dim defaultPrinter As String = PrintDoc.PrinterSettings.PrinterName
 
             'set default printer
@@ -691,9 +691,9 @@ BREAK_LOOP2:
         Try
 
             ' Returns "" when no printer is installed, before reading the default name.
-            If Drawing.Printing.PrinterSettings.InstalledPrinters.Count = 0 Then Return InitPrinterName
+            If System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count = 0 Then Return InitPrinterName
 
-            Dim PrintDoc = New Drawing.Printing.PrintDocument
+            Dim PrintDoc = New System.Drawing.Printing.PrintDocument
             InitPrinterName = PrintDoc.PrinterSettings.PrinterName
 
             Return InitPrinterName

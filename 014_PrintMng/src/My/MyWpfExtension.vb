@@ -66,7 +66,6 @@ Namespace My
                 Return s_Windows.GetInstance()
             End Get
         End Property
-        <Global.Microsoft.VisualBasic.MyGroupCollection("System.Windows.Window", "Create__Instance__", "Dispose__Instance__", "My.MyWpfExtenstionModule.Windows")> _
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
         Partial Friend NotInheritable Class MyWindows
             ''' <summary>
