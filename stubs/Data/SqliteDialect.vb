@@ -34,12 +34,14 @@ Namespace Global.System.Data.OleDb
             Return con
         End Function
 
-        ''' <summary>Jet SQL / T-SQL forms that SQLite lacks: SELECT TOP n, CONVERT(INT, x).</summary>
+        ''' <summary>Jet SQL / T-SQL forms that SQLite lacks: SELECT TOP n, CONVERT(INT, x), and a reading's
+        ''' day and time joined with + (text concatenation there, || in SQLite): MEAS_DAY + MEAS_TIME.</summary>
         Public Function Rewrite(ByVal sql As String) As String
             Dim top As Match = Regex.Match(sql, "^(\s*SELECT\s+(?:DISTINCT\s+)?)TOP\s+(\d+)\s+", RegexOptions.IgnoreCase)
             If top.Success Then
                 sql = top.Groups(1).Value & sql.Substring(top.Length).TrimEnd().TrimEnd(";"c) & " LIMIT " & top.Groups(2).Value
             End If
+            sql = Regex.Replace(sql, "\b(\w+_DAY)\s*\+\s*(\w+_TIME)\b", "$1 || $2", RegexOptions.IgnoreCase)
             Return Regex.Replace(sql, "\bCONVERT\s*\(\s*INT\s*,", "CINT(", RegexOptions.IgnoreCase)
         End Function
 

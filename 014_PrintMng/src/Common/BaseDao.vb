@@ -15,7 +15,7 @@ Public Class BaseDao : Implements IDisposable
     Public Property DB() As DBCommon
         Get
             If _DB Is Nothing Then
-                Return My.Application.DB
+                Return ApplicationDB()
             End If
             Return _DB
         End Get
@@ -23,6 +23,14 @@ Public Class BaseDao : Implements IDisposable
             _DB = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' My.Application.DB, in a method of its own: My.Application is the WPF application, so a DAO
+    ''' handed a connection never touches that type (the DAOs then run without WPF, as under Mono).
+    ''' </summary>
+    Private Shared Function ApplicationDB() As DBCommon
+        Return My.Application.DB
+    End Function
 
     ''' <summary>
     ''' Error message

@@ -32,8 +32,8 @@ Public Class DataOrderRpt001Dao
         strSql += " AND GROUP_SEQ =" & CLng(Val(prmGroupSeq)) & " "
         strSql += " AND DATA_SEQ =" & CLng(Val(prmDataSeq)) & " "
         strSql += " ORDER BY TERM_ID, GROUP_SEQ, DATA_SEQ"
-        My.Application.DB.GetDataTable(strSql)
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        DB.GetDataTable(strSql)
+        SetDataTable(DB.GetDataTable(strSql))
     End Sub
     ''' <summary>
     ''' 印字データを取得する
@@ -48,9 +48,9 @@ Public Class DataOrderRpt001Dao
         strSql += " WHERE TERM_ID ='" & Replace(prmTermId, "'", "''") & "' "
         strSql += " AND GROUP_SEQ =" & CLng(Val(prmGroupSeq)) & " "
         strSql += " ORDER BY ORDER_NO, ORDER_DATE"
-        My.Application.DB.GetDataTable(strSql)
+        DB.GetDataTable(strSql)
 
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        SetDataTable(DB.GetDataTable(strSql))
     End Sub
     ''' <summary>
     ''' グループシーケンスの最大+1を取得
@@ -70,7 +70,7 @@ Public Class DataOrderRpt001Dao
         ' With GROUP BY and no matching rows, the query returns no row at all rather than a NULL
         ' row. The If below is then skipped and the result is 1.
         strSql += " GROUP BY TERM_ID"
-        dt = My.Application.DB.GetDataTable(strSql)
+        dt = DB.GetDataTable(strSql)
 
         If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
             retMax = Text.NullConvertZero(dt.Rows(0).Item(0))
@@ -125,7 +125,7 @@ Public Class DataOrderRpt001Dao
         strSql += " AND GROUP_SEQ =" & prmData.GroupSeq & " "
         strSql += " AND DATA_SEQ =" & prmData.DataSeq & " "
 
-        My.Application.DB.ExecuteSQL(strSql, False)
+        DB.ExecuteSQL(strSql, False)
     End Sub
 
 
@@ -149,7 +149,7 @@ Public Class DataOrderRpt001Dao
         strSql += " WHERE TERM_ID ='" & Replace(prmTermId, "'", "''") & "' "
         strSql += " AND GROUP_SEQ =" & CLng(Val(prmGroupSeq)) & " "
 
-        My.Application.DB.ExecuteSQL(strSql, False)
+        DB.ExecuteSQL(strSql, False)
     End Sub
 
     ''' <summary>
@@ -200,8 +200,8 @@ Public Class DataQcRpt002Dao
         strSql += " AND GROUP_SEQ =" & CLng(Val(prmGroupSeq)) & " "
         strSql += " AND DATA_SEQ =" & CLng(Val(prmDataSeq)) & " "
         strSql += " ORDER BY TERM_ID, GROUP_SEQ, DATA_SEQ"
-        My.Application.DB.GetDataTable(strSql)
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        DB.GetDataTable(strSql)
+        SetDataTable(DB.GetDataTable(strSql))
     End Sub
     ''' <summary>
     ''' 印字データを取得する
@@ -216,9 +216,9 @@ Public Class DataQcRpt002Dao
         strSql += " WHERE TERM_ID ='" & Replace(prmTermId, "'", "''") & "' "
         strSql += " AND GROUP_SEQ =" & CLng(Val(prmGroupSeq)) & " "
         strSql += " ORDER BY TERM_ID, GROUP_SEQ, DATA_SEQ"
-        My.Application.DB.GetDataTable(strSql)
+        DB.GetDataTable(strSql)
 
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        SetDataTable(DB.GetDataTable(strSql))
     End Sub
     ''' <summary>
     ''' グループシーケンスの最大+1を取得
@@ -235,7 +235,7 @@ Public Class DataQcRpt002Dao
         strSql = " SELECT MAX(GROUP_SEQ) FROM DATA_QC_RPT_002 "
         strSql += " WHERE TERM_ID ='" & Environment.MachineName & "' "
         strSql += " GROUP BY TERM_ID"
-        dt = My.Application.DB.GetDataTable(strSql)
+        dt = DB.GetDataTable(strSql)
 
         If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
             retMax = Text.NullConvertZero(dt.Rows(0).Item(0))
@@ -283,7 +283,7 @@ Public Class DataQcRpt002Dao
         strSql += " AND GROUP_SEQ =" & prmData.GroupSeq & " "
         strSql += " AND DATA_SEQ =" & prmData.DataSeq & " "
 
-        My.Application.DB.ExecuteSQL(strSql, False)
+        DB.ExecuteSQL(strSql, False)
     End Sub
 
     ''' <summary>
@@ -303,7 +303,7 @@ Public Class DataQcRpt002Dao
         strSql += " WHERE TERM_ID ='" & Replace(prmTermId, "'", "''") & "' "
         strSql += " AND GROUP_SEQ =" & CLng(Val(prmGroupSeq)) & " "
 
-        My.Application.DB.ExecuteSQL(strSql, False)
+        DB.ExecuteSQL(strSql, False)
     End Sub
 
     ''' <summary>
@@ -351,8 +351,8 @@ Public Class DataUnregistRpt001Dao
         strSql += " AND GROUP_SEQ =" & CLng(Val(prmGroupSeq)) & " "
         strSql += " AND DATA_SEQ =" & CLng(Val(prmDataSeq)) & " "
         strSql += " ORDER BY TERM_ID, GROUP_SEQ, DATA_SEQ"
-        My.Application.DB.GetDataTable(strSql)
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        DB.GetDataTable(strSql)
+        SetDataTable(DB.GetDataTable(strSql))
     End Sub
     ''' <summary>
     ''' 印字データを取得する
@@ -367,9 +367,9 @@ Public Class DataUnregistRpt001Dao
         strSql += " WHERE TERM_ID ='" & Replace(prmTermId, "'", "''") & "' "
         strSql += " AND GROUP_SEQ =" & CLng(Val(prmGroupSeq)) & " "
         strSql += " ORDER BY SERIAL_NO, MEAS_DAY, MEAS_TIME, MEAS_SEQ"
-        My.Application.DB.GetDataTable(strSql)
+        DB.GetDataTable(strSql)
 
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        SetDataTable(DB.GetDataTable(strSql))
     End Sub
     ''' <summary>
     ''' グループシーケンスの最大+1を取得
@@ -384,7 +384,7 @@ Public Class DataUnregistRpt001Dao
         strSql = " SELECT MAX(GROUP_SEQ) FROM DATA_UNREGIST_RPT_001 "
         strSql += " WHERE TERM_ID ='" & Environment.MachineName & "' "
         strSql += " GROUP BY TERM_ID"
-        dt = My.Application.DB.GetDataTable(strSql)
+        dt = DB.GetDataTable(strSql)
 
         If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
             retMax = Text.NullConvertZero(dt.Rows(0).Item(0))
@@ -442,7 +442,7 @@ Public Class DataUnregistRpt001Dao
         strSql += " AND GROUP_SEQ =" & prmData.GroupSeq & " "
         strSql += " AND DATA_SEQ =" & prmData.DataSeq & " "
 
-        My.Application.DB.ExecuteSQL(strSql, False)
+        DB.ExecuteSQL(strSql, False)
     End Sub
 
     ''' <summary>
@@ -464,7 +464,7 @@ Public Class DataUnregistRpt001Dao
         strSql += " WHERE TERM_ID ='" & Replace(prmTermId, "'", "''") & "' "
         strSql += " AND GROUP_SEQ =" & CLng(Val(prmGroupSeq)) & " "
 
-        My.Application.DB.ExecuteSQL(strSql, False)
+        DB.ExecuteSQL(strSql, False)
     End Sub
 
     ''' <summary>

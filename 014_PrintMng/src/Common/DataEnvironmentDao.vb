@@ -49,9 +49,9 @@ Public Class DataEnvironmentDao
         ' the literal.
         strSQL = "SELECT * FROM INF_ENVIRONMENT  WHERE TERM_ID='" + Replace(prmTermId, "'", "''") + "'"
         Dim datatable As DataTable
-        datatable = My.Application.DB.GetDataTable(strSQL)
+        datatable = DB.GetDataTable(strSQL)
         'テーブルセット
-        SetDataTable(My.Application.DB.GetDataTable(strSQL))
+        SetDataTable(DB.GetDataTable(strSQL))
 
     End Sub
 

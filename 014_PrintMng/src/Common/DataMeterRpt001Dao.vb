@@ -41,8 +41,8 @@ Public Class DataMeterRpt001Dao : Inherits BaseDao
         sql = sql & " AND DATA_SEQ =" & Val(prmDataSeq) & " "
 
         sql = sql & " ORDER BY TERM_ID, GROUP_SEQ, DATA_SEQ"
-        My.Application.DB.GetDataTable(sql)
-        SetDataTable(My.Application.DB.GetDataTable(sql))
+        DB.GetDataTable(sql)
+        SetDataTable(DB.GetDataTable(sql))
 
     End Sub
 
@@ -56,8 +56,8 @@ Public Class DataMeterRpt001Dao : Inherits BaseDao
         sql = sql & " AND GROUP_SEQ =" & Val(prmGroupSeq) & " "
 
         sql = sql & " ORDER BY TERM_ID, GROUP_SEQ, DATA_SEQ"
-        My.Application.DB.GetDataTable(sql)
-        SetDataTable(My.Application.DB.GetDataTable(sql))
+        DB.GetDataTable(sql)
+        SetDataTable(DB.GetDataTable(sql))
 
     End Sub
 
@@ -74,7 +74,7 @@ Public Class DataMeterRpt001Dao : Inherits BaseDao
         sql = sql & " WHERE TERM_ID ='" & Environment.MachineName & "' "
         sql = sql & " GROUP BY TERM_ID"
 
-        dt = My.Application.DB.GetDataTable(sql)
+        dt = DB.GetDataTable(sql)
         If Not dt Is Nothing Then
             If dt.Rows.Count > 0 Then
                 seq = Text.NullConvertZero(dt.Rows(0)(0))
@@ -120,7 +120,7 @@ Public Class DataMeterRpt001Dao : Inherits BaseDao
         sql = sql & " AND GROUP_SEQ =" & Val(prmData.GroupSeq) & " "
         sql = sql & " AND DATA_SEQ =" & Val(prmData.DataSeq) & " "
 
-        My.Application.DB.ExecuteSQL(sql, False)
+        DB.ExecuteSQL(sql, False)
     End Sub
 
     ''' <summary>
@@ -135,7 +135,7 @@ Public Class DataMeterRpt001Dao : Inherits BaseDao
         sql = sql & " WHERE TERM_ID ='" & Replace(prmTermId, "'", "''") & "' "
         sql = sql & " AND GROUP_SEQ =" & Val(prmGroupSeq) & " "
 
-        My.Application.DB.ExecuteSQL(sql, False)
+        DB.ExecuteSQL(sql, False)
     End Sub
 
     ''' <summary>

@@ -41,8 +41,8 @@ Public Class DataMeterRpt002Dao : Inherits BaseDao
         sql = sql & " AND DATA_SEQ =" & Val(prmDataSeq) & " "
 
         sql = sql & " ORDER BY TERM_ID, GROUP_SEQ, DATA_SEQ"
-        My.Application.DB.GetDataTable(sql)
-        SetDataTable(My.Application.DB.GetDataTable(sql))
+        DB.GetDataTable(sql)
+        SetDataTable(DB.GetDataTable(sql))
 
     End Sub
 
@@ -53,8 +53,8 @@ Public Class DataMeterRpt002Dao : Inherits BaseDao
         sql = sql & " AND GROUP_SEQ =" & Val(prmGroupSeq) & " "
 
         sql = sql & " ORDER BY TERM_ID, GROUP_SEQ, DATA_SEQ"
-        My.Application.DB.GetDataTable(sql)
-        SetDataTable(My.Application.DB.GetDataTable(sql))
+        DB.GetDataTable(sql)
+        SetDataTable(DB.GetDataTable(sql))
 
     End Sub
 
@@ -71,7 +71,7 @@ Public Class DataMeterRpt002Dao : Inherits BaseDao
         sql = sql & " WHERE TERM_ID ='" & Environment.MachineName & "' "
         sql = sql & " GROUP BY TERM_ID"
 
-        dt = My.Application.DB.GetDataTable(sql)
+        dt = DB.GetDataTable(sql)
         If Not dt Is Nothing Then
             If dt.Rows.Count > 0 Then
                 seq = Text.NullConvertZero(dt.Rows(0)(0))
@@ -119,7 +119,7 @@ Public Class DataMeterRpt002Dao : Inherits BaseDao
         sql = sql & " AND GROUP_SEQ =" & Val(prmData.GroupSeq) & " "
         sql = sql & " AND DATA_SEQ =" & Val(prmData.DataSeq) & " "
 
-        My.Application.DB.ExecuteSQL(sql, False)
+        DB.ExecuteSQL(sql, False)
 
     End Sub
 
@@ -136,7 +136,7 @@ Public Class DataMeterRpt002Dao : Inherits BaseDao
         ' Removes the whole group for this term id, whatever its DATA_SEQ.
         sql = sql & " AND GROUP_SEQ =" & Val(prmGroupSeq) & " "
 
-        My.Application.DB.ExecuteSQL(sql, False)
+        DB.ExecuteSQL(sql, False)
 
     End Sub
 

@@ -56,7 +56,7 @@ Public Class DataOrderDao
             strSQL = "SELECT * FROM " & _TableName & " WHERE ORDER_NO ='" & Replace(prmOrderNo, "'", "''") & "'"
 
             _List.Clear()
-            Dim tbl As DataTable = My.Application.DB.GetDataTable(strSQL)
+            Dim tbl As DataTable = DB.GetDataTable(strSQL)
             ' Whole rows are fetched, but only whether at least one came back is used.
             If tbl.Rows.Count > 0 Then
                 Return True
@@ -90,7 +90,7 @@ Public Class DataOrderDao
             strSQL += " AND ORDER_DATE <> '" & Replace(prmOrderDate, "'", "''") & "'"
 
             _List.Clear()
-            Dim tbl As DataTable = My.Application.DB.GetDataTable(strSQL)
+            Dim tbl As DataTable = DB.GetDataTable(strSQL)
             If tbl.Rows.Count > 0 Then
                 Return True
             Else

@@ -62,8 +62,8 @@ Public Class DataPoctRpt001Dao
         ' measurement sequence.
         strSql &= " ORDER BY SERIAL_NO, MEAS_DAY, MEAS_TIME, MEAS_SEQ"
         ' SQL文実行
-        My.Application.DB.GetDataTable(strSql)
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        DB.GetDataTable(strSql)
+        SetDataTable(DB.GetDataTable(strSql))
 
     End Sub
     ''' <summary>
@@ -79,8 +79,8 @@ Public Class DataPoctRpt001Dao
         strSql = strSql & " AND GROUP_SEQ =" & Val(prmGroupSeq) & " "
         strSql &= " ORDER BY PATIENT_ID, MEAS_DAY, MEAS_TIME, MEAS_SEQ"
         ' SQL文実行
-        My.Application.DB.GetDataTable(strSql)
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        DB.GetDataTable(strSql)
+        SetDataTable(DB.GetDataTable(strSql))
 
     End Sub
 
@@ -97,7 +97,7 @@ Public Class DataPoctRpt001Dao
         strSql = strSql & " AND GROUP_SEQ =" & Val(prmGroupSeq) & " "
 
         ' SQL文実行
-        My.Application.DB.ExecuteSQL(strSql, False)
+        DB.ExecuteSQL(strSql, False)
 
     End Sub
 
@@ -146,7 +146,7 @@ Public Class DataPoctRpt001Dao
         strSql = strSql & " AND DATA_SEQ =" & Val(prmData.DataSeq) & " "
 
         ' SQL文実行
-        My.Application.DB.ExecuteSQL(strSql, False)
+        DB.ExecuteSQL(strSql, False)
 
     End Sub
 

@@ -161,7 +161,7 @@ Namespace Common
                     strSQL += " ORDER BY a.SERIAL_NO "
                 End If
 
-                Dim dsList As DataSet = My.Application.DB.GetDataSet(strSQL)
+                Dim dsList As DataSet = DB.GetDataSet(strSQL)
                 For i As Integer = 0 To dsList.Tables(0).Rows.Count - 1
                     ' Concatenating with "" turns a DBNull column into an empty string. This lets
                     ' the placeholder checks below treat null and blank names alike.
@@ -232,7 +232,7 @@ Namespace Common
                     strSQL += " ORDER BY a.SERIAL_NO "
                 End If
 
-                Dim dsList As DataSet = My.Application.DB.GetDataSet(strSQL)
+                Dim dsList As DataSet = DB.GetDataSet(strSQL)
                 For i As Integer = 0 To dsList.Tables(0).Rows.Count - 1
                     byotoName = dsList.Tables(0).Rows(i)("BYOTO_NAME") & ""
                     machineName = dsList.Tables(0).Rows(i)("MACHINE_NAME") & ""
@@ -337,7 +337,7 @@ Namespace Common
                 End Select
 
                 ' userDS is replaced with a new DataSet, not filled in.
-                userDS = My.Application.DB.GetDataSet(sSQL)
+                userDS = DB.GetDataSet(sSQL)
 
                 If userDS.Tables(0).Rows.Count = 0 Then
                     Return DB_RET_NO_REC

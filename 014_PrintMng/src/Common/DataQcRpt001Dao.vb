@@ -200,8 +200,8 @@ Public Class DataQcRpt001Dao : Inherits BaseDao
 
         ' Ordering by DATA_SEQ fixes the order in which rows appear in DataQcRpt001s.
         sql = sql & " ORDER BY TERM_ID, GROUP_SEQ, DATA_SEQ"
-        My.Application.DB.GetDataTable(sql)
-        SetDataTable(My.Application.DB.GetDataTable(sql))
+        DB.GetDataTable(sql)
+        SetDataTable(DB.GetDataTable(sql))
 
     End Sub
 
@@ -221,7 +221,7 @@ Public Class DataQcRpt001Dao : Inherits BaseDao
         ' result is 1.
         sql = sql & " GROUP BY TERM_ID"
 
-        dt = My.Application.DB.GetDataTable(sql)
+        dt = DB.GetDataTable(sql)
         If Not dt Is Nothing Then
             If dt.Rows.Count > 0 Then
                 seq = Text.NullConvertZero(dt.Rows(0)(0))
@@ -291,7 +291,7 @@ Public Class DataQcRpt001Dao : Inherits BaseDao
         sql = sql & " AND GROUP_SEQ =" & prmData.GroupSeq & " "
         sql = sql & " AND DATA_SEQ =" & prmData.DataSeq & " "
 
-        My.Application.DB.ExecuteSQL(sql, False)
+        DB.ExecuteSQL(sql, False)
     End Sub
 
     ''' <summary>
@@ -306,7 +306,7 @@ Public Class DataQcRpt001Dao : Inherits BaseDao
         sql = sql & " WHERE TERM_ID ='" & Replace(prmTermId, "'", "''") & "' "
         sql = sql & " AND GROUP_SEQ =" & Val(prmGroupSeq) & " "
 
-        My.Application.DB.ExecuteSQL(sql, False)
+        DB.ExecuteSQL(sql, False)
     End Sub
 
     ''' <summary>

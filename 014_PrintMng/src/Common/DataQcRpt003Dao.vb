@@ -18,8 +18,8 @@ Public Class DataQcRpt003Dao : Inherits BaseDao
         strSql = strSql & " AND GROUP_SEQ =" & SqlNumber(prmGroupSeq) & " "
         strSql = strSql & " AND DATA_SEQ =" & SqlNumber(prmDataSeq) & " "
         strSql = strSql & " ORDER BY TERM_ID, GROUP_SEQ, DATA_SEQ"
-        My.Application.DB.GetDataTable(strSql)
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        DB.GetDataTable(strSql)
+        SetDataTable(DB.GetDataTable(strSql))
     End Sub
 
     Public Sub Loadbyp(ByVal prmTermId As String, ByVal prmGroupSeq As String)
@@ -28,8 +28,8 @@ Public Class DataQcRpt003Dao : Inherits BaseDao
         strSql = strSql & " WHERE TERM_ID ='" & SqlText(prmTermId) & "' "
         strSql = strSql & " AND GROUP_SEQ =" & SqlNumber(prmGroupSeq) & " "
         strSql = strSql & " ORDER BY TERM_ID, GROUP_SEQ, DATA_SEQ"
-        My.Application.DB.GetDataTable(strSql)
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        DB.GetDataTable(strSql)
+        SetDataTable(DB.GetDataTable(strSql))
     End Sub
 
     ''' <summary>
@@ -45,7 +45,7 @@ Public Class DataQcRpt003Dao : Inherits BaseDao
         strSql = " SELECT MAX(GROUP_SEQ) FROM DATA_QC_RPT_003 "
         strSql = strSql & " WHERE TERM_ID ='" & Environment.MachineName & "' "
         strSql = strSql & " GROUP BY TERM_ID"
-        dt = My.Application.DB.GetDataTable(strSql)
+        dt = DB.GetDataTable(strSql)
         If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
             maxGroupSeq = CLng(Text.NullConvertZero(dt.Rows(0)(0)))
         End If
@@ -95,7 +95,7 @@ Public Class DataQcRpt003Dao : Inherits BaseDao
         strSql = "DELETE FROM DATA_QC_RPT_003 "
         strSql = strSql & " WHERE TERM_ID ='" & SqlText(prmTermId) & "' "
         strSql = strSql & " AND GROUP_SEQ =" & SqlNumber(prmGroupSeq) & " "
-        My.Application.DB.ExecuteSQL(strSql, False)
+        DB.ExecuteSQL(strSql, False)
     End Sub
 
     ''' <summary>

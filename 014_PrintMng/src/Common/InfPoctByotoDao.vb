@@ -47,7 +47,7 @@ Public Class InfPoctByotoDao
         ' A blank ward code could match blank key words, so blank codes are excluded.
         strSql &= "   AND IP.BYOTO_CODE <> ''"
 
-        dt = My.Application.DB.GetDataTable(strSql)
+        dt = DB.GetDataTable(strSql)
 
         If Not (dt Is Nothing) Then
             If dt.Rows.Count > 0 Then
@@ -76,7 +76,7 @@ Public Class InfPoctByotoDao
         strSql &= " WHERE"
         strSql &= " BYOTO_ID = '" & Replace(prmByotoId, "'", "''") & "'"
 
-        dt = My.Application.DB.GetDataTable(strSql)
+        dt = DB.GetDataTable(strSql)
 
         If Not (dt Is Nothing) Then
             If dt.Rows.Count > 0 Then

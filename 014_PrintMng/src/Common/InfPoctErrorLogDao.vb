@@ -33,7 +33,7 @@ Public Class InfPoctErrorLogDao
         '件数取得
         Dim DataTable As DataTable
 
-        DataTable = My.Application.DB.GetDataTable(strSQL)
+        DataTable = DB.GetDataTable(strSQL)
 
         ' COUNT gives one row. The 0 fallback covers an empty result.
         If DataTable.Rows.Count > 0 Then

@@ -28,8 +28,8 @@ Public Class InfPoctMeterLocationDao
         strSql = ""
         strSql = " SELECT * FROM INF_POCT_METER_LOCATION "
         strSql = strSql & " WHERE SERIAL_NO ='" & Replace(prmSerialNo, "'", "''") & "' "
-        My.Application.DB.GetDataTable(strSql)
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        DB.GetDataTable(strSql)
+        SetDataTable(DB.GetDataTable(strSql))
     End Sub
 
     ''' <summary>
@@ -43,8 +43,8 @@ Public Class InfPoctMeterLocationDao
         strSql = " SELECT * FROM INF_POCT_METER_LOCATION "
         strSql = strSql & " WHERE SERIAL_NO ='" & Replace(prmSerialNo, "'", "''") & "' "
 
-        My.Application.DB.GetDataTable(strSql)
-        SetDataTable(My.Application.DB.GetDataTable(strSql))
+        DB.GetDataTable(strSql)
+        SetDataTable(DB.GetDataTable(strSql))
 
         ' An unknown serial number gives an empty string, not Nothing. If several rows match, the
         ' first one returned is used.

@@ -47,9 +47,9 @@ Public Class MstPoctErrorDao
         strSQL = strSQL + " ORDER BY ERROR_ID"
 
         Dim datatable As DataTable
-        datatable = My.Application.DB.GetDataTable(strSQL)
+        datatable = DB.GetDataTable(strSQL)
         'テーブルセット
-        SetDataTable(My.Application.DB.GetDataTable(strSQL))
+        SetDataTable(DB.GetDataTable(strSQL))
 
     End Sub
 
@@ -95,7 +95,7 @@ Public Class MstPoctErrorDao
         Me.sMasterErrorList = New Dictionary(Of String, DataMstPoctError)
 
         Dim strSQL As String = "SELECT * FROM MST_POCT_ERROR"
-        Dim dt As DataTable = My.Application.DB.GetDataTable(strSQL)
+        Dim dt As DataTable = DB.GetDataTable(strSQL)
 
         Dim list As List(Of DataMstPoctError) = New List(Of DataMstPoctError)
         For i As Integer = 0 To dt.Rows.Count - 1
