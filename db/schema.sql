@@ -277,6 +277,11 @@ CREATE TABLE IF NOT EXISTS INF_POCT_BYOTO (
   CONSTRAINT PK_INF_POCT_BYOTO PRIMARY KEY (BYOTO_ID)
 );
 
+-- 014_PrintMng: every report reads the first INF_POCT_MASTER row (its ward switch); 013's version-up seeds
+-- this row with every switch off.
+INSERT INTO INF_POCT_MASTER (BYOTO_USE_KBN, MEAS_USER_AUTH_KBN, MEAS_USER_ALL_AUTH_KBN, NAME_CHECK_USE_KBN, MEAS_NAME_CHECK_KBN, PATIENT_NAME_CHECK_KBN)
+  SELECT '0', '0', '0', '0', '0', '0' WHERE NOT EXISTS (SELECT 1 FROM INF_POCT_MASTER);
+
 -- 014_PrintMng: the report staging tables its callers write and PrintMng.exe reads and clears
 -- (013 POCTDBVersionUp layouts), and what the reports read besides (meter error log and error
 -- master: 013 POCTDBVersionUp; QC results: DataQCDataDao.CreateTbl).

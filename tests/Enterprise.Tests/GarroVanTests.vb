@@ -271,7 +271,7 @@ Public Class GarroVanTests
         dm.SetRecvData(MeterMemory("GV1", 0, 0), 0, 80, 0)
         dm.CalcHeaderData()
         Assert.Equal("V1.2,GV1,0", dm.GetHeaderCSVData())
-        TestDb.Exec("INSERT INTO INF_POCT_MASTER (BYOTO_USE_KBN) VALUES ('1');" &
+        TestDb.Exec("UPDATE INF_POCT_MASTER SET BYOTO_USE_KBN = '1';" &
                     "INSERT INTO INF_POCT_TERM_LOCATION (TERM_ID, BYOTO_ID) VALUES ('" & Environment.MachineName & "', '1');" &
                     "INSERT INTO INF_POCT_METER_LOCATION (SERIAL_NO, BYOTO_ID) VALUES ('GV1', '2')")
         Assert.Equal("V1.2,GV1,1", dm.GetHeaderCSVData())
