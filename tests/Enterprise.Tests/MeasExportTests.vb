@@ -138,6 +138,7 @@ Public Class MeasExportTests
         TestDb.Exec("INSERT INTO DATA_ORDER_UNREGIST (TERM_ID, PRODUCT_CD, SERIAL_NO, ORDER_NO, MEAS_USERID, MEAS_DAY, MEAS_TIME, MEAS_SEQ, GLUCOSE, HL_FLG, MARK, MEAS_TZ, HOST_SEND_FLG)" &
                     " VALUES ('" & Machine & "', 'PG', 'SN1', 'O9', 'U02', '20240301', '1000', '5', 88, 'L', '', '2', '0')")
 
+        TestDb.Exec("UPDATE INF_POCT_MASTER SET INIT_USER_ID = 'INIT01'")
         RunExe("SN1 202403010000 202403012359 1 O9")
 
         Dim files As String() = Directory.GetFiles(_out).OrderBy(Function(f) f).ToArray()
@@ -146,7 +147,7 @@ Public Class MeasExportTests
         ' UTF-8 without BOM; the "-" user is the master's initial user; HL: H=2, L=1.
         Assert.Equal(Encoding.ASCII.GetBytes("""2024/03/01"""), IO.File.ReadAllBytes(files(0)).Take(12).ToArray())
         Assert.Equal({"""2024/03/01"",""07:30"",""120"","""",""SN1"",""PG-7320"",""0"",""1"",""P001"",""U01"",""""",
-                      """2024/03/01"",""12:30"",""600"","""",""SN1"",""PG-7320"",""2"",""3"",""P001"",""BRIDETEC"","""""},
+                      """2024/03/01"",""12:30"",""600"","""",""SN1"",""PG-7320"",""2"",""3"",""P001"",""INIT01"","""""},
                      IO.File.ReadAllLines(files(0)))
         Assert.Equal({"""2024/03/01"",""10:00"",""88"","""",""SN1"",""PG-7320"",""1"",""2"",""P009"",""U02"","""""},
                      IO.File.ReadAllLines(files(1)))
