@@ -181,9 +181,10 @@ Partial Public Class Frm_PatientImport
             ) Handles Cmd_Close.Click
 
         Try
-            ' Closing only hides the form to the tray, and both timers keep running.
-            Me.WindowState = FormWindowState.Minimized
+            ' Closing only hides the form to the tray, and both timers keep running. The taskbar
+            ' button goes first, as in Load.
             Me.ShowInTaskbar = False
+            Me.WindowState = FormWindowState.Minimized
         Catch ex As Exception
             Output_LocalLogMsg(System.Reflection.MethodBase.GetCurrentMethod().Name + " Error:" + ex.Message)
         End Try
@@ -779,7 +780,7 @@ Partial Public Class Frm_PatientImport
         Try
             ' Both records are reset before each row so that no field from the previous row
             ' carries over.
-            G_PatientInf = New Global_Variable_2.TypePatientInf
+            G_PatientInf = New TypePatientInf
             With G_PatientInf
                 .ID = String.Empty
                 .NameKana = String.Empty

@@ -1,7 +1,5 @@
 Imports System.Windows.Controls
 Imports POCTMng.Common
-Imports PatientSearch.PatientDataTableAdapters
-Imports PatientRegist.DataRegistTableAdapters
 
 
 Public Class VisitHistMng

@@ -488,6 +488,12 @@ Public Class DataOrderDao
         ''' オーダーあり(未完了),同一測定日なし
         ''' </summary>
         OrderNo_Complete_NG_Aru = 4
+        ''' <summary>
+        ''' The names OrderRegistModel gives the case where the order number stands only on other dates,
+        ''' all complete: registering the new date is allowed.
+        ''' </summary>
+        OrderNo_Complete_NG = OrderNo_Complete_NG_Nai
+        OrderDate_Complete_NG = OrderNo_Complete_NG_Nai
         ''' <summary>エラー</summary>
         Order_Error = -1
     End Enum
@@ -499,7 +505,7 @@ Public Class DataOrderDao
     ''' <param name="prmOrderDate">オーダー測定日</param>
     ''' <returns>オーダー登録とキーの重複チェックの戻り値</returns>
     ''' <remarks></remarks>
-    Public Function GetOrderEntryDiv(ByVal prmOrderNo As String, ByVal prmOrderDate As String) As Integer
+    Public Function GetOrderEntryDiv(ByVal prmOrderNo As String, ByVal prmOrderDate As String) As OrderEntryDiv
         Dim ret As OrderEntryDiv = OrderEntryDiv.Order_Error
         Try
             Dim sql As String = "SELECT * FROM " & Me._TableName
@@ -536,7 +542,7 @@ Public Class DataOrderDao
             Else
                 ret = OrderEntryDiv.OrderNo_Nothing
             End If
-            Return CInt(ret)
+            Return ret
         Catch ex As Exception
             Return -1
         End Try
