@@ -30,7 +30,7 @@ Public Class QCTests
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
         TestDb.Exec("UPDATE INF_MASTER SET UNIT_FLG = '1';" &
-                    "INSERT INTO INF_POCT_MASTER (BYOTO_USE_KBN) VALUES ('1');" &
+                    "UPDATE INF_POCT_MASTER SET BYOTO_USE_KBN = '1';" &
                     "INSERT INTO INF_POCT_BYOTO (BYOTO_ID, BYOTO_NAME) VALUES ('1', 'Ward A'), ('2', 'Ward B');" &
                     "INSERT INTO INF_POCT_METER_LOCATION (SERIAL_NO, BYOTO_ID, MACHINE_NAME) VALUES ('S1001', '1', 'Meter-1'), ('S1002', '2', 'Meter-2'), ('S1003', '9', 'Meter-3');" &
                     "INSERT INTO INF_MEAS_USER (USER_ID, USER_NAME) VALUES ('U01', 'Nurse One');")
@@ -121,6 +121,16 @@ Public Class QCTests
         Cursor.Position = label.PointToScreen(New Drawing.Point(label.Width \ 2, label.Height \ 2))
         CallPrivate(form, name & "_MouseUp", label, New MouseEventArgs(MouseButtons.Left, 1, label.Width \ 2, label.Height \ 2, 0))
     End Sub
+
+    ''' <summary>Pumps the message loop until done() or about ten seconds have passed (PrintMng's run).</summary>
+    Private Shared Function PumpUntil(done As Func(Of Boolean)) As Boolean
+        For i As Integer = 0 To 200
+            Application.DoEvents()
+            If done() Then Return True
+            Threading.Thread.Sleep(50)
+        Next
+        Return done()
+    End Function
 
     Private Shared Function Cells(grid As DataGridView, column As Integer) As String()
         Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(column).Value)).ToArray()
@@ -221,7 +231,11 @@ Public Class QCTests
                           ClickLabel(f, "lblBtnOk")
                       End If
                   End Sub
+        Dim size As Drawing.Size = main.Size
         CallPrivate(main, "Printout")
+        ' The screen is hidden while PrintMng runs ("P 1 R003") and comes back when it ends.
+        Assert.True(PumpUntil(Function() main.Visible))
+        Assert.Equal(size, main.Size)
 
         Dim rows As DataTable = TestDb.Table("SELECT * FROM DATA_QC_RPT_001 ORDER BY DATA_SEQ")
         Assert.Equal(8, rows.Rows.Count)
@@ -278,8 +292,7 @@ Public Class QCTests
         CallPrivate(graph, "Printout")
         Dim row As DataRow = TestDb.Table("SELECT * FROM DATA_QC_RPT_002").Rows.Cast(Of DataRow).Single()
         Assert.Equal({"1", "0", "ALL", "ALL", "-2", ""}, {CStr(row("GROUP_SEQ")), CStr(row("DATA_SEQ")), CStr(row("SET_BYOTO_ID")), CStr(row("SET_METER")), CStr(row("BYOTO_ID")), CStr(row("SERIAL_NO"))})
-        CallPrivate(graph, "p_Exited", Nothing, EventArgs.Empty)
-        Assert.Empty(Directory.GetFiles(images))
+        Assert.True(PumpUntil(Function() main.Visible AndAlso Directory.GetFiles(images).Length = 0))
     End Sub
 
     <Fact>
@@ -303,6 +316,7 @@ Public Class QCTests
         Assert.Equal("""S1001"",""Meter-1"",""2"",""48"",""4.2"",""8.8"",""2"",""140"",""28.3"",""20.2"",""1"",""330"",""0"",""0""", lines(1))
 
         CallPrivate(summary, "Printout")
+        Assert.True(PumpUntil(Function() main.Visible))
         Dim row As DataRow = TestDb.Table("SELECT * FROM DATA_QC_RPT_003").Rows.Cast(Of DataRow).Single()
         Assert.Equal({"1", "ALL", "ALL", "-2", Now.AddMonths(-1).AddDays(1).ToString("yyyyMMdd"), Day(0)},
                      {CStr(row("GROUP_SEQ")), CStr(row("SET_BYOTO_ID")), CStr(row("SET_METER")), CStr(row("BYOTO_ID")), CStr(row("START_DATE")), CStr(row("END_DATE"))})
