@@ -58,6 +58,8 @@ Namespace Common
 
         Public Sub New()
             MyBase.New()
+            ' The connection BaseDao gives when none is handed in.
+            _DB = DB
         End Sub
 
         Public Sub New(prmDb As DBCommon)
@@ -95,7 +97,7 @@ Namespace Common
 
             strSQL = "SELECT *  FROM " & TableName
             strSQL = strSQL + " WHERE ORDER_NO = '" & EscapeSql(prmOrderNo) & "'"
-            ' Matches the same column pair that isExist and update use to find a single row.
+            ' isExist and update also match ORDER_DATE, which the table's key holds between the two.
             strSQL = strSQL + "  AND INDEX_NO ='" & EscapeSql(prmIndexNo) & "'"
 
             strSQL = strSQL + " ORDER BY ORDER_NO,INDEX_NO"
@@ -154,6 +156,28 @@ Namespace Common
             Else
                 Return 1
             End If
+
+        End Function
+
+        ''' <summary>
+        ''' オーダーNo.・オーダー日付の次の INDEX_NO（その日付の履歴がなければ 1）
+        ''' </summary>
+        Public Function GetMaxIndexNo(ByVal prmOrderNo As String, ByVal prmOrderDate As String) As Integer
+
+            Dim strSQL As String
+            ' UCase takes the type that DBCommon.Connect leaves unset as "" (not Access).
+            If UCase(_DB.GetDbType) = "ACCESS" Then
+                strSQL = "SELECT MAX(CINT(INDEX_NO)) AS MAX_INDEX_NO FROM " & TableName
+            Else
+                strSQL = "SELECT MAX(CONVERT(INT,INDEX_NO)) AS MAX_INDEX_NO FROM " & TableName
+            End If
+            strSQL = strSQL & " WHERE ORDER_NO = ? AND ORDER_DATE = ?"
+
+            Dim tbl As DataTable = _DB.GetDataTable(strSQL, New Object() {prmOrderNo, prmOrderDate})
+            If tbl.Rows.Count > 0 AndAlso Not IsDBNull(tbl.Rows(0).Item("MAX_INDEX_NO")) Then
+                Return CInt(tbl.Rows(0).Item("MAX_INDEX_NO")) + 1
+            End If
+            Return 1
 
         End Function
 
@@ -226,6 +250,7 @@ Namespace Common
 
                 strSQL = "SELECT * FROM " & TableName
                 strSQL = strSQL & " WHERE ORDER_NO = '" & EscapeSql(prmRecord.OrderNo) & "'"
+                strSQL = strSQL & "  AND ORDER_DATE ='" & EscapeSql(prmRecord.OrderDate) & "'"
                 strSQL = strSQL & "  AND INDEX_NO ='" & EscapeSql(prmRecord.IndexNo) & "'"
 
                 If _DB.GetDataTable(strSQL).Rows.Count > 0 Then
@@ -290,12 +315,12 @@ Namespace Common
 
                 Dim strSQL As String = ""
 
-                ' ORDER_NO and INDEX_NO appear only in the WHERE clause, so the key never changes.
-                ' Every other column is overwritten, with '' for properties left as Nothing.
+                ' ORDER_NO, ORDER_DATE and INDEX_NO (the table's key) appear only in the WHERE clause,
+                ' so the key never changes. Every other column is overwritten, with '' for properties
+                ' left as Nothing.
                 strSQL = "UPDATE " & TableName & " SET "
 
-                strSQL = strSQL & "  ORDER_DATE ='" & EscapeSql(prmRec.OrderDate) & "'"
-                strSQL = strSQL & ", PATIENT_ID= '" & EscapeSql(prmRec.PatientId) & "'"
+                strSQL = strSQL & "  PATIENT_ID= '" & EscapeSql(prmRec.PatientId) & "'"
                 strSQL = strSQL & ", ORDER_STATUS= '" & EscapeSql(prmRec.OrderStatus) & "'"
                 strSQL = strSQL & ", ORDER_TZ= '" & EscapeSql(prmRec.OrderTz) & "'"
                 strSQL = strSQL & ", COMPLETE_STATUS= '" & EscapeSql(prmRec.CompleteStatus) & "'"
@@ -305,6 +330,7 @@ Namespace Common
 
                 strSQL = strSQL & " WHERE "
                 strSQL = strSQL & "  ORDER_NO ='" & EscapeSql(prmRec.OrderNo) & "'"
+                strSQL = strSQL & "  AND ORDER_DATE ='" & EscapeSql(prmRec.OrderDate) & "'"
                 strSQL = strSQL & "  AND INDEX_NO ='" & EscapeSql(prmRec.IndexNo) & "'"
 
 
