@@ -54,6 +54,9 @@ Class Application
             Me.Shutdown()
             Return
         End If
+
+        ' Only the instance that owns the mutex reports unhandled errors; Application_Exit removes the handler.
+        AddHandler Me.DispatcherUnhandledException, AddressOf Application_DispatcherUnhandledException
     End Sub
 
     Private Sub Application_Exit(sender As Object, e As ExitEventArgs)
@@ -63,7 +66,7 @@ Class Application
                 mutex.Close()
             End If
 
-            RemoveHandler Application.DispatcherUnhandledException, AddressOf Application_DispatcherUnhandledException
+            RemoveHandler Me.DispatcherUnhandledException, AddressOf Application_DispatcherUnhandledException
             ' The process ends here with exit code -1 on every normal close.
             Environment.Exit(-1)
         Catch ex As Exception

@@ -89,8 +89,17 @@ Namespace Global.ADODB
 
         ''' <summary>Runs the SQL; a query's rows come back in the recordset.</summary>
         Public Function Execute(ByVal sql As String) As Recordset
+            Return Execute(sql, Nothing)
+        End Function
+
+        ''' <summary>The same, with values bound to the "?" markers in order (Command.Execute).</summary>
+        Friend Function Execute(ByVal sql As String, ByVal values As Object()) As Recordset
             Dim table As New DataTable
-            Using adapter As New OleDbDataAdapter(New OleDbCommand(sql, _con, _transaction))
+            Dim cmd As New OleDbCommand(sql, _con, _transaction)
+            For Each value As Object In If(values, New Object() {})
+                cmd.Parameters.Add(New OleDbParameter("?", value))
+            Next
+            Using adapter As New OleDbDataAdapter(cmd)
                 adapter.Fill(table)
             End Using
             Return New Recordset(table)
@@ -121,6 +130,16 @@ Namespace Global.ADODB
             _transaction.Rollback()
             _transaction = Nothing
         End Sub
+    End Class
+
+    ''' <summary>A command on a connection; Execute takes the values of its "?" parameters as an array.</summary>
+    Friend NotInheritable Class Command
+        Public Property ActiveConnection As Connection
+        Public Property CommandText As String
+
+        Public Function Execute(ByRef RecordsAffected As Object, ByRef Parameters As Object) As Recordset
+            Return ActiveConnection.Execute(CommandText, CType(Parameters, Object()))
+        End Function
     End Class
 
     Friend NotInheritable Class Field

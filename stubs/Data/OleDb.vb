@@ -212,7 +212,7 @@ Namespace Global.System.Data.OleDb
         Friend Function Build() As SqliteCommand
             If Connection Is Nothing Then Throw New InvalidOperationException("ExecuteReader: Connection property has not been initialized.")
             Dim cmd As SqliteCommand = Connection.Inner.CreateCommand()
-            cmd.CommandText = SqliteDialect.Rewrite(CommandText)
+            cmd.CommandText = SqliteDialect.Rewrite(CommandText, Connection.Inner)
             cmd.CommandTimeout = CommandTimeout
             Dim trn As OleDbTransaction = If(Transaction, Connection.CurrentTransaction)
             If trn IsNot Nothing AndAlso Not trn.IsDone Then cmd.Transaction = trn.Inner

@@ -34,13 +34,118 @@ Namespace Global.System.Data.OleDb
             Return con
         End Function
 
-        ''' <summary>Jet SQL / T-SQL forms that SQLite lacks: SELECT TOP n, CONVERT(INT, x).</summary>
-        Public Function Rewrite(ByVal sql As String) As String
+        ''' <summary>
+        ''' Jet SQL / T-SQL forms that SQLite lacks: SELECT TOP n, CONVERT(INT, x), and the Jet DDL of 002's
+        ''' version-up (JetDdl), which reads the table's definition through the connection.
+        ''' </summary>
+        Public Function Rewrite(ByVal sql As String, Optional ByVal con As SqliteConnection = Nothing) As String
+            If con IsNot Nothing Then sql = JetDdl(sql, con)
             Dim top As Match = Regex.Match(sql, "^(\s*SELECT\s+(?:DISTINCT\s+)?)TOP\s+(\d+)\s+", RegexOptions.IgnoreCase)
             If top.Success Then
                 sql = top.Groups(1).Value & sql.Substring(top.Length).TrimEnd().TrimEnd(";"c) & " LIMIT " & top.Groups(2).Value
             End If
             Return Regex.Replace(sql, "\bCONVERT\s*\(\s*INT\s*,", "CINT(", RegexOptions.IgnoreCase)
+        End Function
+
+        ''' <summary>
+        ''' Jet DDL that SQLite lacks: a COUNTER (auto-number) column becomes INTEGER (SQLite numbers an INTEGER
+        ''' primary key itself); ADD COLUMN with several columns becomes one ADD COLUMN each; ALTER COLUMN,
+        ''' DROP CONSTRAINT and ADD CONSTRAINT ... PRIMARY KEY rebuild the table from its definition changed
+        ''' accordingly (new table, rows copied, old dropped, new renamed). Other statements pass unchanged.
+        ''' </summary>
+        Private Function JetDdl(ByVal sql As String, ByVal con As SqliteConnection) As String
+            If Regex.IsMatch(sql, "^\s*CREATE\s+TABLE\b", RegexOptions.IgnoreCase) Then
+                Return Regex.Replace(sql, "\bCOUNTER\b", "INTEGER", RegexOptions.IgnoreCase)
+            End If
+            Dim m As Match = Regex.Match(sql, "^\s*ALTER\s+TABLE\s+(\[[^\]]+\]|\w+)\s+(ALTER\s+COLUMN|DROP\s+CONSTRAINT|ADD\s+CONSTRAINT|ADD(?:\s+COLUMN)?)\s+(.*?)[\s;]*$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            If Not m.Success Then Return sql
+            Dim table As String = m.Groups(1).Value.Trim("["c, "]"c)
+            Dim action As String = Regex.Replace(m.Groups(2).Value.ToUpperInvariant(), "\s+", " ")
+            Dim rest As String = m.Groups(3).Value.Trim()
+            If action = "ADD" OrElse action = "ADD COLUMN" Then
+                Dim columns As List(Of String) = SplitTopLevel(rest)
+                If columns.Count < 2 Then Return sql
+                Return String.Join("; ", columns.Select(Function(c) "ALTER TABLE " & Quote(table) & " ADD COLUMN " & c)) & ";"
+            End If
+
+            ' The table's definition: its name, and the column definitions and table constraints in its parentheses.
+            Dim create As String = Nothing
+            Using cmd As New SqliteCommand("SELECT sql FROM sqlite_master WHERE type = 'table' AND name = ? COLLATE NOCASE", con)
+                cmd.Parameters.Add(New SqliteParameter With {.Value = table})
+                create = TryCast(cmd.ExecuteScalar(), String)
+            End Using
+            If create Is Nothing Then Throw New SqliteException("no such table: " & table)
+            create = Regex.Replace(create, "--[^\r\n]*", "")
+            Dim open As Integer = create.IndexOf("("c)
+            Dim items As List(Of String) = SplitTopLevel(create.Substring(open + 1, create.LastIndexOf(")"c) - open - 1))
+            Dim columnNames As New List(Of String)
+            For Each item As String In items
+                If Not IsTableConstraint(item) Then columnNames.Add(FirstName(item))
+            Next
+
+            Select Case action
+                Case "ALTER COLUMN"
+                    ' "c type [NOT NULL]": the column keeps its name and constraints; its type (and NOT NULL) change.
+                    Dim column As String = FirstName(rest)
+                    Dim newType As String = rest.Substring(rest.IndexOf(column, StringComparison.OrdinalIgnoreCase) + column.Length).Trim().Trim("]"c).Trim()
+                    Dim index As Integer = items.FindIndex(Function(i) Not IsTableConstraint(i) AndAlso String.Equals(FirstName(i), column, StringComparison.OrdinalIgnoreCase))
+                    If index < 0 Then Throw New SqliteException("no such column: " & column)
+                    Dim constraints As Match = Regex.Match(items(index), "\s(CONSTRAINT|PRIMARY|UNIQUE|DEFAULT|CHECK|REFERENCES|COLLATE)\b.*$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+                    items(index) = Quote(column) & " " & newType & If(constraints.Success, " " & constraints.Value.Trim(), "")
+                Case "DROP CONSTRAINT"
+                    Dim name As String = rest.Trim("["c, "]"c)
+                    Dim pattern As String = "\bCONSTRAINT\s+\[?" & Regex.Escape(name) & "\]?\s+(PRIMARY\s+KEY|UNIQUE)(\s*\([^)]*\))?"
+                    Dim index As Integer = items.FindIndex(Function(i) Regex.IsMatch(i, pattern, RegexOptions.IgnoreCase))
+                    If index < 0 Then Throw New SqliteException("no such constraint: " & name)
+                    If IsTableConstraint(items(index)) Then
+                        items.RemoveAt(index)
+                    Else
+                        items(index) = Regex.Replace(items(index), pattern, "", RegexOptions.IgnoreCase).Trim()
+                    End If
+                Case Else
+                    ' ADD CONSTRAINT name PRIMARY KEY (columns): one primary key per table, as in Jet.
+                    If items.Any(Function(i) Regex.IsMatch(i, "\bPRIMARY\s+KEY\b", RegexOptions.IgnoreCase)) Then
+                        Throw New SqliteException("table " & table & " already has a primary key")
+                    End If
+                    items.Add("CONSTRAINT " & rest)
+            End Select
+
+            Dim work As String = Quote(table & "_jet_alter")
+            Dim names As String = String.Join(", ", columnNames.Select(Function(c) Quote(c)))
+            Return "CREATE TABLE " & work & " (" & String.Join(", ", items) & "); " &
+                   "INSERT INTO " & work & " (" & names & ") SELECT " & names & " FROM " & Quote(table) & "; " &
+                   "DROP TABLE " & Quote(table) & "; " &
+                   "ALTER TABLE " & work & " RENAME TO " & Quote(table) & ";"
+        End Function
+
+        ''' <summary>Splits a definition list at the commas outside parentheses.</summary>
+        Private Function SplitTopLevel(ByVal text As String) As List(Of String)
+            Dim result As New List(Of String)
+            Dim depth As Integer = 0
+            Dim start As Integer = 0
+            For i As Integer = 0 To text.Length - 1
+                Select Case text(i)
+                    Case "("c : depth += 1
+                    Case ")"c : depth -= 1
+                    Case ","c
+                        If depth = 0 Then
+                            result.Add(text.Substring(start, i - start).Trim())
+                            start = i + 1
+                        End If
+                End Select
+            Next
+            result.Add(text.Substring(start).Trim())
+            result.RemoveAll(Function(item) item = "")
+            Return result
+        End Function
+
+        Private Function IsTableConstraint(ByVal item As String) As Boolean
+            Return Regex.IsMatch(item, "^(CONSTRAINT|PRIMARY\s+KEY|UNIQUE|CHECK|FOREIGN\s+KEY)\b", RegexOptions.IgnoreCase)
+        End Function
+
+        ''' <summary>The first name of a definition ([name], "name" or name).</summary>
+        Private Function FirstName(ByVal item As String) As String
+            Return Regex.Match(item, "^\s*(?:\[([^\]]+)\]|""([^""]+)""|(\w+))").Groups.Cast(Of Group).Skip(1).First(Function(g) g.Success).Value
         End Function
 
         Private Sub RegisterFunctions()

@@ -274,9 +274,52 @@ Public Class DBCommonVer2
 
     End Function
 
+    ''' <summary>
+    ''' SELECT文を実行(パラメータ付き)
+    ''' </summary>
+    ''' <param name="sql">SQL文字列("?" の位置に値)</param>
+    ''' <param name="prms">"?" に順に当てる値</param>
+    ''' <returns>取得した行を格納したDataTable</returns>
+    Public Function GetDataTable(ByVal sql As String, ByVal prms As Object()) As DataTable
+        Dim rs As ADODB.Recordset = ExecuteCommand(sql, prms)
+        Dim dt As New DataTable
+        Dim adp As New System.Data.OleDb.OleDbDataAdapter
+        adp.Fill(dt, rs)
+        rs.Close()
+        Return dt
+    End Function
+
 #End Region
 
 #Region "更新系"
+
+    ''' <summary>
+    ''' SQL文を実行(パラメータ付き)
+    ''' </summary>
+    ''' <param name="sql">SQL文字列("?" の位置に値)</param>
+    ''' <param name="prms">"?" に順に当てる値</param>
+    Public Function ExecuteSQL(ByVal sql As String, ByVal prms As Object()) As Boolean
+        Try
+            ExecuteCommand(sql, prms)
+            Return True
+        Catch ex As Exception
+            LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Success, _
+                         CLASS_NAME, _
+                         EventLogEntryType.Error, ex.Message)
+            RollbackTransaction()
+            Throw
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' ADODB.Command で実行(値はパラメータとして渡す)
+    ''' </summary>
+    Private Function ExecuteCommand(ByVal sql As String, ByVal prms As Object()) As ADODB.Recordset
+        Dim cmd As New ADODB.Command
+        cmd.ActiveConnection = _con
+        cmd.CommandText = sql
+        Return cmd.Execute(Nothing, prms)
+    End Function
 
 
     ''' <summary>
