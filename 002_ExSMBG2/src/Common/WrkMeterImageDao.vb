@@ -10,6 +10,7 @@ Namespace Common
         Private DB As DBCommonVer2
         Public Sub New(ByVal prmDB As DBCommonVer2)
             DB = prmDB
+            _TableName = "WORK_METER_IMAGE"
         End Sub
 
         ''' <summary>
