@@ -1,26 +1,27 @@
 Imports Xunit
-Imports Enterprise.Tests.Common
+Imports PrintMng.Common
 
-''' <summary>The data stand-in (stubs/Data) as the parts reach it: through DBCommon and SMBG.config.</summary>
+''' <summary>The data stand-in (stubs/Data) as a part reaches it: PrintMng's DBCommon and DAO, through SMBG.config.</summary>
 Public Class DataStandInTests
 
     Private Function Connected() As DBCommon
         TestDb.Create()
-        TestDb.Exec("CREATE TABLE T_STANDIN (ID VARCHAR(10) NOT NULL, QTY INT, MEAS_DATE DATETIME, CONSTRAINT PK_T_STANDIN PRIMARY KEY (ID))")
         Dim db As New DBCommon
         db.Connect()
         Return db
     End Function
 
     <Fact>
-    Public Sub WriteThenRead_ThroughDBCommon()
+    Public Sub WriteThenRead_ThroughAPartsDao()
         Using db As DBCommon = Connected()
-            Assert.True(db.ExecuteSQL("INSERT INTO T_STANDIN (ID, QTY, MEAS_DATE) VALUES ('A1', 5, '2024/01/02 10:30:00')"))
+            Dim dao As New DataOrderDao With {.DB = db}
+            Assert.False(dao.IsExistsOrderId("O'1"))
+            Assert.True(db.ExecuteSQL("INSERT INTO DATA_ORDER (ORDER_NO, ORDER_DATE, PATIENT_ID, LAST_ACCESS_DATETIME) VALUES ('O''1', '20240102', 'P1', '20240102103000')"))
             Assert.Equal(1, db.ExecuteSQLCount)
-            Dim dt As DataTable = db.GetDataTable("SELECT TOP 1 * FROM T_STANDIN WHERE ID = 'A1'", False)
-            Assert.Equal(5, dt.Rows(0)("QTY"))
-            Assert.Equal(New Date(2024, 1, 2, 10, 30, 0), dt.Rows(0)("MEAS_DATE"))
-            Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM T_STANDIN"))
+            Assert.True(dao.IsExistsOrderId("O'1"))
+            Dim dt As DataTable = db.GetDataTable("SELECT TOP 1 * FROM DATA_ORDER WHERE ORDER_NO = ?", New Object() {"O'1"})
+            Assert.Equal("P1", dt.Rows(0)("PATIENT_ID"))
+            Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_ORDER"))
         End Using
     End Sub
 
@@ -28,27 +29,39 @@ Public Class DataStandInTests
     Public Sub RolledBackTransaction_LeavesNoRow()
         Using db As DBCommon = Connected()
             db.BeginTransaction()
-            db.ExecuteSQL("INSERT INTO T_STANDIN (ID, QTY) VALUES ('B1', 1)")
-            Assert.Equal(1, db.GetDataTable("SELECT * FROM T_STANDIN").Rows.Count)
+            db.ExecuteSQL("INSERT INTO DATA_ORDER (ORDER_NO, ORDER_DATE) VALUES ('B1', '20240101')")
+            Assert.True(New DataOrderDao With {.DB = db}.IsExistsOrderId("B1"))
             db.RollbackTransaction()
-            Assert.Equal(0, db.GetDataTable("SELECT * FROM T_STANDIN").Rows.Count)
+            Assert.False(New DataOrderDao With {.DB = db}.IsExistsOrderId("B1"))
             ' A failed statement rolls the open transaction back, as ExecuteSQL says.
             db.BeginTransaction()
-            db.ExecuteSQL("INSERT INTO T_STANDIN (ID, QTY) VALUES ('B2', 2)")
-            Assert.ThrowsAny(Of Exception)(Function() db.ExecuteSQL("INSERT INTO T_STANDIN (ID, QTY) VALUES ('B2', 3)"))
+            db.ExecuteSQL("INSERT INTO DATA_ORDER (ORDER_NO, ORDER_DATE) VALUES ('B2', '20240101')")
+            Assert.ThrowsAny(Of Exception)(Function() db.ExecuteSQL("INSERT INTO DATA_ORDER (ORDER_NO, ORDER_DATE) VALUES ('B2', '20240101')"))
             Assert.False(db.ExecuteSQL("INSERT INTO NO_SUCH_TABLE VALUES (1)", True))
-            Assert.Equal(0L, TestDb.Scalar("SELECT COUNT(*) FROM T_STANDIN"))
+            Assert.Equal(0L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_ORDER"))
         End Using
     End Sub
 
     <Fact>
     Public Sub SchemaRowsets_ListTablesKeysAndColumns()
         Using db As DBCommon = Connected()
-            Assert.True(db.IsExistsTable("T_STANDIN"))
+            Assert.True(db.IsExistsTable("DATA_ORDER"))
             Assert.False(db.IsExistsTable("NO_SUCH_TABLE"))
-            Assert.True(db.isExistPrimaryKey("T_STANDIN"))
-            Assert.True(db.isExistsColumn("T_STANDIN", "QTY"))
-            Assert.False(db.isExistsColumn("T_STANDIN", "NO_SUCH_COLUMN"))
+            Assert.True(db.isExistPrimaryKey("DATA_ORDER"))
+            Assert.True(db.isExistsColumn("DATA_ORDER", "ORDER_TZ"))
+            Assert.False(db.isExistsColumn("DATA_ORDER", "NO_SUCH_COLUMN"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Dates_ReadFromTheTextTheCodeWrites()
+        Using db As DBCommon = Connected()
+            TestDb.Exec("CREATE TABLE T_DATES (D DATETIME)")
+            db.ExecuteSQL("INSERT INTO T_DATES VALUES ('2024/01/02 10:30:00')")
+            db.ExecuteSQL("INSERT INTO T_DATES VALUES (Now())")
+            Dim dt As DataTable = db.GetDataTable("SELECT D FROM T_DATES")
+            Assert.Equal(New Date(2024, 1, 2, 10, 30, 0), dt.Rows(0)("D"))
+            Assert.Equal(Today, CDate(dt.Rows(1)("D")).Date)
         End Using
     End Sub
 
