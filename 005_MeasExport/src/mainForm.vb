@@ -234,6 +234,8 @@ Public Class mainForm
                     SettingForm.TabControl1.TabPages.RemoveAt(0)
 
                     SettingForm.ShowDialog()
+                    ' The settings dialog is the whole of this mode: the hidden main form closes with it.
+                    Me.Close()
 
                 Case Mode.Auto
 
@@ -278,6 +280,9 @@ Public Class mainForm
                 Case Mode.Import
                     InitForm()
                     TabImport.Select()
+                    ' The Import page is made the shown one before the page in front of it goes (Mono
+                    ' leaves a page that was never selected hidden).
+                    TabControl1.SelectedTab = TabImport
                     ' Tab 0 is Export and tab 1 is Import, so removing tab 0 leaves only the
                     ' Import page.
                     TabControl1.TabPages.RemoveAt(0)
@@ -306,6 +311,9 @@ Public Class mainForm
     Private Sub InitForm()
         Try
             rdoAll.Checked = True
+            ' The period and the output button stay off in the designer until a patient's mode sets them up.
+            GroupBox1.Enabled = True
+            btnOutPut.Enabled = True
             dtStDate.Value = Now()
             dtEdDate.Value = Now()
 

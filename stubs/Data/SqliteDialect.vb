@@ -35,8 +35,9 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ''' <summary>
-        ''' Jet SQL / T-SQL forms that SQLite lacks: SELECT TOP n, CONVERT(INT, x), and the Jet DDL of 002's
-        ''' version-up (JetDdl), which reads the table's definition through the connection.
+        ''' Jet SQL / T-SQL forms that SQLite lacks: SELECT TOP n, CONVERT(INT, x), "+" joining a day
+        ''' column to a time column (MEAS_DAY + MEAS_TIME, text joined as text; SQLite's "+" only adds numbers),
+        ''' and the Jet DDL of 002's version-up (JetDdl), which reads the table's definition through the connection.
         ''' </summary>
         Public Function Rewrite(ByVal sql As String, Optional ByVal con As SqliteConnection = Nothing) As String
             If con IsNot Nothing Then sql = JetDdl(sql, con)
@@ -44,6 +45,7 @@ Namespace Global.System.Data.OleDb
             If top.Success Then
                 sql = top.Groups(1).Value & sql.Substring(top.Length).TrimEnd().TrimEnd(";"c) & " LIMIT " & top.Groups(2).Value
             End If
+            sql = Regex.Replace(sql, "\b(\w+_DAY)\s*\+\s*(\w+_TIME)\b", "$1 || $2", RegexOptions.IgnoreCase)
             Return Regex.Replace(sql, "\bCONVERT\s*\(\s*INT\s*,", "CINT(", RegexOptions.IgnoreCase)
         End Function
 
