@@ -80,7 +80,6 @@ Public Class ExSMBG2Tests
                     "INSERT INTO INF_CAUSE VALUES ('0000', 'L', '1', 'renamed');" &
                     "INSERT INTO INF_COMM_SETTING (TERM_ID) VALUES ('" & term & "');" &
                     "INSERT INTO M_METER VALUES ('16', 'a'); INSERT INTO M_METER VALUES ('17', 'b'); INSERT INTO M_METER VALUES ('18', 'c');" &
-                    "CREATE TABLE MST_POCT_ERROR (ERROR_ID TEXT(2), ERROR_NO TEXT(10), ERROR_EXPLANATION TEXT(255), ERROR_DISP_ENABLE TEXT(1));" &
                     "INSERT INTO MST_POCT_ERROR VALUES ('01', 'E-1A', 'old', '1')")
 
         ' DataSetting's seeding in its order, but for report 6 (its title is a WPF resource).
