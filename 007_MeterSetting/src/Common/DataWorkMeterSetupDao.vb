@@ -136,6 +136,7 @@ Public Class DataWorkMeterSetupDao
             & ",TARGET_VAL_LOWER    TEXT(4)   " _
             & ",TARGET_VAL_UPPER    TEXT(4)   " _
             & ",NEW_SERIAL_NO       TEXT(15)  " _
+            & ",METER_SETTING_1840_3 TEXT(2)  " _
             & ",CONSTRAINT PrimaryKey PRIMARY KEY (TERM_ID, SERIAL_NO) )"
 
         DB.ExecuteSQL(strSql)
