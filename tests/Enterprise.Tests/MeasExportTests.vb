@@ -164,11 +164,12 @@ Public Class MeasExportTests
         IO.File.WriteAllText(blocker, "")
         TestDb.Exec("UPDATE INF_KARTE_OPTION SET CSV_SAVE_PATH2 = '" & Path.Combine(blocker, "sub") & "/'")
         Dim unsend As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PoctUnsend")
-        Dim before As String() = If(Directory.Exists(unsend), Directory.GetFiles(unsend, "GDATA_*"), {})
+        ' File names carry the second they were made in: an earlier run's file may share the name.
+        If Directory.Exists(unsend) Then Array.ForEach(Directory.GetFiles(unsend, "GDATA_*"), AddressOf IO.File.Delete)
 
         RunExe("SN1 202403010000 202403012359")
 
-        Dim written As String = Directory.GetFiles(unsend, "GDATA_*").Except(before).Single()
+        Dim written As String = Directory.GetFiles(unsend, "GDATA_*").Single()
         Assert.Equal(2, IO.File.ReadAllLines(written).Length)
         Assert.Contains("Unable to output:" & Path.GetFileNameWithoutExtension(written), IO.File.ReadAllText(Path.Combine(unsend, "PoctUnsend.log")))
         Assert.Equal("0,0,1,0,0", Flags("SELECT HOSTSEND_FLG FROM DATA_HINKAI ORDER BY SERIAL_NO, MEAS_DAY, MEAS_TIME"))
