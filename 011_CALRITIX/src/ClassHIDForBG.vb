@@ -500,7 +500,7 @@ Public Class ClassHIDForBG
     Private Sub hid_gets(ByVal objParam() As Object)
 
         Dim handle As IntPtr
-        Dim ol As OVERLAPPED
+        Dim ol As FileIO.OVERLAPPED
         Dim recvData(MY_REPORT_LENGTH) As Byte
         Dim i As Integer
         Dim intTableNo As Integer

@@ -1277,7 +1277,7 @@ Public Class ClassMainFormTask
     ''' </summary>
     Private Sub Proc1804(ByVal iEventNo As Integer)
 
-        ReqDBWriteMeterPatInfo(sDBSPInfo.sData(sFormCtlrTbl.pgbDataRcv.Value))
+        ReqDBWriteMeterPatInfo(sDBSPInfo.sDataByIndex(sFormCtlrTbl.pgbDataRcv.Value))
         intTaskState = STATE_027
 
     End Sub
@@ -1291,7 +1291,7 @@ Public Class ClassMainFormTask
     End Sub
     Private Sub Proc2004(ByVal iEventNo As Integer)
 
-        ReqDBWriteMeterNureseInfo(sDBSNInfo.sData(sFormCtlrTbl.pgbDataRcv.Value))
+        ReqDBWriteMeterNureseInfo(sDBSNInfo.sDataByIndex(sFormCtlrTbl.pgbDataRcv.Value))
 
         intTaskState = STATE_030
 

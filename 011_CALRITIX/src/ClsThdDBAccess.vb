@@ -692,6 +692,54 @@ Friend Class ClsThdDBAccess
     End Sub
 
     ''' <summary>
+    ''' [Function name]ReqDB
+    ''' [Function overview]Thread entry of a DB access request from a meter task
+    ''' </summary>
+    ''' <param name="objParam">Object array: (0) HID table number, (1) request type (ReqDBxxx),
+    ''' (2) storage class, (3) serial number, (4) request data</param>
+    ''' <remarks>The result goes back to the main form (EndDBAccess) on its own thread. The meter
+    ''' location check (ReqDBChkMeterLoc) returns no result.</remarks>
+    Friend Sub ReqDB(ByVal objParam As Object)
+        Dim param() As Object = CType(objParam, Object())
+        Dim iTblNo As Integer = CInt(param(0))
+        Dim blRes As Boolean = False
+
+        Try
+            Select Case CInt(param(1))
+                Case ReqDBGetMeasInfo
+                    blRes = blGetDBMeasRelInfo(param)
+                Case ReqDBGetSyncRenewInfo
+                    blRes = blGetDBIDUpdateInfo(param)
+                Case ReqDBGetHpSectOfMeter
+                    blRes = blGetMeterLocationKbn(param)
+                Case ReqDBGetListOfSyncPat
+                    blRes = blGetSyncPatientInfo(param)
+                Case ReqDBWriteMeterPat
+                    blRes = blDBWriteMeterPatInfo(param)
+                Case ReqDBGetListOfSyncNurse
+                    blRes = blGetSyncNurseInfo(param)
+                Case ReqDBWriteMeterNurse
+                    blRes = blDBWriteMeterNurseInfo(param)
+                Case ReqDBChkMeterLoc
+                    CheckMeterLocation(param)
+                    Exit Sub
+                Case ReqDBRenewIDRenewInfo
+                    blRes = blRenewIDInfoRenew(param)
+            End Select
+        Catch ex As Exception
+            OutputLog(CLASS_NAME, "ReqDB", 1, "DB access request error." & ex.Message)
+            blRes = False
+        End Try
+
+        Try
+            objMain.BeginInvoke(New HndlEndDBAccess(AddressOf objMain.EndDBAccess), New Object() {iTblNo, blRes})
+        Catch ex As Exception
+            OutputLog(CLASS_NAME, "ReqDB", 1, "DB access end notification error." & ex.Message)
+        End Try
+
+    End Sub
+
+    ''' <summary>
     ''' [Override function name]blGetDBMeasRelInfo
     ''' [Function overview]Information retrieval processing measurement backup
     ''' </summary>

@@ -109,7 +109,7 @@ Public Class MSSubFormAllDeleteMeterData
             DeleteAllMeasData()
 
         Catch ex As Exception
-            Common.MyCommon.OutputLog(CLASS_NAME, "btnDelete_Click", 1, "Delete error" & ex.Message)
+            MyCommon.OutputLog(CLASS_NAME, "btnDelete_Click", 1, "Delete error" & ex.Message)
             MsgBox("btnDelete_Click Error:" & ex.Message, MsgBoxStyle.SystemModal)
         End Try
     End Sub
@@ -293,7 +293,7 @@ Public Class MSSubFormAllDeleteMeterData
             SetcmbSerial()
 
         Catch ex As Exception
-            Common.MyCommon.OutputLog(CLASS_NAME, "DeleteAllMeasData", 1, "Delete error" & ex.Message)
+            MyCommon.OutputLog(CLASS_NAME, "DeleteAllMeasData", 1, "Delete error" & ex.Message)
             MsgBox("DeleteAllMeasData Error:" & ex.Message, MsgBoxStyle.SystemModal)
         End Try
     End Sub

@@ -30,7 +30,7 @@ Partial Public Class MainForm
         '単独起動(ボタン)以外からの起動の場合でタスクトレイからの終了指示以外の時
         If Not blStandAlone Then
             'タスクトレイを見えなくする。
-            TaskDispatch(TASK_DISPATCH.MDI_END, 0)
+            TaskDispatch(MEvtClickEnd, 0)
             ' Cancelling keeps a launcher-started process alive, so the close box only hides it to
             ' the tray. The close goes through only once blStandAlone is True, either from a
             ' stand-alone start or from EndProcess.
@@ -328,6 +328,14 @@ Partial Public Class MainForm
             MessageBox.Show(ex.Message)
         Finally
         End Try
+    End Sub
+
+    '*****************************************************************************************
+    '*  機能： Closes the main form
+    '*  注意： None
+    '*****************************************************************************************
+    Private Sub CloseForm()
+        Me.Close()
     End Sub
 
     '*****************************************************************************************

@@ -55,13 +55,13 @@ Partial Public Class MainForm
             Call InitFormControlTable()
 
             'Initialization of task instance
-            For intTableNo = 1 To CHID_TABLE_NO
+            For intTableNo = 1 To intMaxGBHID
                 ' The control table has to be filled first, because each task is given its own
                 ' entry here. That table fills entries 1 to 10 only.
                 sMainTask(intTableNo) = New ClassMainFormTask(Me, intTableNo, sFormControlTable(intTableNo))
             Next
             'Initialization of instrument operation object
-            For intTableNo = 1 To CHID_TABLE_NO
+            For intTableNo = 1 To intMaxGBHID
                 sMainTask(intTableNo).initformHID()
             Next
 
@@ -351,7 +351,7 @@ Partial Public Class MainForm
     Private Sub InitMainTask()
 
         ' Set state
-        intMainStat = MStatINIT
+        intMainStat = MStatIdle
 
         ' This resets the countdown used by the periodic device scan and sync start.
         intTimer = 100
@@ -371,13 +371,13 @@ Partial Public Class MainForm
     ''' <remarks></remarks>
     Private Sub DispMainForm()
         ' Main Form
-        TaskDispatch(MEvt0101, 0)
+        TaskDispatch(MEvtDispMain, 0)
     End Sub
 
 #End Region
 
     Private Sub lblBtnEndSetting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblBtnEndSetting.Click
-        TaskDispatch(MEvt0102, 0)
+        TaskDispatch(MEvtClickEnd, 0)
     End Sub
 
     Private Sub lblBtnEndSetting_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblBtnEndSetting.MouseDown
@@ -404,7 +404,7 @@ Partial Public Class MainForm
     ''' <param name="iTblNo">Processing target table number</param>
     ''' <remarks></remarks>
     Private Sub USBOnComm(ByVal iTblNo As Integer)
-        TaskDispatch(MEvt0103, iTblNo)
+        TaskDispatch(MEvtUSBOnComm, iTblNo)
     End Sub
 
     ''' <summary>
@@ -413,7 +413,7 @@ Partial Public Class MainForm
     ''' <param name="iTblNo">Processing target table number</param>
     ''' <remarks></remarks>
     Private Sub USBOffComm(ByVal iTblNo As Integer)
-        TaskDispatch(MEvt0104, iTblNo)
+        TaskDispatch(MEvtUSBOffComm, iTblNo)
     End Sub
 
     ''' <summary>
@@ -426,11 +426,11 @@ Partial Public Class MainForm
         ' later receive on the same table overwrites them.
         bHIDRecvData(intTableNo) = bRecvData
         blHIDRecvResult(intTableNo) = blResult
-        TaskDispatch(MEvt0105, intTableNo)
+        TaskDispatch(MEvtHIDRecv, intTableNo)
     End Sub
 
     Private Sub lblBtnSetting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblBtnSetting.Click
-        TaskDispatch(MEvt0106, 0)
+        TaskDispatch(MEvtClickSet, 0)
     End Sub
 
     Private Sub lblBtnSetting_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblBtnSetting.MouseDown
@@ -454,7 +454,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub TimeOut()
-        TaskDispatch(MEvt0107, 0)
+        TaskDispatch(MEvtTimeOut, 0)
     End Sub
 
     ''' <summary>
@@ -462,7 +462,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub EndSetParam() Handles sFormSetCtrl.EndEvent
 
-        TaskDispatch(MEvt0108, 0)
+        TaskDispatch(MEvtEndSet, 0)
 
         ' The approval settings are read again after the settings screen ends, so button
         ' visibility follows any change that was saved there.
@@ -474,11 +474,11 @@ Partial Public Class MainForm
     ''' The error-log screen reports its end through FormClosed instead of a custom event.
     ''' </summary>
     Private Sub EndGetErrLog(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles sFormGetErrLog.FormClosed
-        TaskDispatch(MEvt0110, 0)
+        TaskDispatch(MEvtEndErrLog, 0)
     End Sub
 
     Private Sub MyBtnGetMeterErrorLog_ButtonClick() Handles MyBtnGetMeterErrorLog.ButtonClick
-        TaskDispatch(MEvt0109, 0)
+        TaskDispatch(MEvtClickkErrLog, 0)
     End Sub
 
 
@@ -532,7 +532,7 @@ Partial Public Class MainForm
         End If
 
         ' Set state
-        intMainStat = MStatMAIN
+        intMainStat = MStatMFDisp
 
     End Sub
 
@@ -562,7 +562,7 @@ Partial Public Class MainForm
 
         'Instrument work console 
         Dim iIndex As Integer
-        For iIndex = 1 To CHID_TABLE_NO
+        For iIndex = 1 To intMaxGBHID
             sMainTask(iIndex).EventOnTimeOut()
         Next
 
@@ -578,7 +578,7 @@ Partial Public Class MainForm
             Try
                 ' Each pass takes one newly connected device handle, and the loop stops when -1
                 ' says none are left. iTblNo is reused here as the table number of that device.
-                For iIndex = 0 To CHID_TABLE_NO
+                For iIndex = 0 To intMaxGBHID
                     'Connected instrument confirmation process (increased connection)
                     SyncLock sUSBGetLock
                         iTblNo = HIDCommCntr.get_new_device_handle()        'Consider the transfer of the table number
@@ -683,7 +683,7 @@ Partial Public Class MainForm
         End If
 
         ' Set state
-        intMainStat = MStatINIT
+        intMainStat = MStatIdle
 
     End Sub
 
@@ -717,7 +717,7 @@ Partial Public Class MainForm
             ' The settings screen cannot open yet, so the form stays disabled in this state. The
             ' timeout handler keeps calling blReqSetting until it succeeds and then opens the
             ' screen.
-            intMainStat = MStatAccDB
+            intMainStat = MStatWaitDS
 
         End If
 
@@ -736,7 +736,7 @@ Partial Public Class MainForm
                 AddHandler sFormGetErrLog.FormClosed, AddressOf EndGetErrLog
 
                 sFormGetErrLog.Show()
-                intMainStat = MStatGetMeterErrorLog
+                intMainStat = MStatGetErrLog
 
             Catch ex As Exception
                 Me.Enabled = True
@@ -812,7 +812,7 @@ Partial Public Class MainForm
 
         'Instrument work console 
         Dim iIndex As Integer
-        For iIndex = 1 To CHID_TABLE_NO
+        For iIndex = 1 To intMaxGBHID
             sMainTask(iIndex).EventOnTimeOut()
         Next
 
@@ -832,7 +832,7 @@ Partial Public Class MainForm
         MainMode.ClearReqHIDSetting()
 
         Dim iIndex As Integer
-        For iIndex = 1 To CHID_TABLE_NO
+        For iIndex = 1 To intMaxGBHID
 
             ' Empty task slots are skipped. Each remaining task has its read flag cleared before
             ' it is told the settings screen has ended.
@@ -848,7 +848,7 @@ Partial Public Class MainForm
 
         Me.Enabled = True
 
-        intMainStat = MStatMAIN
+        intMainStat = MStatMFDisp
 
 
     End Sub
@@ -857,7 +857,7 @@ Partial Public Class MainForm
 
         'Instrument work console 
         Dim iIndex As Integer
-        For iIndex = 1 To CHID_TABLE_NO
+        For iIndex = 1 To intMaxGBHID
             sMainTask(iIndex).EventOnTimeOut()
         Next
 
@@ -917,7 +917,7 @@ Partial Public Class MainForm
 
         'Instrument work console 
         Dim iIndex As Integer
-        For iIndex = 1 To CHID_TABLE_NO
+        For iIndex = 1 To intMaxGBHID
             sMainTask(iIndex).EventOnTimeOut()
         Next
 
@@ -936,13 +936,13 @@ Partial Public Class MainForm
         MainMode.ClearReqHIDSetting()
 
         Dim iIndex As Integer
-        For iIndex = 1 To CHID_TABLE_NO
+        For iIndex = 1 To intMaxGBHID
             sMainTask(iIndex).EventOnFormSetEnd()
         Next
 
         Me.Enabled = True
 
-        intMainStat = MStatMAIN
+        intMainStat = MStatMFDisp
 
 
     End Sub
@@ -951,7 +951,7 @@ Partial Public Class MainForm
 
         'Instrument work console 
         Dim iIndex As Integer
-        For iIndex = 1 To CHID_TABLE_NO
+        For iIndex = 1 To intMaxGBHID
             sMainTask(iIndex).EventOnTimeOut()
         Next
 
@@ -962,7 +962,7 @@ Partial Public Class MainForm
             AddHandler sFormGetErrLog.FormClosed, AddressOf EndGetErrLog
 
             sFormGetErrLog.Show()
-            intMainStat = MStatGetMeterErrorLog
+            intMainStat = MStatGetErrLog
 
         End If
 

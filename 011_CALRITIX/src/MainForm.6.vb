@@ -1098,6 +1098,10 @@ Public Class MainModeControl
         End SyncLock
     End Function
 
+    Friend Sub ClearReqHID(ByVal intTblNo As Integer)
+        bReqHIDRecv(intTblNo) = iHIDReqNone
+    End Sub
+
     Friend Sub ClearReqHIDSetting()
         For i As Integer = 1 To bReqHIDRecv.Count - 1
             bReqHIDRecv(i) = iHIDReqNone

@@ -15,6 +15,27 @@ Public Class MyPUSetting
     '=======================================================================
     Const CLASS_NAME As String = "MyPUSetting"
 
+    ' Return codes of the public methods
+    Public Const ExitCodeNormal As Integer = 0
+    Public Const ExitCodeAbnormal As Integer = -1
+    Public Const HIT_NONE As Integer = 1
+
+    ' POCT data division (nPUKbn): 0 patient information, 1 user information
+    Public Const PU_KBN_PATIENT As Integer = 0
+
+    ' Search division (nSearchKbn)
+    Public Const SEARCH_NON As Integer = MyConstants.SEARCH_KEY_NONE
+    Public Const SEARCH_ID As Integer = MyConstants.SEARCH_KEY_ID
+    Public Const SEARCH_NAME As Integer = MyConstants.SEARCH_KEY_KN
+    Public Const SEARCH_BYOTO As Integer = MyConstants.SEARCH_KEY_BY
+
+    ' Log levels of MyCommon.OutputLog
+    Public Enum MyLogInfo
+        LOG_ERROR_1 = MyConstants.LOG_LEVEL_ERROR
+        LOG_INFO_2 = MyConstants.LOG_LEVEL_WARNING
+        LOG_INFO_3 = MyConstants.LOG_LEVEL_DEBUG
+    End Enum
+
 #End Region
 
 #Region "    Member Variables"
