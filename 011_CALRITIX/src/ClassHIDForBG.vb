@@ -78,11 +78,11 @@ Public Class ClassHIDForBG
         Dim HidGuid As System.Guid = Guid.Empty
         Dim Size As Integer
 
-        ' The HID class GUID is the notification filter, so only HID interface arrivals and
-        ' removals are delivered.
-        Hid.HidD_GetHidGuid(HidGuid)
-
         Try
+            ' The HID class GUID is the notification filter, so only HID interface arrivals and
+            ' removals are delivered. Where hid.dll cannot be loaded, registration fails here.
+            Hid.HidD_GetHidGuid(HidGuid)
+
             ' Setup DeviceNotificationFilter 
             Size = Marshal.SizeOf(DevBroadcastDeviceInterface)
             DevBroadcastDeviceInterface.dbcc_size = Size
@@ -187,9 +187,11 @@ Public Class ClassHIDForBG
         hid_detected = False
 
         guid = Guid.Empty
-        Hid.HidD_GetHidGuid(guid)
 
         Try
+            ' Where hid.dll cannot be loaded, no device is found.
+            Hid.HidD_GetHidGuid(guid)
+
             '_/_/_/ Get handle for HID device.
 
             '-- Get device info set.

@@ -19,6 +19,7 @@ Public Class MyButton
         lblButton.ImageAlign = ContentAlignment.MiddleCenter
         lblButton.TextAlign = ContentAlignment.MiddleCenter
         lblButton.BackColor = Color.Transparent
+        lblButton.ForeColor = Color.White
         Me.Controls.Add(lblButton)
     End Sub
 
