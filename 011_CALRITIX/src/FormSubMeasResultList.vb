@@ -470,10 +470,10 @@ Public Class FormSubMeasResultList
     Private Sub ClearForm()
         txtPatientId.Text = String.Empty
         txtSerialNo.Text = String.Empty
-        dtpMeasDate.Text = Now
-        dtpMeasTime.Text = "00:00"
-        dtpMeasDateTo.Text = Now
-        dtpMeasTimeTo.Text = "23:59"
+        dtpMeasDate.Value = Now
+        dtpMeasTime.Value = DateTime.Parse("00:00")
+        dtpMeasDateTo.Value = Now
+        dtpMeasTimeTo.Value = DateTime.Parse("23:59")
         dgMeasUserList.CurrentCell = Nothing
         ' If the box was unchecked, this raises CheckedChanged and makes all rows visible again.
         chkDelete.Checked = True

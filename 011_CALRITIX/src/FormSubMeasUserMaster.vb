@@ -739,8 +739,8 @@ Public Class FormSubMeasUserMaster
         ' The category is first cleared and then set to Nurse, so a cleared form always saves as
         ' Nurse unless changed.
         cmbUserType.Text = String.Empty
-        dtpLastAccessDate.Text = Now
-        dtpLastAccessTime.Text = Now
+        dtpLastAccessDate.Value = Now
+        dtpLastAccessTime.Value = Now
 
         ' コンボボックス初期化
         cmbUserType.Text = UserType2_Name
@@ -790,16 +790,16 @@ Public Class FormSubMeasUserMaster
                     ' date. Text past MaxDate keeps only its last 8 characters (HH:mm:ss) for the
                     ' time picker.
                     If .Item(colLastAccessDateTime.Name, mCurrentRowIndex).Value > dtpLastAccessDate.MaxDate Then
-                        dtpLastAccessDate.Text = dtpLastAccessDate.MaxDate
-                        dtpLastAccessTime.Text = Strings.Right(.Item(colLastAccessDateTime.Name, mCurrentRowIndex).Value, 8)
+                        dtpLastAccessDate.Value = dtpLastAccessDate.MaxDate
+                        dtpLastAccessTime.Value = DateTime.Parse(Strings.Right(.Item(colLastAccessDateTime.Name, mCurrentRowIndex).Value, 8))
                     Else
-                        dtpLastAccessDate.Text = .Item(colLastAccessDateTime.Name, mCurrentRowIndex).Value
-                        dtpLastAccessTime.Text = .Item(colLastAccessDateTime.Name, mCurrentRowIndex).Value
+                        dtpLastAccessDate.Value = DateTime.Parse(.Item(colLastAccessDateTime.Name, mCurrentRowIndex).Value)
+                        dtpLastAccessTime.Value = DateTime.Parse(.Item(colLastAccessDateTime.Name, mCurrentRowIndex).Value)
                     End If
                 Catch ex As Exception
                     ' If the cell text cannot be converted, only the date falls back to now. The
                     ' time picker keeps its previous value.
-                    dtpLastAccessDate.Text = Now
+                    dtpLastAccessDate.Value = Now
                 End Try
             End With
             SetFormData()
@@ -820,14 +820,14 @@ Public Class FormSubMeasUserMaster
                 cmbUserType.Text = .Item(colUserType.Name, prmCurrentRowIndex).Value
                 Try
                     If .Item(colLastAccessDateTime.Name, prmCurrentRowIndex).Value > dtpLastAccessDate.MaxDate Then
-                        dtpLastAccessDate.Text = dtpLastAccessDate.MaxDate
-                        dtpLastAccessTime.Text = Strings.Right(.Item(colLastAccessDateTime.Name, prmCurrentRowIndex).Value, 8)
+                        dtpLastAccessDate.Value = dtpLastAccessDate.MaxDate
+                        dtpLastAccessTime.Value = DateTime.Parse(Strings.Right(.Item(colLastAccessDateTime.Name, prmCurrentRowIndex).Value, 8))
                     Else
-                        dtpLastAccessDate.Text = .Item(colLastAccessDateTime.Name, prmCurrentRowIndex).Value
-                        dtpLastAccessTime.Text = .Item(colLastAccessDateTime.Name, prmCurrentRowIndex).Value
+                        dtpLastAccessDate.Value = DateTime.Parse(.Item(colLastAccessDateTime.Name, prmCurrentRowIndex).Value)
+                        dtpLastAccessTime.Value = DateTime.Parse(.Item(colLastAccessDateTime.Name, prmCurrentRowIndex).Value)
                     End If
                 Catch ex As Exception
-                    dtpLastAccessDate.Text = Now
+                    dtpLastAccessDate.Value = Now
                 End Try
             End With
             SetFormData()
@@ -1121,14 +1121,14 @@ Public Class FormSubMeasUserMaster
                     cmbUserType.Text = dgMeasUserList.Rows(findRowIndex).Cells.Item(2).Value
                     Try
                         If dgMeasUserList.Rows(findRowIndex).Cells.Item(3).Value > dtpLastAccessDate.MaxDate Then
-                            dtpLastAccessDate.Text = dtpLastAccessDate.MaxDate
-                            dtpLastAccessTime.Text = Strings.Right(dgMeasUserList.Rows(findRowIndex).Cells.Item(3).Value, 8)
+                            dtpLastAccessDate.Value = dtpLastAccessDate.MaxDate
+                            dtpLastAccessTime.Value = DateTime.Parse(Strings.Right(dgMeasUserList.Rows(findRowIndex).Cells.Item(3).Value, 8))
                         Else
-                            dtpLastAccessDate.Text = dgMeasUserList.Rows(findRowIndex).Cells.Item(3).Value
-                            dtpLastAccessTime.Text = dgMeasUserList.Rows(findRowIndex).Cells.Item(3).Value
+                            dtpLastAccessDate.Value = DateTime.Parse(dgMeasUserList.Rows(findRowIndex).Cells.Item(3).Value)
+                            dtpLastAccessTime.Value = DateTime.Parse(dgMeasUserList.Rows(findRowIndex).Cells.Item(3).Value)
                         End If
                     Catch ex As Exception
-                        dtpLastAccessDate.Text = Now
+                        dtpLastAccessDate.Value = Now
                     End Try
 
                     ' テキストボックス １行目の行を選択して+ボタンをクリックした時に選択対象が空になる対応
@@ -1287,11 +1287,11 @@ Public Class FormSubMeasUserMaster
                     Try
                         ' If the EHR timestamp cannot be parsed, both pickers fall back to the
                         ' current time.
-                        dtpLastAccessDate.Text = Date.Parse(MyCommon.GetDateByDigit14(uInfo.LastUpdDate))
-                        dtpLastAccessTime.Text = Date.Parse(MyCommon.GetDateByDigit14(uInfo.LastUpdDate))
+                        dtpLastAccessDate.Value = Date.Parse(MyCommon.GetDateByDigit14(uInfo.LastUpdDate))
+                        dtpLastAccessTime.Value = Date.Parse(MyCommon.GetDateByDigit14(uInfo.LastUpdDate))
                     Catch ex As Exception
-                        dtpLastAccessDate.Text = Now
-                        dtpLastAccessTime.Text = Now
+                        dtpLastAccessDate.Value = Now
+                        dtpLastAccessTime.Value = Now
                     End Try
                     ' Visible is set only after every Text assignment above, because writing
                     ' txtMeasUserId.Text raises TextChanged and that handler hides this label

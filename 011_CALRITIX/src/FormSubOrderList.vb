@@ -426,7 +426,7 @@ Public Class FormSubOrderList
         Me.txtOrderNo.Text = String.Empty
         Me.txtPatientId.Text = String.Empty
         ' Assigning Now sets the picker to the current date.
-        Me.dtpOrderDate.Text = Now
+        Me.dtpOrderDate.Value = Now
 
         '表示行クリア
         dgOrderList.CurrentCell = Nothing

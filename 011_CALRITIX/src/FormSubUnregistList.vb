@@ -619,10 +619,10 @@ Public Class FormSubUnregistList
         txtPatientId.Text = String.Empty
         txtSerialNo.Text = String.Empty
         ' The default search range is today from 00:00 to 23:59.
-        dtpMeasDate.Text = Now()
-        dtpMeasTime.Text = "00:00"
-        dtpMeasDateTo.Text = Now()
-        dtpMeasTimeTo.Text = "23:59"
+        dtpMeasDate.Value = Now()
+        dtpMeasTime.Value = DateTime.Parse("00:00")
+        dtpMeasDateTo.Value = Now()
+        dtpMeasTimeTo.Value = DateTime.Parse("23:59")
         dgUnregistList.CurrentCell = Nothing
         txtUserId.Text = String.Empty
         Call UpdateByotoList()

@@ -67,6 +67,7 @@ Namespace Common
         strConnectionString = XML.GetValueBySettingConfig("dataSources", "connectionString")
 
         If dbKind.ToUpper = "ACCESS" Then
+          _DbType = "ACCESS"
           dbPath = XML.GetValueBySettingConfig("dataSources", "dbPath")
           ' In the Access case the configured connectionString is only a prefix: dbPath goes after
           ' it, then the password suffix.
@@ -75,6 +76,7 @@ Namespace Common
 
           _ConnectionString = strConnectionString & _PassWordString
         Else
+          _DbType = "SQLSERVER"
           Me._con.ConnectionString = strConnectionString
           _ConnectionString = strConnectionString
         End If
