@@ -32,6 +32,8 @@ Partial Class FormSetParam
         Me.btnContResult = New System.Windows.Forms.Button()
         Me.btnPatientInfo = New System.Windows.Forms.Button()
         Me.btnNurseInfo = New System.Windows.Forms.Button()
+        Me.btnSearchPatient = New System.Windows.Forms.Button()
+        Me.btnSearchUser = New System.Windows.Forms.Button()
         Me.grpDelete = New System.Windows.Forms.GroupBox()
         Me.flpDelete = New System.Windows.Forms.FlowLayoutPanel()
         Me.btnDeleteMeasData = New System.Windows.Forms.Button()
@@ -152,10 +154,10 @@ Partial Class FormSetParam
         Me.grpDelete.Controls.Add(Me.flpDelete)
         Me.grpDelete.Location = New System.Drawing.Point(12, 130)
         Me.grpDelete.Name = "grpDelete"
-        Me.grpDelete.Size = New System.Drawing.Size(660, 64)
+        Me.grpDelete.Size = New System.Drawing.Size(660, 106)
         Me.grpDelete.TabIndex = 1
         Me.grpDelete.TabStop = False
-        Me.grpDelete.Text = "Delete data"
+        Me.grpDelete.Text = "Data"
         '
         'flpDelete
         '
@@ -164,6 +166,8 @@ Partial Class FormSetParam
         Me.flpDelete.Controls.Add(Me.btnDeleteOrderData)
         Me.flpDelete.Controls.Add(Me.btnDeletePatientData)
         Me.flpDelete.Controls.Add(Me.btnDeleteQcData)
+        Me.flpDelete.Controls.Add(Me.btnSearchPatient)
+        Me.flpDelete.Controls.Add(Me.btnSearchUser)
         Me.flpDelete.Dock = System.Windows.Forms.DockStyle.Fill
         Me.flpDelete.Name = "flpDelete"
         Me.flpDelete.TabIndex = 0
@@ -203,16 +207,30 @@ Partial Class FormSetParam
         Me.btnDeleteQcData.TabIndex = 4
         Me.btnDeleteQcData.Text = "QC data"
         '
+        'btnSearchPatient
+        '
+        Me.btnSearchPatient.Name = "btnSearchPatient"
+        Me.btnSearchPatient.Size = New System.Drawing.Size(120, 36)
+        Me.btnSearchPatient.TabIndex = 5
+        Me.btnSearchPatient.Text = "Patient search"
+        '
+        'btnSearchUser
+        '
+        Me.btnSearchUser.Name = "btnSearchUser"
+        Me.btnSearchUser.Size = New System.Drawing.Size(120, 36)
+        Me.btnSearchUser.TabIndex = 6
+        Me.btnSearchUser.Text = "HCP search"
+        '
         'dgSetting
         '
         Me.dgSetting.AllowUserToAddRows = False
         Me.dgSetting.AllowUserToDeleteRows = False
         Me.dgSetting.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colItem, Me.colValue})
-        Me.dgSetting.Location = New System.Drawing.Point(12, 200)
+        Me.dgSetting.Location = New System.Drawing.Point(12, 242)
         Me.dgSetting.Name = "dgSetting"
         Me.dgSetting.ReadOnly = True
         Me.dgSetting.RowHeadersVisible = False
-        Me.dgSetting.Size = New System.Drawing.Size(660, 300)
+        Me.dgSetting.Size = New System.Drawing.Size(660, 258)
         Me.dgSetting.TabIndex = 2
         '
         'colItem
@@ -285,6 +303,8 @@ Partial Class FormSetParam
     Friend WithEvents btnDeleteOrderData As System.Windows.Forms.Button
     Friend WithEvents btnDeletePatientData As System.Windows.Forms.Button
     Friend WithEvents btnDeleteQcData As System.Windows.Forms.Button
+    Friend WithEvents btnSearchPatient As System.Windows.Forms.Button
+    Friend WithEvents btnSearchUser As System.Windows.Forms.Button
     Friend WithEvents dgSetting As System.Windows.Forms.DataGridView
     Friend WithEvents colItem As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents colValue As System.Windows.Forms.DataGridViewTextBoxColumn

@@ -227,6 +227,43 @@ Public Class FormSetParam
         OpenDBForm(New MSSubFormAllDeleteQcData)
     End Sub
 
+    ''' <summary>
+    ''' 患者検索：検索結果（患者ID・氏名）を一覧に表示する
+    ''' </summary>
+    Private Sub btnSearchPatient_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearchPatient.Click
+        Dim clsByoto As New MyByoto
+        Dim sByotoInfo As New MyByoto.ByotoInfo
+        Dim aryPatientList As New ArrayList
+
+        clsByoto.GetByotoInfo(sByotoInfo)
+        Using frmSearch As New FormSubSearchPatient(sByotoInfo.UseKbn, New MyPUSetting, sByotoInfo.ByotoID, aryPatientList)
+            frmSearch.ShowDialog(Me)
+        End Using
+
+        dgSetting.Rows.Clear()
+        For Each sPatient As MyPUSetting.PatientInfo In aryPatientList
+            dgSetting.Rows.Add(sPatient.PatientID, sPatient.PatientName)
+        Next
+        lblStatus.Text = CStr(aryPatientList.Count) & " patient(s)"
+    End Sub
+
+    ''' <summary>
+    ''' HCP検索：検索結果（HCP ID・氏名）を一覧に表示する
+    ''' </summary>
+    Private Sub btnSearchUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearchUser.Click
+        Dim aryUserList As New ArrayList
+
+        Using frmSearch As New FormSubSearchUser(New MyPUSetting, aryUserList)
+            frmSearch.ShowDialog(Me)
+        End Using
+
+        dgSetting.Rows.Clear()
+        For Each sUser As MyPUSetting.UserInfo In aryUserList
+            dgSetting.Rows.Add(sUser.UserID, sUser.UserName)
+        Next
+        lblStatus.Text = CStr(aryUserList.Count) & " HCP(s)"
+    End Sub
+
 #End Region
 
 #Region "メータ設定の読出し"

@@ -43,7 +43,7 @@ Namespace Global.System.Data.OleDb
             If top.Success Then
                 sql = top.Groups(1).Value & sql.Substring(top.Length).TrimEnd().TrimEnd(";"c) & " LIMIT " & top.Groups(2).Value
             End If
-            sql = Regex.Replace(sql, "\b(\w+_DAY)\s*\+\s*(\w+_TIME)\b", "$1 || $2", RegexOptions.IgnoreCase)
+            sql = Regex.Replace(sql, "\b(\w+_DAY)\s*\+\s*((?:\w+\.)?\w+_TIME)\b", "$1 || $2", RegexOptions.IgnoreCase)
             Return Regex.Replace(sql, "\bCONVERT\s*\(\s*INT\s*,", "CINT(", RegexOptions.IgnoreCase)
         End Function
 
