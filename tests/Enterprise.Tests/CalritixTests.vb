@@ -22,7 +22,7 @@ Public Class CalritixTests
         culture.DateTimeFormat.ShortDatePattern = "yyyy/MM/dd"
         Threading.Thread.CurrentThread.CurrentCulture = culture
         TestDb.Create()
-        TestDb.Exec("INSERT INTO INF_POCT_MASTER (BYOTO_USE_KBN, MEAS_USER_AUTH_KBN, MEAS_USER_ALL_AUTH_KBN) VALUES ('1', '0', '0');" &
+        TestDb.Exec("UPDATE INF_POCT_MASTER SET BYOTO_USE_KBN = '1';" &
                     "INSERT INTO INF_POCT_BYOTO (BYOTO_ID, BYOTO_NAME, KEY_WORD1) VALUES ('001', 'Ward A', 'W1');" &
                     "INSERT INTO INF_POCT_TERM_LOCATION VALUES ('" & TERM & "', '001');" &
                     "INSERT INTO INF_ENVIRONMENT (TERM_ID) VALUES ('" & TERM & "');" &
