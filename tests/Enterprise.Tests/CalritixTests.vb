@@ -145,11 +145,38 @@ Public Class CalritixTests
             Try
                 action(frm)
             Finally
+                WaitStartedPrograms()
                 frm.Close()
                 frm.Dispose()
                 Application.DoEvents()
             End Try
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Waits (pumping messages) until the programs a screen started from bin/ (PrintMng.exe, MeasExport.exe)
+    ''' have ended, so their Exited handlers run on the screen that is still open, as for the user.
+    ''' </summary>
+    Private Shared Sub WaitStartedPrograms()
+        Dim self As String = CStr(Process.GetCurrentProcess().Id)
+        Dim limit As Date = Now.AddSeconds(60)
+        Do While Now < limit
+            Dim running As Boolean = False
+            For Each dir As String In Directory.GetDirectories("/proc")
+                Try
+                    Dim stat() As String = File.ReadAllText(Path.Combine(dir, "stat")).Split(")"c).Last().Trim().Split(" "c)
+                    If stat(1) = self AndAlso stat(0) <> "Z" Then running = True
+                Catch ex As Exception
+                End Try
+            Next
+            Application.DoEvents()
+            If Not running Then Exit Do
+            Threading.Thread.Sleep(100)
+        Loop
+        For i As Integer = 1 To 20
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Next
     End Sub
 
     ' Job 2: the order list finds today's orders and prints them (R011 rows); the detail shows the order and
@@ -242,6 +269,280 @@ Public Class CalritixTests
             End Sub)
         End Using
     End Sub
+
+    Private Shared Sub SetMember(ByVal obj As Object, ByVal name As String, ByVal value As Object)
+        Dim t As Type = obj.GetType
+        Do While t IsNot Nothing
+            Dim f As FieldInfo = t.GetField(name, BF Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then f.SetValue(obj, value) : Return
+            Dim p As PropertyInfo = t.GetProperty(name, BF Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then p.SetValue(obj, value, Nothing) : Return
+            t = t.BaseType
+        Loop
+        Throw New MissingMemberException(name)
+    End Sub
+
+    ''' <summary>MainForm as its Load makes it in a stand-alone start (no tray icon, no launcher socket); the timer is left to the test.</summary>
+    Private Shared Function NewMainForm() As MainForm
+        Dim frm As New MainForm
+        Dim handle As IntPtr = frm.Handle
+        SetMember(frm, "blStandAlone", True)
+        SetMember(frm, "HIDCommCntr", New ClassHIDForBG("3835", "23", 10, frm))
+        SetMember(frm, "DBAccess", Activator.CreateInstance(GetType(MainForm).Assembly.GetType("CALRITIX.ClsThdDBAccess"), BF, Nothing, New Object() {frm}, Nothing))
+        frm.MainMode = New MainModeControl
+        CallPrivate(frm, "InitForm")
+        CType(Member(frm, "Timer1"), Timer).Stop()
+        CallPrivate(GetType(MainForm).Assembly.GetType("CALRITIX.DefineMeterSettings"), "InitAllTable")
+        CallPrivate(frm, "InitMainTask")
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    ''' <summary>Meter 1 as the session leaves it once connected: idle, with its serial number, name and version shown.</summary>
+    Private Shared Sub ConnectMeter(ByVal frm As MainForm, ByVal serial As String, ByVal version As String)
+        SetMember(MeterTask(frm), "intTaskState", 4)
+        SetMember(MeterTask(frm), "blMeterWriteEnable", True)
+        Dim ctl As Object = CType(Member(frm, "sFormControlTable"), Array).GetValue(1)
+        CType(Member(ctl, "lblSerialNo"), Label).Text = serial
+        CType(Member(ctl, "lblMachineName"), Label).Text = "Meter A"
+        CType(Member(ctl, "lblSoftVer"), Label).Text = version
+    End Sub
+
+    Private Shared Function MeterTask(ByVal frm As MainForm) As ClassMainFormTask
+        Return CType(CType(Member(frm, "sMainTask"), Array).GetValue(1), ClassMainFormTask)
+    End Function
+
+    ''' <summary>A report from meter 1 as the HID thread hands it to MainForm: byte 0 the report ID, the text from byte 1.</summary>
+    Private Shared Sub MeterAnswers(ByVal frm As MainForm, ByVal text As String)
+        CallPrivate(frm, "HIDCommCntr_HID_receive", Report(text), 1, True)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Runs the action on the first dialog of type T that opens (while a caller waits in ShowDialog), then closes it.</summary>
+    Private Shared Sub OnDialog(Of T As Form)(ByVal action As Action(Of T))
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim dlg As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                   If dlg Is Nothing Then Return
+                                   timer.Stop()
+                                   timer.Dispose()
+                                   action(dlg)
+                                   If Not dlg.IsDisposed AndAlso dlg.Visible Then dlg.Close()
+                               End Sub
+        timer.Start()
+    End Sub
+
+    ' Job 7: Settings opens the meter settings screen (MainForm state Setting); it reads the meter's settings
+    ' through MainForm's receive path and shows them by the display table, writes the default settings, opens
+    ' the bulk delete of readings, and closing it returns MainForm to its main state.
+    <Fact>
+    Public Sub MeterSettings_ReadWriteDefaultsDeleteAndClose()
+        NewDb()
+        SeedOrders()
+        Using answers As New Answerer
+            Dim frm As MainForm = NewMainForm()
+            Try
+                ConnectMeter(frm, "GT0001", "1.00")
+                Click(frm, "lblBtnSetting_Click")
+                Assert.Equal(3, Member(frm, "intMainStat"))
+                Dim setting As FormSetParam = CType(Member(frm, "sFormSetCtrl"), FormSetParam)
+
+                CallPrivate(setting, "StartRead", 1)
+                Dim readTable As IDictionary = CType(Member(GetType(MainForm).Assembly.GetType("CALRITIX.DefineMeterSettings"), "MeterSettingInfoTableA"), IDictionary)
+                Assert.Equal(32, readTable.Count)
+                Dim keys As List(Of Integer) = CType(Member(setting, "lstReadKey"), List(Of Integer))
+                For Each key As Integer In keys
+                    Dim length As Integer = CInt(Member(readTable(key), "intRecvLen"))
+                    Select Case key
+                        Case 1 : MeterAnswers(frm, "18000")                                    ' brightness bits 3-4 of &H18 = 3
+                        Case 2 : MeterAnswers(frm, "GT-1820 GT0001      ")                     ' serial number at 9-20
+                        Case Else : MeterAnswers(frm, New String("0"c, length))
+                    End Select
+                Next
+                Dim dg As DataGridView = Grid(setting, "dgSetting")
+                Dim values As Dictionary(Of String, String) = dg.Rows.Cast(Of DataGridViewRow)().GroupBy(Function(r) CStr(r.Cells(0).Value)).ToDictionary(Function(g) g.Key, Function(g) CStr(g.First().Cells(1).Value))
+                Assert.Equal("3", values("cmbbLightLevel"))
+                Assert.Equal("GT0001", values("txtSerialNo"))
+                Assert.Equal("Settings are read.", CType(Member(setting, "lblStatus"), Label).Text)
+
+                CallPrivate(setting, "StartWrite", New List(Of Integer) From {1})
+                Dim writes As Integer = CType(Member(setting, "lstWrite"), IList).Count
+                Assert.Equal(CType(CallPrivate(GetType(FormSetParam), "lstGetDefaultCommand", "1.00"), IList).Count, writes)
+                For i As Integer = 1 To writes
+                    MeterAnswers(frm, ChrW(6))
+                Next
+                Assert.Equal("Settings are initialized.", CType(Member(setting, "lblStatus"), Label).Text)
+
+                OnDialog(Of MSSubFormAllDeleteMeasData)(Sub(dlg)
+                    CType(Member(dlg, "rdoFixedDate"), RadioButton).Checked = True
+                    CType(Member(dlg, "dtpFixedDate"), DateTimePicker).Value = Date.Today.AddDays(1)
+                    Click(dlg, "btnDelete_Click")
+                End Sub)
+                Click(setting, "btnDeleteMeasData_Click")
+                Assert.Equal(0L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_HINKAI"))
+
+                setting.Close()
+                Application.DoEvents()
+                Assert.Equal(2, Member(frm, "intMainStat"))
+            Finally
+                frm.Close()
+                frm.Dispose()
+            End Try
+        End Using
+    End Sub
+
+    ' Job 8: the error-log button opens the meter error log screen; the meter's log (count, then each entry)
+    ' is saved once and listed with the error master's number and explanation.
+    <Fact>
+    Public Sub MeterErrorLog_ReadSaveAndList()
+        NewDb()
+        TestDb.Exec("INSERT INTO INF_POCT_METER_LOCATION VALUES ('GT0001', '001', 'Meter A', '');")
+        Using answers As New Answerer
+            Dim frm As MainForm = NewMainForm()
+            Try
+                ConnectMeter(frm, "GT0001", "1.00")
+                CallPrivate(frm, "MyBtnGetMeterErrorLog_ButtonClick")
+                Application.DoEvents()
+                Assert.Equal(5, Member(frm, "intMainStat"))
+                Dim errLog As FormGetMeterErrorLog = CType(Member(frm, "sFormGetErrLog"), FormGetMeterErrorLog)
+                For pass As Integer = 1 To 2
+                    CallPrivate(errLog, "StartGetLog", 1)
+                    MeterAnswers(frm, "0002")
+                    MeterAnswers(frm, "202612140930" & "01" & "00002")
+                    MeterAnswers(frm, "202612141015" & "07" & "00000")
+                Next
+                Assert.Equal(2L, TestDb.Scalar("SELECT COUNT(*) FROM INF_POCT_ERROR_LOG WHERE SERIAL_NO = 'GT0001'"))
+                Dim dg As DataGridView = Grid(errLog, "dgErrorLog")
+                Assert.Equal(2, dg.RowCount)
+                Assert.Equal("2026/12/14 10:15", dg.Rows(0).Cells(0).Value)
+                Assert.Equal("E-7", dg.Rows(0).Cells(1).Value)
+                Assert.Equal("E-1B", dg.Rows(1).Cells(1).Value)
+                Assert.Equal("Reagent dispensing error", dg.Rows(1).Cells(2).Value)
+
+                errLog.Close()
+                Application.DoEvents()
+                Assert.Equal(2, Member(frm, "intMainStat"))
+            Finally
+                frm.Close()
+                frm.Dispose()
+            End Try
+        End Using
+    End Sub
+
+    ' Job 9: the settings screen's search buttons open the patient and HCP search dialogs; their results are listed.
+    <Fact>
+    Public Sub SearchDialogs_PatientAndUser()
+        NewDb()
+        SeedOrders()
+        Using answers As New Answerer
+            Dim frm As MainForm = NewMainForm()
+            Try
+                Click(frm, "lblBtnSetting_Click")
+                Dim setting As FormSetParam = CType(Member(frm, "sFormSetCtrl"), FormSetParam)
+                Dim dg As DataGridView = Grid(setting, "dgSetting")
+
+                OnDialog(Of FormSubSearchPatient)(Sub(dlg)
+                    CType(Member(dlg, "rdoSVDb"), RadioButton).Checked = True
+                    CType(Member(dlg, "txtPatientId"), TextBox).Text = "P0"
+                    Click(dlg, "btnSearch_Click")
+                End Sub)
+                Click(setting, "btnSearchPatient_Click")
+                Assert.Equal(1, dg.RowCount)
+                Assert.Equal("P001", dg.Rows(0).Cells(0).Value)
+
+                OnDialog(Of FormSubSearchUser)(Sub(dlg)
+                    CType(Member(dlg, "rdoSVDb"), RadioButton).Checked = True
+                    CType(Member(dlg, "txtUserId"), TextBox).Text = "N0"
+                    Click(dlg, "btnSearch_Click")
+                End Sub)
+                Click(setting, "btnSearchUser_Click")
+                Assert.Equal(1, dg.RowCount)
+                Assert.Equal("Nurse One", dg.Rows(0).Cells(1).Value)
+                setting.Close()
+            Finally
+                frm.Close()
+                frm.Dispose()
+            End Try
+        End Using
+    End Sub
+
+    ' Job 10: the timed list update builds the patient and staff lists the meters take, and stamps the update;
+    ' an HCP ID the database lacks is filled from the EHR database in the staff master.
+    <Fact>
+    Public Sub ListSync_PatientsStaffAndEhrImport()
+        NewDb()
+        SeedOrders()
+        Using answers As New Answerer
+            Dim frm As MainForm = NewMainForm()
+            Try
+                Assert.True(frm.blUpdateSyncPInfo(""))
+                Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM WORK_POCT_PNAME_SYNC WHERE SYNC_ID = 'P001'"))
+                Assert.True(frm.blUpdateSyncNInfoPrecedence(""))
+                Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM WORK_POCT_UNAME_SYNC WHERE USER_ID = 'N001'"))
+                Assert.True(CBool(CallPrivate(frm, "blUpDateDBIDUpdateInfo", 1)))
+                Assert.Equal(14L, TestDb.Scalar("SELECT LENGTH(PATIENT_UP_DATE) FROM POCT_ID_RENEWAL_INF WHERE SERIAL_NO = '--------------------'"))
+            Finally
+                frm.Close()
+                frm.Dispose()
+            End Try
+
+            TestDb.Exec("UPDATE INF_MASTER SET PATIENT_INFO_LINK = '1'; UPDATE INF_KARTE_OPTION SET KARTE_OPTION = '1';")
+            TestDb.Exec("INSERT INTO INF_MEAS_USER (USER_ID, USER_NAME, USER_KANANAME, USER_TYPE, LAST_ACCESS_DATETIME) VALUES ('N900', 'Ehr Nurse', 'EHR', '3', '20261201080000');", TestDb.KartePath)
+            WithForm(New FormSubMeasUserMaster, Sub(master)
+                CType(Member(master, "txtMeasUserId"), TextBox).Text = "N900"
+                CallPrivate(master, "txtMeasUserId_Leave", Nothing, EventArgs.Empty)
+                Assert.Equal("Ehr Nurse", CType(Member(master, "txtMeasUserName"), TextBox).Text)
+            End Sub)
+        End Using
+    End Sub
+
+    ' Job 11: the meter session reads glucose records (first and second half of each) until the meter's NAK,
+    ' checks each record's HCP and patient against the meter's lists, and writes the next numbered .DAT file.
+    <Fact>
+    Public Sub MeterSession_ReadsRecordsIntoNextDatFile()
+        NewDb()
+        SeedOrders()
+        TestDb.Exec("INSERT INTO METER_POCT_UNAME (SERIAL_NO, USER_ID) VALUES ('GT0001', 'N001');" &
+                    "INSERT INTO METER_POCT_PNAME (SERIAL_NO, SYNC_ID) VALUES ('GT0001', 'P001');")
+        Dim folder As String = Path.Combine(Path.GetDirectoryName(TestDb.DbPath), "BGHid") & "/"
+        TestDb.SetConfig("SMBG.config", "poct", "BGHidPath", folder)
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(folder & "000007.DAT", "")
+        Using answers As New Answerer
+            Dim frm As MainForm = NewMainForm()
+            Try
+                Dim task As ClassMainFormTask = MeterTask(frm)
+                ' Product code, then the 20-character serial field (MainForm reads its last 12 characters).
+                Dim header As String = "GT-1820" & "GT0001".PadLeft(20) & "0100"
+                SetMember(task, "strHeaderInfo", header)
+                SetMember(task, "lngMeasLastSeqNo", -1L)
+                SetMember(task, "intTaskState", 6)
+                ' First half: date/time and value up to position 29, patient ID length and ID, sequence number
+                ' at 48-52 (its last digit is the first of the HCP ID length); second half: the HCP ID.
+                Dim firstHalf As String = "20261214080501230000000000000" & "04" & "P001           " & "0" & "0001"
+                Dim secondHalf As String = "04" & "N001           " & "LOT1         "
+                task.EventOnRecv(Report(firstHalf), True)
+                task.EventOnRecv(Report(secondHalf), True)
+                Assert.Equal(6, Member(task, "intTaskState"))
+                task.EventOnRecv(Report(ChrW(21)), True)
+                Assert.Equal(14, Member(task, "intTaskState"))
+            Finally
+                frm.Close()
+                frm.Dispose()
+            End Try
+        End Using
+        Dim lines() As String = File.ReadAllLines(folder & "000008.DAT")
+        Assert.Equal(2, lines.Length)
+        Assert.Equal("GT-1820" & "GT0001".PadLeft(20) & "0100", lines(0))
+        Assert.Equal("20261214080501230000000000000" & "04P001           00001" & "04N001           LOT1         " & "OKOK", lines(1))
+    End Sub
+
+    Private Shared Function Report(ByVal text As String) As Byte()
+        Dim buffer(64) As Byte
+        Dim b() As Byte = System.Text.Encoding.ASCII.GetBytes(text)
+        Array.Copy(b, 0, buffer, 1, Math.Min(b.Length, 64))
+        Return buffer
+    End Function
 
     ' Job 5: the staff master adds, edits and deletes a staff member, and the CSV export reads back by the import.
     <Fact>
