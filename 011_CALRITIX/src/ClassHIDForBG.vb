@@ -113,7 +113,10 @@ Public Class ClassHIDForBG
     Public Sub hid_unregister_notification()
         'デバイス通知を終了
         Try
-            UnregisterDeviceNotification(DeviceNotificationHandle)       ''開放不適合2008.11.30
+            ' Nothing was registered when hid_register_notification failed (the handle stays zero).
+            If DeviceNotificationHandle <> IntPtr.Zero Then
+                UnregisterDeviceNotification(DeviceNotificationHandle)       ''開放不適合2008.11.30
+            End If
 
         Catch ex As Exception
             MsgBox("exception : UnregisterDeviceNotification", MsgBoxStyle.SystemModal)

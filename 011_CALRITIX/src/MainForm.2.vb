@@ -101,8 +101,10 @@ Partial Public Class MainForm
                 blStandAlone = True
             Else
                 ' MDI
-                Me.WindowState = FormWindowState.Minimized
+                ' ShowInTaskbar recreates the window, so it is set before the window is minimized
+                ' (a minimized window is not mapped again under X11).
                 Me.ShowInTaskbar = False
+                Me.WindowState = FormWindowState.Minimized
             End If
 
             InitDB()
@@ -179,9 +181,9 @@ Partial Public Class MainForm
             Dim ipString As String = "localhost"
             Dim ipAddr As IPAddress = Nothing
 
-            ' The launcher is reached at this host's first IPv4 address, not at loopback. Without
-            ' an IPv4 address no socket is opened and launcher commands never arrive.
-            Dim hostEntry As IPHostEntry = Dns.GetHostEntry(Dns.GetHostName())
+            ' The launcher listens on this machine's loopback address, so the first IPv4 address of
+            ' ipString ("localhost") is used. Without one no socket is opened.
+            Dim hostEntry As IPHostEntry = Dns.GetHostEntry(ipString)
             For Each item As IPAddress In hostEntry.AddressList
                 If item.AddressFamily = AddressFamily.InterNetwork Then
                     ' Found an IP v4 address.

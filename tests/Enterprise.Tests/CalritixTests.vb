@@ -118,6 +118,51 @@ Public Class CalritixTests
 
 #End Region
 
+    Private Shared Function StartCalritix(ByVal args As String) As Process
+        Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(bin, "CALRITIX.exe") & """ " & args)
+        psi.WorkingDirectory = bin
+        psi.UseShellExecute = False
+        ' MainForm_Load sets its own date pattern on a copy of the user's culture (not the invariant one).
+        psi.EnvironmentVariables("LANG") = "en_US.UTF-8"
+        Return Process.Start(psi)
+    End Function
+
+    ' Job 1: started with the launcher's port, the program connects to it on 127.0.0.1; BGShow shows the window and UNLOAD
+    ' ends the program; "-close" ends without opening the window.
+    <Fact>
+    Public Sub Start_PortConnects_BGShowAndUnload_CloseArgument()
+        NewDb()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        Using p As Process = StartCalritix(CStr(port))
+            Try
+                Dim limit As Date = Now.AddSeconds(60)
+                Do While Not listener.Pending AndAlso Now < limit AndAlso Not p.HasExited
+                    Threading.Thread.Sleep(100)
+                Loop
+                Assert.True(listener.Pending, "CALRITIX did not connect")
+                Using client As Net.Sockets.Socket = listener.AcceptSocket()
+                    Threading.Thread.Sleep(2000)
+                    client.Send(System.Text.Encoding.UTF8.GetBytes(MainForm.SOCKET_CMD_SHOW))
+                    Threading.Thread.Sleep(1000)
+                    Assert.False(p.HasExited)
+                    client.Send(System.Text.Encoding.UTF8.GetBytes(MainForm.SOCKET_CMD_UNLOAD))
+                    Assert.True(p.WaitForExit(30000), "UNLOAD did not end CALRITIX")
+                    Assert.Equal(0, p.ExitCode)
+                End Using
+            Finally
+                If Not p.HasExited Then p.Kill()
+                listener.Stop()
+            End Try
+        End Using
+        ' Under Mono, CloseMainWindow sends SIGTERM, and the -close run finds itself among the CALRITIX processes.
+        Using p As Process = StartCalritix("-close")
+            Assert.True(p.WaitForExit(30000), "-close did not end")
+        End Using
+    End Sub
+
     Private Shared ReadOnly TODAY As String = Date.Today.ToString("yyyyMMdd")
 
     ''' <summary>A patient, an open order for today with its reading, and a reading held unregistered for a second order.</summary>
