@@ -621,4 +621,88 @@ Public Class CalritixTests
         End Using
     End Sub
 
+    ' Rule: the meter ID conversion pads a short ID with zeros and keeps the rightmost digits of a long one;
+    ' switched off, it leaves the ID as it is.
+    <Fact>
+    Public Sub IdConversion_PadsOrKeepsRightmostDigits()
+        Using answers As New Answerer
+            Dim conv As New IDConvertr
+            conv.setprm("1", "8", "1", "4", "0", "", "1", "6")
+            Assert.Equal("00001234", conv.ConvertWritePatientId("1234"))
+            Assert.Equal("34567890", conv.ConvertWritePatientId("1234567890"))
+            Assert.Equal("1234", conv.ConvertReadPatientId("00001234"))
+            Assert.Equal("0012", conv.ConvertReadPatientId("12"))
+            Assert.Equal("N1", conv.ConvertWriteMeasId("N1"))
+            Assert.Equal("0000N1", conv.ConvertReadMeasId("N1"))
+        End Using
+    End Sub
+
+    ' Rule: the staff CSV import skips the export's header row, registers complete rows and counts a row
+    ' without a required field or with too few fields as a field error; an unreadable file fails the import.
+    <Fact>
+    Public Sub StaffCsvImport_ChecksRows()
+        NewDb()
+        Dim folder As String = Path.GetDirectoryName(TestDb.DbPath)
+        Dim csvFile As String = Path.Combine(folder, "import.csv")
+        File.WriteAllLines(csvFile, {
+            """HCP ID"",""HCP name"",""Staff category"",""Last use date"",""Use start date"",""Expiration date"",""Update date""",
+            """N010"",""Nurse Ten"",""2"",""20261201080000"",""20260101"",""20301231"",""20261201""",
+            """N011"",""No Start"",""2"","""","""",""20301231"",""20261201""",
+            """N012"",""Short"""}, System.Text.Encoding.GetEncoding("shift_jis"))
+        Dim db As New CALRITIX.Common.DBCommon
+        db.Connect()
+        Try
+            Dim result As CALRITIX.CSV.ImportResult = New CALRITIX.CSV().MeasUserImport(csvFile, db)
+            Assert.True(result.result)
+            Assert.Equal(3, result.TargetCnt)
+            Assert.Equal(1, result.ReadCnt)
+            Assert.Equal(2, result.FildErrCnt)
+            Assert.Equal("Nurse Ten", TestDb.Scalar("SELECT USER_NAME FROM INF_MEAS_USER WHERE USER_ID = 'N010'"))
+            Assert.False(New CALRITIX.CSV().MeasUserImport(Path.Combine(folder, "missing.csv"), db).result)
+        Finally
+            db.Disconnect()
+        End Try
+    End Sub
+
+    ' Error paths of the meter screens: a NAK ends the settings read, a meter that stops answering times out,
+    ' and a NAK ends the error-log read with nothing saved.
+    <Fact>
+    Public Sub MeterScreens_NakAndTimeout()
+        NewDb()
+        Using answers As New Answerer
+            Dim frm As MainForm = NewMainForm()
+            Try
+                ConnectMeter(frm, "GT0001", "0.66")
+                Click(frm, "lblBtnSetting_Click")
+                Dim setting As FormSetParam = CType(Member(frm, "sFormSetCtrl"), FormSetParam)
+                Dim status As Label = CType(Member(setting, "lblStatus"), Label)
+                CallPrivate(setting, "StartRead", 1)
+                MeterAnswers(frm, ChrW(21))
+                Assert.Equal("Communication is abnormal.", status.Text)
+                Assert.True(CType(Member(setting, "grpMeter"), GroupBox).Enabled)
+
+                CallPrivate(setting, "StartRead", 1)
+                For i As Integer = 1 To CInt(Member(GetType(FormSetParam), "RECV_TIMEOUT"))
+                    CallPrivate(frm, "TimeOut")
+                Next
+                Assert.StartsWith("Reading settings", status.Text)
+                CallPrivate(frm, "TimeOut")
+                Assert.Equal("Communication is abnormal.", status.Text)
+                setting.Close()
+                Application.DoEvents()
+
+                CallPrivate(frm, "MyBtnGetMeterErrorLog_ButtonClick")
+                Dim errLog As FormGetMeterErrorLog = CType(Member(frm, "sFormGetErrLog"), FormGetMeterErrorLog)
+                CallPrivate(errLog, "StartGetLog", 1)
+                MeterAnswers(frm, ChrW(21))
+                Assert.Equal("Communication is abnormal.", CType(Member(errLog, "lblStatus"), Label).Text)
+                Assert.Equal(0L, TestDb.Scalar("SELECT COUNT(*) FROM INF_POCT_ERROR_LOG"))
+                errLog.Close()
+            Finally
+                frm.Close()
+                frm.Dispose()
+            End Try
+        End Using
+    End Sub
+
 End Class
