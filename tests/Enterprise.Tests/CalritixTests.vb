@@ -27,7 +27,7 @@ Public Class CalritixTests
                     "INSERT INTO INF_POCT_TERM_LOCATION VALUES ('" & TERM & "', '001');" &
                     "INSERT INTO INF_ENVIRONMENT (TERM_ID) VALUES ('" & TERM & "');" &
                     "INSERT INTO INF_POCT_ENVIRONMENT (TERM_ID, APPROVAL_SETTING) VALUES ('" & TERM & "', '11111111');" &
-                    "INSERT INTO INF_KARTE_OPTION (TERM_ID, KNJ_DBPATH, KNJ_TBL_NAME, KNJ_DBTYPE, KARTE_OPTION, CSV_OUTPUT_FLG2) VALUES ('" & TERM & "', '" & TestDb.KartePath & "', 'PATIENT_INFO', '0', '0', '1');" &
+                    "INSERT INTO INF_KARTE_OPTION (TERM_ID, KNJ_DBPATH, KNJ_TBL_NAME, KNJ_DBTYPE, KARTE_OPTION, CSV_OUTPUT_FLG2, CSV_SAVE_PATH2) VALUES ('" & TERM & "', '" & TestDb.KartePath & "', 'PATIENT_INFO', '0', '0', '1', '" & Path.GetDirectoryName(TestDb.DbPath) & "/');" &
                     "UPDATE INF_MASTER SET BARCORD_ID = '1';")
     End Sub
 
