@@ -399,18 +399,6 @@ CREATE TABLE IF NOT EXISTS MST_POCT_ERROR (
   ERROR_ID VARCHAR(2), ERROR_NO VARCHAR(10), ERROR_EXPLANATION VARCHAR(255), ERROR_DISP_ENABLE VARCHAR(1),
   CONSTRAINT PK_MST_POCT_ERROR PRIMARY KEY (ERROR_ID)
 );
--- 011_CALRITIX: the error master rows (013 POCTDBVersionUp 6), which the meter error log lists by.
-INSERT OR IGNORE INTO MST_POCT_ERROR VALUES ('*', 'E-??', 'Undefined error', '0'), ('01', 'E-1A', 'Used sensor error', '1'),
-  ('02', 'E-1B', 'Reagent dispensing error', '1'), ('03', 'E-1C', 'F-4 insertion error', '1'),
-  ('04', 'E-1D', 'Sensor pattern error', '1'), ('05', 'E-1E', 'Reagent detection error', '1'),
-  ('06', 'E-1F', 'Hematocrit data error', '1'), ('07', 'E-4', 'Battery voltage error', '1'),
-  ('08', 'E-6', 'External temperature error', '1'), ('09', 'E-7', 'Temperature variation error', '1'),
-  ('10', 'E-8', 'Temperature increase error', '1'), ('11', 'E-11', 'Memory checksum error', '1'),
-  ('12', 'E-13A', 'Double dose detection error', '1'), ('13', 'E-13B', 'USB cable detection during measurement', '1'),
-  ('14', 'E-13C', 'Insufficient sample error', '1'), ('15', 'E-14', 'Hematocrit measurement range error', '1'),
-  ('16', 'E-21A', 'Glu self check error', '1'), ('17', 'E-21B', 'Hct self check error', '1'),
-  ('18', 'E-23', 'Thermometer failure error', '1'), ('19', 'E-26', 'Measurement target (Cont detection)', '1'),
-  ('20', 'E-27', 'Measurement target (Glu detection) ', '1'), ('21', 'E-28', 'F-Code not matched', '1');
 
 CREATE TABLE IF NOT EXISTS DATA_QC (
   SERIAL_NO TEXT(20), MEAS_DAY TEXT(8), MEAS_TIME TEXT(8), MEAS_VALUE INT, QC_PASS TEXT(5), CONT_MARK TEXT(1),

@@ -441,7 +441,8 @@ Public Class CalritixTests
     <Fact>
     Public Sub MeterErrorLog_ReadSaveAndList()
         NewDb()
-        TestDb.Exec("INSERT INTO INF_POCT_METER_LOCATION VALUES ('GT0001', '001', 'Meter A', '');")
+        TestDb.Exec("INSERT INTO INF_POCT_METER_LOCATION VALUES ('GT0001', '001', 'Meter A', '');" &
+                    "INSERT INTO MST_POCT_ERROR VALUES ('02', 'E-1B', 'Reagent dispensing error', '1'), ('09', 'E-7', 'Temperature variation error', '1');")
         Using answers As New Answerer
             Dim frm As MainForm = NewMainForm()
             Try
