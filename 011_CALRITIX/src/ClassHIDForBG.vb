@@ -78,11 +78,11 @@ Public Class ClassHIDForBG
         Dim HidGuid As System.Guid = Guid.Empty
         Dim Size As Integer
 
-        ' The HID class GUID is the notification filter, so only HID interface arrivals and
-        ' removals are delivered.
-        Hid.HidD_GetHidGuid(HidGuid)
-
         Try
+            ' The HID class GUID is the notification filter, so only HID interface arrivals and
+            ' removals are delivered. Where hid.dll cannot be loaded, registration fails here.
+            Hid.HidD_GetHidGuid(HidGuid)
+
             ' Setup DeviceNotificationFilter 
             Size = Marshal.SizeOf(DevBroadcastDeviceInterface)
             DevBroadcastDeviceInterface.dbcc_size = Size
@@ -113,7 +113,10 @@ Public Class ClassHIDForBG
     Public Sub hid_unregister_notification()
         'デバイス通知を終了
         Try
-            UnregisterDeviceNotification(DeviceNotificationHandle)       ''開放不適合2008.11.30
+            ' Nothing was registered when hid_register_notification failed (the handle stays zero).
+            If DeviceNotificationHandle <> IntPtr.Zero Then
+                UnregisterDeviceNotification(DeviceNotificationHandle)       ''開放不適合2008.11.30
+            End If
 
         Catch ex As Exception
             MsgBox("exception : UnregisterDeviceNotification", MsgBoxStyle.SystemModal)
@@ -187,9 +190,11 @@ Public Class ClassHIDForBG
         hid_detected = False
 
         guid = Guid.Empty
-        Hid.HidD_GetHidGuid(guid)
 
         Try
+            ' Where hid.dll cannot be loaded, no device is found.
+            Hid.HidD_GetHidGuid(guid)
+
             '_/_/_/ Get handle for HID device.
 
             '-- Get device info set.
@@ -500,7 +505,7 @@ Public Class ClassHIDForBG
     Private Sub hid_gets(ByVal objParam() As Object)
 
         Dim handle As IntPtr
-        Dim ol As OVERLAPPED
+        Dim ol As FileIO.OVERLAPPED
         Dim recvData(MY_REPORT_LENGTH) As Byte
         Dim i As Integer
         Dim intTableNo As Integer

@@ -30,7 +30,7 @@ Partial Public Class MainForm
         '単独起動(ボタン)以外からの起動の場合でタスクトレイからの終了指示以外の時
         If Not blStandAlone Then
             'タスクトレイを見えなくする。
-            TaskDispatch(TASK_DISPATCH.MDI_END, 0)
+            TaskDispatch(MEvtClickEnd, 0)
             ' Cancelling keeps a launcher-started process alive, so the close box only hides it to
             ' the tray. The close goes through only once blStandAlone is True, either from a
             ' stand-alone start or from EndProcess.
@@ -101,8 +101,10 @@ Partial Public Class MainForm
                 blStandAlone = True
             Else
                 ' MDI
-                Me.WindowState = FormWindowState.Minimized
+                ' ShowInTaskbar recreates the window, so it is set before the window is minimized
+                ' (a minimized window is not mapped again under X11).
                 Me.ShowInTaskbar = False
+                Me.WindowState = FormWindowState.Minimized
             End If
 
             InitDB()
@@ -179,9 +181,9 @@ Partial Public Class MainForm
             Dim ipString As String = "localhost"
             Dim ipAddr As IPAddress = Nothing
 
-            ' The launcher is reached at this host's first IPv4 address, not at loopback. Without
-            ' an IPv4 address no socket is opened and launcher commands never arrive.
-            Dim hostEntry As IPHostEntry = Dns.GetHostEntry(Dns.GetHostName())
+            ' The launcher listens on this machine's loopback address, so the first IPv4 address of
+            ' ipString ("localhost") is used. Without one no socket is opened.
+            Dim hostEntry As IPHostEntry = Dns.GetHostEntry(ipString)
             For Each item As IPAddress In hostEntry.AddressList
                 If item.AddressFamily = AddressFamily.InterNetwork Then
                     ' Found an IP v4 address.
@@ -328,6 +330,14 @@ Partial Public Class MainForm
             MessageBox.Show(ex.Message)
         Finally
         End Try
+    End Sub
+
+    '*****************************************************************************************
+    '*  機能： Closes the main form
+    '*  注意： None
+    '*****************************************************************************************
+    Private Sub CloseForm()
+        Me.Close()
     End Sub
 
     '*****************************************************************************************
