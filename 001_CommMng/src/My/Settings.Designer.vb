@@ -58,7 +58,7 @@ Namespace My
         
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("DorveTec")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("DorveTec,CALRITIX")>  _
         Public ReadOnly Property COMM_PROGRAMS() As String
             Get
                 Return CType(Me("COMM_PROGRAMS"),String)
