@@ -1368,7 +1368,7 @@ Public Class POCTDBVersionUp
                         sql += "  " & colName & " " & cmdType & "(" & colLen & ") DEFAULT '" & colInitValue & "' "
                     Else
                         sql = "ALTER TABLE " & strTableName & " ADD COLUMN "
-                        sql += "  " & colName & " " & cmdType & "(" & colLen & ") DEFAULT " & colInitValue & " "
+                        sql += "  " & colName & " " & cmdType & "(" & colLen & ") "
                     End If
                     dba.ExecuteSQL(sql)
                 End If
@@ -1383,7 +1383,7 @@ Public Class POCTDBVersionUp
                         sql += "  " & colName & " " & cmdType & "(" & colLen & ") DEFAULT '" & colInitValue & "' "
                     Else
                         sql = "ALTER TABLE " & strTableName & " ADD COLUMN "
-                        sql += "  " & colName & " " & cmdType & "(" & colLen & ") DEFAULT " & colInitValue & " "
+                        sql += "  " & colName & " " & cmdType & "(" & colLen & ") "
                     End If
                     dba.ExecuteSQL(sql)
                 End If
@@ -1398,7 +1398,7 @@ Public Class POCTDBVersionUp
                         sql += "  " & colName & " " & cmdType & "(" & colLen & ") DEFAULT '" & colInitValue & "' "
                     Else
                         sql = "ALTER TABLE " & strTableName & " ADD COLUMN "
-                        sql += "  " & colName & " " & cmdType & "(" & colLen & ") DEFAULT " & colInitValue & " "
+                        sql += "  " & colName & " " & cmdType & "(" & colLen & ") "
                     End If
                     dba.ExecuteSQL(sql)
                 End If
@@ -1413,7 +1413,7 @@ Public Class POCTDBVersionUp
                         sql += "  " & colName & " " & cmdType & "(" & colLen & ") DEFAULT '" & colInitValue & "' "
                     Else
                         sql = "ALTER TABLE " & strTableName & " ADD COLUMN "
-                        sql += "  " & colName & " " & cmdType & "(" & colLen & ") DEFAULT " & colInitValue & " "
+                        sql += "  " & colName & " " & cmdType & "(" & colLen & ") "
                     End If
                     dba.ExecuteSQL(sql)
                 End If

@@ -353,7 +353,7 @@ Public Class POCTMngTests
         TestDb.Exec("UPDATE INF_MASTER SET PATIENT_INFO_LINK = '1'")
         TestDb.Exec("UPDATE INF_KARTE_OPTION SET KNJ_DBPATH = '" & TestDb.KartePath & "', KNJ_TBL_NAME = 'KARTE_PATIENT', KNJ_DBTYPE = '0' WHERE TERM_ID = '" & Machine & "'")
         TestDb.Exec("INSERT INTO KARTE_PATIENT (PATIENT_ID, PATIENT_NM, NAME_KANA) VALUES ('K01', 'Karte Taro', 'Taro')", TestDb.KartePath)
-        TestDb.Exec("INSERT INTO KARTE_MEAS_USER (USER_ID, USER_NAME, USE_START_DATE, USE_END_DATE) VALUES ('KU1', 'Karte Nurse', '00000000', '99999999')", TestDb.KartePath)
+        TestDb.Exec("INSERT INTO INF_MEAS_USER (USER_ID, USER_NAME, USE_START_DATE, USE_END_DATE) VALUES ('KU1', 'Karte Nurse', '00000000', '99999999')", TestDb.KartePath)
         Dim com As New POCTCommon
         Assert.Equal(CObj("Karte Nurse"), GetType(POCTCommon).GetMethod("GetKarteUserNameby", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(com, {"KU1"}))
         Assert.True(com.RegistByUserId("KU1", "20240501000000"))

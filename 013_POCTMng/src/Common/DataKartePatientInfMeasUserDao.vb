@@ -1,6 +1,6 @@
 Namespace Common
 ''' <summary>
-''' 電子カルテの測定者情報（KARTE_MEAS_USER）を参照するDaoクラス
+''' 電子カルテの測定者情報（INF_MEAS_USER）を参照するDaoクラス
 ''' </summary>
 ''' <remarks>Reads the measurers of the hospital records database through DBCommonKarte.</remarks>
 Public Class DataKartePatientInfMeasUserDao
@@ -18,7 +18,7 @@ Public Class DataKartePatientInfMeasUserDao
         Public UserType As String
     End Class
 
-    Private Const TABLE_NAME As String = "KARTE_MEAS_USER"
+    Private Const TABLE_NAME As String = "INF_MEAS_USER"
 
     Private DB As DBCommonKarte
     Private Records As New List(Of Record)
