@@ -1,12 +1,10 @@
-Imports System.Reflection
 Imports Xunit
 Imports Mtr = MeterSetting
 
 ''' <summary>
-''' 007_MeterSetting: the meter settings editor's DAOs and alarm model on the data stand-in. WPF doesn't
-''' run here: MeterSettingInfoViewModel (Visibility fields, IDataErrorInfo, DataUpdate), MeterSettingViewModel,
-''' MeterSettingModel and DataWorkMeterSetupDao.Load (a WPF MessageBox in their catch) and TimeInputView
-''' can't load under Mono, so the jobs are driven at the DAO calls those classes make.
+''' 007_MeterSetting: the meter settings editor's view-models and DAOs on the data stand-in; their WPF types
+''' (Visibility, MessageBox) are the WPF stand-in's (stubs/Wpf). The windows (MainWindow, MeterSettingView and
+''' the keypad TimeInputView) don't run here, so the jobs that end in a window are driven at the DAO calls they make.
 ''' </summary>
 Public Class MeterSettingTests
     Implements IDisposable
@@ -17,6 +15,7 @@ Public Class MeterSettingTests
         TestDb.Create()
         _db = New Mtr.Common.DBCommon
         _db.Connect()
+        WpfMessageBox.Take()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -31,14 +30,13 @@ Public Class MeterSettingTests
                     " '', '0', 'GT-1820', '20250115', '0830', '1', '', '0', '1', '1', '10730', '00000', '11200', '00000', '02100', '', '1070', '')")
     End Sub
 
-    ' Job 1: the row SettingReader wrote loads into the record the settings screen binds (Load's query and
-    ' Convert; Load itself holds a WPF MessageBox), and its alarm codes into the alarm view-models.
+    ' Job 1: the row SettingReader wrote loads into the record the settings screen binds (Load), and its alarm
+    ' codes into the alarm view-models.
     <Fact>
     Public Sub Load_ReadsTheReaderRow_AlarmCodesDecode()
         AddReadRow(Environment.MachineName, "S0001")
         Dim dao As New Mtr.Common.DataWorkMeterSetupDao(_db)
-        GetType(Mtr.Common.DataWorkMeterSetupDao).GetMethod("Convert", BindingFlags.NonPublic Or BindingFlags.Instance) _
-            .Invoke(dao, {_db.GetDataTable("SELECT * FROM WORK_METER_SETUP", False)})
+        dao.Load()
         Dim rec As Mtr.Common.DataWorkMeterSetupDao.WorkMeterSetup = dao.GetRecord()
         Assert.Equal({Environment.MachineName, "S0001", "20250115", "0830", "1", "0", "1", "1", "1070", "", ""},
                      {rec.TermId, rec.SerialNo, rec.MeterDate, rec.MeterTime, rec.TimeDisp, rec.YYMMDisp, rec.BuzzerVolume,
@@ -55,6 +53,24 @@ Public Class MeterSettingTests
         Assert.Equal("12145", alarm2.AlarmSetModel.GetAlarmData)
         alarm2.AlarmSetModel.AlarmTime = "--:--"
         Assert.Equal("Please Set the alarm time", alarm2.AlarmSetModel.AlarmErrorMessage)
+    End Sub
+
+    ' Job 1's input checks: the screen's view-model (two MeterSettingModels reading the row) reports a low limit
+    ' outside 10–120 through IDataErrorInfo, and Write stays off until the value passes.
+    <Fact>
+    Public Sub LowLimitOutOfRange_IsReportedByIDataErrorInfo_WriteOff()
+        AddReadRow(Environment.MachineName, "S0001")
+        Dim vm As New Mtr.MeterSettingViewModel
+        Dim info As ComponentModel.IDataErrorInfo = vm.MeterInfo
+        Assert.Equal("70", vm.MeterInfo.LowValue)
+
+        vm.MeterInfo.LowValue = "121"
+        Assert.Equal("Please input value 10 ～ 120.", info("LowValue"))
+        Assert.False(vm.CmdWrite.CanExecute(Nothing))
+        vm.MeterInfo.LowValue = "120"
+        Assert.Null(info("LowValue"))
+        Assert.True(vm.CmdWrite.CanExecute(Nothing))
+        Assert.Empty(WpfMessageBox.Take())
     End Sub
 
     ' Job 2: Write stores the edited record (STATUS 1, as DataUpdate sets it) on its terminal and serial only.

@@ -2,11 +2,8 @@ Imports Xunit
 Imports OrderRegist
 
 ''' <summary>
-''' 008_OrderRegist: the quick order registration's save on the connection MainWindow.Display opens.
-''' WPF doesn't run here, and OrderRegistModel.InputCheck holds an inline WPF MessageBox call: Mono can't
-''' compile that method at all, so DataSave (and with it every refusal of the input check) ends in the
-''' logged load error. The tests run the save itself (RegistOrderData, private, reached by reflection on
-''' the model as Display fills it) and the rule the duplicate check rests on (GetOrderEntryDiv).
+''' 008_OrderRegist: the quick order registration's save ("登録": IsDataSave) on the model as Display fills it,
+''' on the connection Display opens. Its message boxes are the WPF stand-in's (stubs/Wpf), which keep the text shown.
 ''' </summary>
 Public Class OrderRegistTests
     Implements IDisposable
@@ -16,6 +13,7 @@ Public Class OrderRegistTests
         TestDb.Exec("INSERT INTO INF_PATIENT (PATIENT_ID, PATIENT_NM, NAME_KANJI) VALUES ('P1', 'Yamada', 'Yamada'), ('P2', 'Suzuki', 'Suzuki')")
         MainWindow.DB = New OrderRegist.Common.DBCommon
         MainWindow.DB.Connect()
+        WpfMessageBox.Take()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -23,16 +21,24 @@ Public Class OrderRegistTests
         MainWindow.DB = Nothing
     End Sub
 
-    ''' <summary>The model as Display fills it, then the save after the input check.</summary>
-    Private Shared Function Save(ByVal mode As Structures.TransDiv, ByVal orderNo As String, ByVal patientId As String,
-                                 ByVal orderDate As String, ByVal tz As Structures.TimeZoneDiv) As OrderRegistViewModel
+    ''' <summary>The model as Display fills it.</summary>
+    Private Shared Function Model(ByVal mode As Structures.TransDiv, ByVal orderNo As String, ByVal patientId As String,
+                                  ByVal orderDate As String, ByVal tz As Structures.TimeZoneDiv) As OrderRegistViewModel
         Dim vm As New OrderRegistViewModel
         vm.RegistModeIns = mode
         vm.OrderId = orderNo
         vm.PatientId = patientId
         vm.OrderDate = orderDate
         vm.DefOrderTzIndex = tz
-        Assert.True(GetType(OrderRegistModel).GetMethod("RegistOrderData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(vm, Nothing))
+        Return vm
+    End Function
+
+    ''' <summary>"登録": the input check passes, the save succeeds and I001 is shown.</summary>
+    Private Shared Function Save(ByVal mode As Structures.TransDiv, ByVal orderNo As String, ByVal patientId As String,
+                                 ByVal orderDate As String, ByVal tz As Structures.TimeZoneDiv) As OrderRegistViewModel
+        Dim vm As OrderRegistViewModel = Model(mode, orderNo, patientId, orderDate, tz)
+        Assert.True(vm.IsDataSave())
+        Assert.Equal({New KeyMessage().GetshowMessage("I001")}, WpfMessageBox.Take())
         Return vm
     End Function
 
@@ -42,7 +48,7 @@ Public Class OrderRegistTests
     End Function
 
     <Fact>
-    Public Sub RegistOrderData_NewOrder_WritesOrderReadingDateHistoryAndReturnValue()
+    Public Sub DataSave_NewOrder_WritesOrderReadingDateHistoryAndReturnValue()
         ' A reading of this order number without an order date, and one already dated.
         TestDb.Exec("INSERT INTO DATA_ORDER_UNREGIST (TERM_ID, SERIAL_NO, ORDER_NO, MEAS_DAY, MEAS_TIME, MEAS_SEQ, GLUCOSE, ORDER_DATE)" &
                     " VALUES ('T', 'S', 'A001', '20240501', '0800', '1', 100, ''), ('T', 'S', 'A001', '20240430', '0800', '2', 110, '20240430')")
@@ -70,8 +76,27 @@ Public Class OrderRegistTests
                       dao.GetOrderEntryDiv("B001", "20240501"), dao.GetOrderEntryDiv("B001", "20240503")}.Select(Function(d) CInt(d)).ToArray())
     End Sub
 
+    ' InputCheck refuses a number registered on that date (E007), a number still open under another date (its own
+    ' box, not from POCTMessage.xml) and a time zone outside 0–8 (E007, "測定時間帯"); nothing is written.
+    <Theory>
+    <InlineData("A001", "2024/05/01", "3", "E007", "依頼番号・実施日")>
+    <InlineData("B001", "2024/05/03", "3", Nothing, "未完了の依頼番号データが既に登録されています。")>
+    <InlineData("C001", "2024/05/01", "9", "E007", "測定時間帯")>
+    Public Sub DataSave_RefusesDuplicateOrderNumberAndTimeZone9(ByVal orderNo As String, ByVal orderDate As String, ByVal tz As String,
+                                                              ByVal key As String, ByVal text As String)
+        TestDb.Exec("INSERT INTO DATA_ORDER (ORDER_NO, ORDER_DATE, PATIENT_ID, COMPLETE_STATUS) VALUES ('A001', '20240501', 'P1', '1')," &
+                    " ('B001', '20240502', 'P1', '0')")
+        Dim vm As OrderRegistViewModel = Model(0, orderNo, "P1", orderDate, 0)
+        vm.OrderTzIndex = New CombItem With {.Id = tz}
+
+        Assert.False(vm.IsDataSave())
+        Assert.Equal({If(key Is Nothing, text, New KeyMessage().GetshowMessage(key, text))}, WpfMessageBox.Take())
+        Assert.Equal(2L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_ORDER"))
+        Assert.Equal(0L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_ORDER_RIREKI"))
+    End Sub
+
     <Fact>
-    Public Sub RegistOrderData_Update_ChangesTheRowOfThatDateAndAddsHistory()
+    Public Sub DataSave_Update_ChangesTheRowOfThatDateAndAddsHistory()
         TestDb.Exec("INSERT INTO DATA_ORDER (ORDER_NO, ORDER_DATE, PATIENT_ID, ORDER_TZ, COMPLETE_STATUS) VALUES ('A001', '20240501', 'P1', '1', '0')")
         TestDb.Exec("INSERT INTO DATA_ORDER_RIREKI (ORDER_NO, INDEX_NO, ORDER_DATE, PATIENT_ID, ORDER_TZ) VALUES ('A001', '1', '20240501', 'P1', '1')")
 

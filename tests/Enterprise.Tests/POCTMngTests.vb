@@ -8,7 +8,8 @@ Imports POCTMng
 ''' 013_POCTMng: the jobs below its windows, on meter files made here in the folders SMBG.config poct names
 ''' and the schema's database. Each test starts as the program does: the DB (My.Application.DB) and its
 ''' upgrade (POCTDBVersionUp, which makes the terminal's rows). WPF doesn't run here: the windows, the HCP
-''' dialogs' views, ConfirmNGData and every KeyMessage box can't load, so the tests drive the view-models.
+''' dialogs' views and ConfirmNGData can't load, so the tests drive the view-models; KeyMessage boxes are the
+''' WPF stand-in's (stubs/Wpf), which answer their default button.
 ''' </summary>
 Public Class POCTMngTests
     Implements IDisposable

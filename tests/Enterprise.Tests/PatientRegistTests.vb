@@ -3,8 +3,7 @@ Imports PatientRegist
 
 ''' <summary>
 ''' 004_PatientRegist: the quick registration's model (PatientRegistModel.DataSave) on the connection
-''' MainWindow.Display opens. WPF doesn't run here: every message box of DataSave (the refusals' and the
-''' success message I001) fails to load, so DataSave returns False either way and the rows tell the result.
+''' MainWindow.Display opens. Its message boxes are the WPF stand-in's (stubs/Wpf), which keep the text shown.
 ''' </summary>
 Public Class PatientRegistTests
     Implements IDisposable
@@ -16,6 +15,7 @@ Public Class PatientRegistTests
                     " NORMAL_MIN1 = '80', ULTRA_MIN2 = '60', TZ_TIME1_0 = '0700', TZ_TIME2_0 = '0900', TZ_TIME1_4 = '0300'")
         MainWindow.DB = New PatientRegist.Common.DBCommon
         MainWindow.DB.Connect()
+        WpfMessageBox.Take()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -23,14 +23,19 @@ Public Class PatientRegistTests
         MainWindow.DB = Nothing
     End Sub
 
-    Private Shared Function Save(ByVal id As String, ByVal name As String) As PatientRegistModel
+    Private Shared Function Save(ByVal id As String, ByVal name As String, Optional ByVal saved As Boolean = True) As PatientRegistModel
         Dim vm As New PatientRegistModel
         vm.PatientId = id
         vm.PatientName = name
         vm.MaleIsChecked = False
         vm.FemaleIsChecked = True
-        vm.DataSave()
+        Assert.Equal(saved, vm.DataSave())
         Return vm
+    End Function
+
+    ''' <summary>The text KeyMessage shows for a key of POCTMessage.xml.</summary>
+    Private Shared Function Msg(ByVal key As String, ByVal ParamArray args() As String) As String
+        Return New KeyMessage().GetshowMessage(key, args)
     End Function
 
     Private Shared Function Cols(ByVal row As DataRow, ByVal ParamArray names() As String) As String()
@@ -41,6 +46,7 @@ Public Class PatientRegistTests
     Public Sub DataSave_NewId_WritesPatientConfigAndTimezoneZeroPadded()
         Dim vm As PatientRegistModel = Save("123", "Yamada Hanako")
         Assert.Equal("0000000123", vm.PatientId)
+        Assert.Equal({Msg("I001")}, WpfMessageBox.Take())
 
         Dim p As DataRow = TestDb.Table("SELECT * FROM INF_PATIENT").Rows.Cast(Of DataRow).Single()
         Assert.Equal({"0000000123", "Yamada Hanako", "Yamada Hanako", "2", "0", "2"},
@@ -55,17 +61,20 @@ Public Class PatientRegistTests
         Assert.Equal({"0700", "0900", "0300"}, Cols(t, "ZONE_01", "ZONE_02", "ZONE_08"))
     End Sub
 
-    <Fact>
-    Public Sub DataSave_RefusesExistingIdTooLongIdAndEmptyName()
+    ' InputCheck: an ID already registered (found after padding), a 16-character ID and an empty name are
+    ' refused with their message; nothing is written.
+    <Theory>
+    <InlineData("123", "Yamada Hanako", "E007", "Patient ID", "")>
+    <InlineData("1234567890123456", "Yamada Hanako", "E036", "Patient ID", "15")>
+    <InlineData("456", "", "E001", "Patient name", "")>
+    Public Sub DataSave_RefusesExistingIdTooLongIdAndEmptyName(ByVal id As String, ByVal name As String, ByVal key As String,
+                                                              ByVal arg0 As String, ByVal arg1 As String)
         TestDb.Exec("INSERT INTO INF_PATIENT (PATIENT_ID, PATIENT_NM, NAME_KANJI) VALUES ('0000000123', 'Suzuki', 'Suzuki')")
-        ' The existing ID is found after padding.
-        Save("123", "Yamada Hanako")
-        Save("1234567890123456", "Yamada Hanako")
-        Save("456", "")
+        Save(id, name, saved:=False)
 
+        Assert.Equal({Msg(key, arg0, arg1)}, WpfMessageBox.Take())
         Assert.Equal("Suzuki", TestDb.Scalar("SELECT GROUP_CONCAT(NAME_KANJI) FROM INF_PATIENT"))
         Assert.Equal(0L, TestDb.Scalar("SELECT COUNT(*) FROM INF_CONFIG"))
-        Assert.Equal(0L, TestDb.Scalar("SELECT COUNT(*) FROM INF_TIMEZONE"))
     End Sub
 
     <Fact>

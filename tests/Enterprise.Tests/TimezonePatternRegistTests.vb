@@ -2,8 +2,9 @@ Imports Xunit
 Imports Tzp = TimezonePatternRegist
 
 ''' <summary>
-''' 016_TimezonePatternRegist: the meal-time pattern dialog's models and DAO (WPF views don't run here),
-''' on the connection MainWindow.Display hands to the DAOs.
+''' 016_TimezonePatternRegist: the meal-time pattern dialog's models and DAO on the connection MainWindow.Display
+''' hands to the DAOs. The views don't run here (MainWindow and the views are XAML windows); the models' message
+''' boxes are the WPF stand-in's (stubs/Wpf), which keep the text shown.
 ''' </summary>
 Public Class TimezonePatternRegistTests
     Implements IDisposable
@@ -17,6 +18,7 @@ Public Class TimezonePatternRegistTests
         Dim db As New Tzp.Common.DBCommon
         db.Connect()
         Tzp.Common.BaseDao.DB = db
+        WpfMessageBox.Take()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -24,12 +26,30 @@ Public Class TimezonePatternRegistTests
         Tzp.Common.BaseDao.DB = Nothing
     End Sub
 
+    ''' <summary>The text KeyMessage shows for a key of POCTMessage.xml.</summary>
+    Private Shared Function Msg(ByVal key As String, ByVal ParamArray args() As String) As String
+        Return New Tzp.KeyMessage().GetshowMessage(key, args)
+    End Function
+
+    ''' <summary>"New" on the list: the register view-model with the name and the eight times entered.</summary>
+    Private Shared Function NewPattern(ByVal name As String, ByVal ParamArray zones() As String) As Tzp.TimezonePatternRegistViewModel
+        Dim vm As New Tzp.TimezonePatternRegistViewModel
+        vm.RegistModeIns = True
+        vm.PatternId = String.Empty
+        With vm.Model
+            .PatternName = name
+            .Zone01 = zones(0) : .Zone02 = zones(1) : .Zone03 = zones(2) : .Zone04 = zones(3)
+            .Zone05 = zones(4) : .Zone06 = zones(5) : .Zone07 = zones(6) : .Zone08 = zones(7)
+        End With
+        Return vm
+    End Function
+
     Private Shared Sub AddPattern(ByVal id As Integer, ByVal name As String)
         TestDb.Exec("INSERT INTO INF_TIMEZONE_PATTERN VALUES (" & id & ", '" & name & "', '0600', '0800', '1200', '1400', '1800', '2000', '2200', '0200')")
     End Sub
 
     <Fact>
-    Public Sub PatternList_EmptyTableGetsMasterDefault_PickEnablesButtons()
+    Public Sub PatternList_EmptyTableGetsMasterDefault_PickEnablesButtonsAndDecides()
         Dim vm As New Tzp.TimezonePatternListViewModel
         Dim row = Assert.Single(vm.TimezonePatternList)
         Assert.Equal("1", row.PatternId)
@@ -39,8 +59,13 @@ Public Class TimezonePatternRegistTests
         ' Only an empty table gets the default.
         Assert.Single(New Tzp.TimezonePatternListViewModel().TimezonePatternList)
 
+        ' "Decide" without a row: E020; with the pick: its ID (Display then joins its eight zones into ReturnValue).
+        Assert.False(vm.IsDataSave())
+        Assert.Equal({Msg("E020", "Data")}, WpfMessageBox.Take())
         vm.SaveTarget = row
         Assert.True(vm.IsBtnEnabled)
+        Assert.True(vm.IsDataSave())
+        Assert.Equal("1", vm.PatternId)
         vm.SaveTarget = Nothing
         Assert.False(vm.IsBtnEnabled)
     End Sub
@@ -54,20 +79,35 @@ Public Class TimezonePatternRegistTests
         Assert.Equal("2", vm.PatternId)
         Assert.Equal("--:--", vm.Model.Zone08)
 
-        ' The record DataSave writes (RegistOrderData): zones as HHmm.
-        Dim dao As New Tzp.Common.InfTimezonePatternDao
-        Dim rec As New Tzp.Common.InfTimezonePatternDao.Record With {
-            .PatternId = vm.PatternId, .PatternName = "Ward B",
-            .Zone01 = "0630", .Zone02 = "0830", .Zone03 = "1130", .Zone04 = "1330",
-            .Zone05 = "1730", .Zone06 = "1930", .Zone07 = "2130", .Zone08 = "0130"}
-        Assert.True(dao.RegistRec(rec))
-        rec.PatternName = "Ward C"
-        Assert.True(dao.RegistRec(rec))
+        ' "Register": zones stored as HHmm, I001; an update of the same pattern keeps its ID.
+        Assert.True(NewPattern("Ward B", "06:30", "08:30", "11:30", "13:30", "17:30", "19:30", "21:30", "01:30").IsDataSave())
+        Assert.Equal({Msg("I001")}, WpfMessageBox.Take())
+        Dim upd As New Tzp.TimezonePatternRegistViewModel
+        upd.RegistModeIns = False
+        upd.PatternId = "2"
+        upd.Model.PatternName = "Ward C"
+        Assert.True(upd.IsDataSave())
 
         Dim list As New Tzp.TimezonePatternListViewModel
         Assert.Equal({"1", "2"}, list.TimezonePatternList.Select(Function(r) r.PatternId))
         Assert.Equal("Ward C", list.TimezonePatternList(1).PatternName)
         Assert.Equal("06:30", list.TimezonePatternList(1).Zone01)
+        Assert.Equal("0130", TestDb.Scalar("SELECT ZONE_08 FROM INF_TIMEZONE_PATTERN WHERE PATTERN_ID = 2"))
+    End Sub
+
+    ' InputCheck: a name another pattern has (E007), a 31-character name (E036) and times whose order round the
+    ' day breaks more than once (E017) are refused with their message; nothing is written.
+    <Theory>
+    <InlineData("Ward A", "08:00", "E007", "the name of dietary conditions", "")>
+    <InlineData("1234567890123456789012345678901", "08:00", "E036", "the name of dietary conditions", "30")>
+    <InlineData("Ward B", "13:00", "E017", "Meas. time zone", "")>
+    Public Sub DataSave_RefusesDuplicateNameLongNameAndTimesOutOfOrder(ByVal name As String, ByVal zone02 As String, ByVal key As String,
+                                                                       ByVal arg0 As String, ByVal arg1 As String)
+        AddPattern(1, "Ward A")
+        Dim vm = NewPattern(name, "06:00", zone02, "12:00", "14:00", "18:00", "20:00", "22:00", "02:00")
+        Assert.False(vm.IsDataSave())
+        Assert.Equal({Msg(key, arg0, arg1)}, WpfMessageBox.Take())
+        Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM INF_TIMEZONE_PATTERN"))
     End Sub
 
     <Fact>
@@ -105,8 +145,8 @@ Public Class TimezonePatternRegistTests
         Dim vm As New Tzp.TimezonePatternRegistViewModel
         vm.RegistModeIns = False
         vm.PatternId = "1"
-        ' The I002 box after the delete is WPF's MessageBox, which Mono has not got.
-        Assert.ThrowsAny(Of TypeLoadException)(Function() vm.IsDelete())
+        Assert.True(vm.IsDelete())
+        Assert.Equal({Msg("I002")}, WpfMessageBox.Take())
         Assert.Equal(2L, TestDb.Scalar("SELECT PATTERN_ID FROM INF_TIMEZONE_PATTERN"))
         Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM INF_TIMEZONE_PATTERN"))
         ' Nothing to delete is a failure (E021).
