@@ -34,12 +34,6 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
-        Public ReadOnly Property DataSource As String
-            Get
-                Return SqliteDialect.DataSourceOf(ConnectionString)
-            End Get
-        End Property
-
         Friend ReadOnly Property Inner As SqliteConnection
             Get
                 If State <> ConnectionState.Open Then Throw New InvalidOperationException("The connection is not open.")
@@ -71,14 +65,6 @@ Namespace Global.System.Data.OleDb
             If CurrentTransaction IsNot Nothing Then Throw New InvalidOperationException("OleDbConnection does not support parallel transactions.")
             _transaction = New OleDbTransaction(Me, Inner.BeginTransaction())
             Return _transaction
-        End Function
-
-        Public Function BeginTransaction(ByVal level As IsolationLevel) As OleDbTransaction
-            Return BeginTransaction()
-        End Function
-
-        Public Function CreateCommand() As OleDbCommand
-            Return New OleDbCommand("", Me)
         End Function
 
         ''' <summary>Schema rowsets in the OLE DB column layout, read from SQLite's own catalogue.</summary>
@@ -134,13 +120,7 @@ Namespace Global.System.Data.OleDb
             Me.Value = value
         End Sub
 
-        Public Sub New(ByVal name As String, ByVal type As OleDbType)
-            ParameterName = name
-            OleDbType = type
-        End Sub
-
         Public Property ParameterName As String = ""
-        Public Property OleDbType As OleDbType = OleDbType.VarWChar
         Public Property Value As Object
     End Class
 
@@ -151,10 +131,6 @@ Namespace Global.System.Data.OleDb
         Public Overloads Function Add(ByVal parameter As OleDbParameter) As OleDbParameter
             MyBase.Add(parameter)
             Return parameter
-        End Function
-
-        Public Overloads Function Add(ByVal name As String, ByVal type As OleDbType) As OleDbParameter
-            Return Add(New OleDbParameter(name, type))
         End Function
 
         Public Function AddWithValue(ByVal name As String, ByVal value As Object) As OleDbParameter
@@ -203,10 +179,6 @@ Namespace Global.System.Data.OleDb
 
         Public Function ExecuteReader() As DbDataReader
             Return Build().ExecuteReader()
-        End Function
-
-        Public Function ExecuteReader(ByVal behavior As CommandBehavior) As DbDataReader
-            Return Build().ExecuteReader(behavior)
         End Function
 
         Friend Function Build() As SqliteCommand
