@@ -35,9 +35,10 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ''' <summary>
-        ''' Jet SQL / T-SQL forms that SQLite lacks: SELECT TOP n, CONVERT(INT, x), "+" joining a day
-        ''' column to a time column (MEAS_DAY + MEAS_TIME, text joined as text; SQLite's "+" only adds numbers),
-        ''' and the Jet DDL of 002's version-up (JetDdl), which reads the table's definition through the connection.
+        ''' Jet SQL / T-SQL forms that SQLite lacks: SELECT TOP n (also in a sub-select in parentheses),
+        ''' CONVERT(INT, x), "+" joining a day column to a time column (MEAS_DAY + MEAS_TIME, text joined as
+        ''' text; SQLite's "+" only adds numbers), and the Jet DDL of 002's version-up (JetDdl), which reads
+        ''' the table's definition through the connection.
         ''' </summary>
         Public Function Rewrite(ByVal sql As String, Optional ByVal con As SqliteConnection = Nothing) As String
             If con IsNot Nothing Then sql = JetDdl(sql, con)
@@ -45,6 +46,20 @@ Namespace Global.System.Data.OleDb
             If top.Success Then
                 sql = top.Groups(1).Value & sql.Substring(top.Length).TrimEnd().TrimEnd(";"c) & " LIMIT " & top.Groups(2).Value
             End If
+            ' The same in parentheses (a sub-select): LIMIT n goes before the parenthesis that closes it.
+            Do
+                top = Regex.Match(sql, "\(\s*SELECT\s+(?:DISTINCT\s+)?(TOP\s+(\d+)\s+)", RegexOptions.IgnoreCase)
+                If Not top.Success Then Exit Do
+                Dim depth As Integer = 0
+                Dim close As Integer
+                For close = top.Index To sql.Length - 1
+                    If sql(close) = "("c Then depth += 1
+                    If sql(close) = ")"c Then depth -= 1
+                    If depth = 0 Then Exit For
+                Next
+                Dim topN As Group = top.Groups(1)
+                sql = sql.Substring(0, topN.Index) & sql.Substring(topN.Index + topN.Length, close - topN.Index - topN.Length).TrimEnd() & " LIMIT " & top.Groups(2).Value & " " & sql.Substring(close)
+            Loop
             sql = Regex.Replace(sql, "\b(\w+_DAY)\s*\+\s*((?:\w+\.)?\w+_TIME)\b", "$1 || $2", RegexOptions.IgnoreCase)
             Return Regex.Replace(sql, "\bCONVERT\s*\(\s*INT\s*,", "CINT(", RegexOptions.IgnoreCase)
         End Function

@@ -1,7 +1,7 @@
 Imports Xunit
 Imports PrintMng.Common
 
-''' <summary>The data stand-in (stubs/Data) as a part reaches it: PrintMng's DBCommon and DAO, through SMBG.config.</summary>
+''' <summary>The data stand-in (stubs/Data) as a part reaches it: PrintMng's DBCommon and DAO and 011's ward list, through SMBG.config.</summary>
 Public Class DataStandInTests
 
     Private Function Connected() As DBCommon
@@ -40,6 +40,25 @@ Public Class DataStandInTests
             Assert.False(db.ExecuteSQL("INSERT INTO NO_SUCH_TABLE VALUES (1)", True))
             Assert.Equal(0L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_ORDER"))
         End Using
+    End Sub
+
+    ' A TOP in a sub-select, as 011's ward lists read it (the meter list's sync status, the list sync): 100 rows
+    ' in SORT_NO order, so the ward's own rows stay before the shared ones, then listed by PATIENT_KANA DESC.
+    <Fact>
+    Public Sub NestedTop_WardListKeepsTheWardRowsAndCaps()
+        TestDb.Create()
+        TestDb.Exec("UPDATE INF_POCT_MASTER SET BYOTO_USE_KBN = '1';" &
+                    "INSERT INTO INF_POCT_BYOTO (BYOTO_ID, BYOTO_NAME) VALUES ('001', 'Ward A');" &
+                    "INSERT INTO INF_POCT_TERM_LOCATION VALUES ('" & Environment.MachineName & "', '001');" &
+                    "INSERT INTO WORK_POCT_PNAME_SYNC (BYOTO_ID, SYNC_ID, PATIENT_KANA) VALUES ('001', 'W1', 'A1'), ('001', 'W2', 'A2');" &
+                    "WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 100) " &
+                    "INSERT INTO WORK_POCT_PNAME_SYNC (BYOTO_ID, SYNC_ID, PATIENT_KANA) SELECT '-1', 'S' || i, 'K' || (1000 + i) FROM n;")
+        Dim dt As DataTable = Nothing
+        Assert.Equal(0, New CALRITIX.MyByoto().GetSyncPatientDataTable(dt))
+        ' 102 rows: the cap drops two shared rows, not the ward's two, which sort last by name.
+        Assert.Equal(100, dt.Rows.Count)
+        Assert.Equal(New Object() {"A2", "A1"}, New Object() {dt.Rows(98)("PATIENT_KANA"), dt.Rows(99)("PATIENT_KANA")})
+        Assert.Equal(98, dt.Select("SORT_NO = 2").Length)
     End Sub
 
     <Fact>
