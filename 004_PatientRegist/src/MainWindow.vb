@@ -10,9 +10,9 @@ Imports LogLib
 Public Class MainWindow
     Private Const CLASS_NAME As String = "MainWindow"
     Private Const TITLE As String = "患者簡易登録"
-    '-----プロパティ:患者ID（登録しなかった場合は空）-----
+    '-----プロパティ:患者ID（登録しなかった場合は渡されたID）-----
     Public PatientId As String = String.Empty
-    '-----プロパティ:患者名（登録しなかった場合は空）-----
+    '-----プロパティ:患者名（登録しなかった場合は渡されたIDの登録名）-----
     Public PatientName As String = String.Empty
 
     '-----変数:DB-----
@@ -27,6 +27,8 @@ Public Class MainWindow
             '-----データベース接続-----
             DB = New Common.DBCommon
             DB.Connect()
+            PatientId = prmPatientId
+            PatientName = New POCTCommon().GetPatientNameExSMBG(prmPatientId)
 
             '-----ViewModelクラス生成（渡されたIDを初期表示）-----
             Dim viewModel As New PatientRegistModel

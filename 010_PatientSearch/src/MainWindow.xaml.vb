@@ -5,9 +5,9 @@ Imports LogLib
 ''' </summary>
 Public Class MainWindow
     Private Const CLASS_NAME As String = "MainWindow"
-    '-----プロパティ:患者ID（キャンセル時は空）-----
+    '-----プロパティ:患者ID（キャンセル時は渡されたID）-----
     Public PatientId As String = String.Empty
-    '-----プロパティ:患者名（キャンセル時は空）-----
+    '-----プロパティ:患者名（キャンセル時は渡されたIDの登録名）-----
     Public PatientName As String = String.Empty
 
     '-----変数:DB-----
@@ -37,6 +37,10 @@ Public Class MainWindow
             Dim model As New PatientSearchModel(DB)
             model.SearchPatientId = prmPatientId
             model.Search()
+            PatientId = prmPatientId
+            For Each rec As PatientSearchModel.PatientSearchResult In model.PatientList
+                If rec.PatientId = prmPatientId Then PatientName = rec.PatientName
+            Next
             '-----Viewクラス生成-----
             Dim view As New PatientSearchView(model)
             view.GrdHome.DataContext = model
