@@ -60,6 +60,7 @@ Partial Public Class MainForm
             If Cmds.Length = 2 AndAlso Cmds(1).ToLower = "-close" Then
                 '起動中のものを終了する。
                 For Each pro In System.Diagnostics.Process.GetProcessesByName("CALRITIX")
+                    If pro.Id = System.Diagnostics.Process.GetCurrentProcess().Id Then Continue For
                     ' The flag is reset for each process found, so every one gets its own close in
                     ' Finally.
                     blUnloaded = False
@@ -83,6 +84,8 @@ Partial Public Class MainForm
                 System.Environment.Exit(-1)
             End If
 
+            ' Under Mono, ShowInTaskbar below recreates the handle and raises Load again; that run returns here.
+            If NotifyIcon1 IsNot Nothing Then Exit Sub
             NotifyIcon1 = New System.Windows.Forms.NotifyIcon
             NotifyIcon1.Icon = NotifyIcon_Dummy.Icon() 'アイコンを設定する
             NotifyIcon1.Text = "CALRITIX"

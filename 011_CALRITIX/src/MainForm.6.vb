@@ -762,9 +762,9 @@ Partial Public Class MainForm
             Case Keys.F1
                 ' F1 and F2 show My.Forms default instances, so they share state with the instance
                 ' opened by the master button.
-                My.Forms.FormSubMeasResultList.ShowDialog()
+                My.Forms.FormSubMeasResultList.ShowDialog(Me)
             Case Keys.F2
-                My.Forms.FormSubMeasUserMaster.ShowDialog()
+                My.Forms.FormSubMeasUserMaster.ShowDialog(Me)
             Case Keys.F3
                 ' F3 opens the meter list only while its button is visible, that is, after the
                 ' hidden administrator buttons have been shown. F1 and F2 are not gated this way.

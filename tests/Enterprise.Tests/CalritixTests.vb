@@ -157,7 +157,7 @@ Public Class CalritixTests
                 listener.Stop()
             End Try
         End Using
-        ' Under Mono, CloseMainWindow sends SIGTERM, and the -close run finds itself among the CALRITIX processes.
+        ' "-close" skips its own process and ends (under Mono it finds no other: they are named mono-sgen).
         Using p As Process = StartCalritix("-close")
             Assert.True(p.WaitForExit(30000), "-close did not end")
         End Using
@@ -295,6 +295,50 @@ Public Class CalritixTests
                 Click(frm, "btnPrint_Click")
                 Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_POCT_RPT_001"))
             End Sub)
+        End Using
+    End Sub
+
+    ''' <summary>The command line of a program this process has started and is running (from /proc), or Nothing.</summary>
+    Private Shared Function StartedProgram(ByVal name As String) As String
+        Dim limit As Date = Now.AddSeconds(10)
+        Do While Now < limit
+            For Each task As String In Directory.GetDirectories("/proc/" & Process.GetCurrentProcess().Id & "/task")
+                Try
+                    For Each child As String In File.ReadAllText(Path.Combine(task, "children")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+                        Dim cmd As String = File.ReadAllText("/proc/" & child & "/cmdline").Replace(ChrW(0), " ").Trim()
+                        If cmd.Contains(name) Then Return cmd
+                    Next
+                Catch ex As Exception
+                End Try
+            Next
+        Loop
+        Return Nothing
+    End Function
+
+    ' Job 4 from MainForm's F1 key: the results list opens over MainForm, and its Print stages the R001 rows and
+    ' starts PrintMng.exe with their group (the list hides its owner while PrintMng runs).
+    <Fact>
+    Public Sub MeasResults_F1Key_PrintStartsPrintMng()
+        NewDb()
+        SeedOrders()
+        Using answers As New Answerer
+            Dim frm As MainForm = NewMainForm()
+            Try
+                Dim started As String = Nothing
+                OnDialog(Of FormSubMeasResultList)(Sub(dlg)
+                    Click(dlg, "btnSearch_Click")
+                    CallPrivate(dlg, "btnPrint_Click", Nothing, EventArgs.Empty)
+                    started = StartedProgram("PrintMng.exe")
+                    WaitStartedPrograms()
+                End Sub)
+                CallPrivate(frm, "MainForm_KeyUp", frm, New KeyEventArgs(Keys.F1))
+                Dim group As Object = TestDb.Scalar("SELECT GROUP_SEQ FROM DATA_POCT_RPT_001 WHERE TERM_ID = '" & TERM & "' AND PATIENT_ID = 'P001'")
+                Assert.NotNull(group)
+                Assert.EndsWith(AppDomain.CurrentDomain.BaseDirectory & "PrintMng.exe P " & CStr(group) & " R001", started)
+            Finally
+                frm.Close()
+                frm.Dispose()
+            End Try
         End Using
     End Sub
 
