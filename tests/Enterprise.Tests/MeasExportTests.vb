@@ -164,8 +164,10 @@ Public Class MeasExportTests
         IO.File.WriteAllText(blocker, "")
         TestDb.Exec("UPDATE INF_KARTE_OPTION SET CSV_SAVE_PATH2 = '" & Path.Combine(blocker, "sub") & "/'")
         Dim unsend As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PoctUnsend")
-        ' File names carry the second they were made in: an earlier run's file may share the name.
-        If Directory.Exists(unsend) Then Array.ForEach(Directory.GetFiles(unsend, "GDATA_*"), AddressOf IO.File.Delete)
+        ' File names carry the second they were made in: an earlier run's file, here or in the log copy, may share the name.
+        For Each folder As String In {unsend, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MeasExportLog")}
+            If Directory.Exists(folder) Then Array.ForEach(Directory.GetFiles(folder, "GDATA_*"), AddressOf IO.File.Delete)
+        Next
 
         RunExe("SN1 202403010000 202403012359")
 
