@@ -89,6 +89,7 @@ Public Class commMngForm
             'SMBG接続してたら表示
             If _server.SMBGConnect = True Then
                 lblSmbg.Text = "SMBG is connected." & _server.SMBGPortNo
+                lblPort.Text = _server.SMBGPortNo
                 lblSmbg.BackColor = Color.CornflowerBlue
             Else
                 lblSmbg.Text = "SMBG is not connected."
@@ -518,7 +519,7 @@ Public Class commMngForm
         Me.Visible = False
     End Sub
 
-    Private Sub NotifyIcon_Click(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles NotifyIcon.Click
+    Private Sub NotifyIcon_Click(sender As System.Object, e As System.EventArgs) Handles NotifyIcon.Click
         ' Only a click with Ctrl held shows the form. A plain click does nothing, and the tray
         ' menu is reached through the ContextMenuStrip.
         If (Control.ModifierKeys And Keys.Control) = Keys.Control Then

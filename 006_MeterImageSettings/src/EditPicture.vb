@@ -792,7 +792,7 @@ Public Class EditPicture
 
 
                 '改行文字で分割する
-                Dim msgs() As String = msg.Split(vbCrLf)
+                Dim msgs() As String = msg.Replace(vbCrLf, vbLf).Split(vbLf)
                 Dim fntX As Single = 0
                 Dim fntY As Single = 0
                 Dim resmsg As String = ""
@@ -891,7 +891,7 @@ Public Class EditPicture
 
 
                 '改行文字で分割する
-                Dim msgs() As String = msg.Split(vbCrLf)
+                Dim msgs() As String = msg.Replace(vbCrLf, vbLf).Split(vbLf)
                 Dim fntX As Single = 0
                 Dim fntY As Single = 0
                 Dim resmsg As String = ""

@@ -517,9 +517,8 @@ Public Class FrmMain
             g.Clear(Pnl4BitBackColor.BackColor)
 
             FormatedText = ""
-            ' Splitting on vbCr alone leaves the vbLf at the start of each following piece.
-            ' Those are stripped when the lines are measured.
-            vSouce = Txt4BitName.Text.Split(vbCr)
+            ' CRLF and LF line ends both split the entered lines.
+            vSouce = Txt4BitName.Text.Replace(vbCrLf, vbLf).Split(vbLf)
 
             For j = 0 To vSouce.Length - 1
                 If j > 0 Then

@@ -766,11 +766,11 @@ Public Class frmMainGL
                 End If
             End If
 
-            Notify.Visible = False
-            Notify.Dispose()
-
-
-            Me.BeginInvoke(Sub() Close())
+            Me.BeginInvoke(Sub()
+                               Notify.Visible = False
+                               Notify.Dispose()
+                               Close()
+                           End Sub)
 
 
         Catch ex As Exception

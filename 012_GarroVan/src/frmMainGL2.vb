@@ -757,14 +757,14 @@ Public Class frmMainGL2
                 End If
             End If
 
-            ' The tray icon is removed before closing so it does not stay behind in the
-            ' notification area.
-            Notify.Visible = False
-            Notify.Dispose()
             ' Close is posted to the UI thread because EndProcess is also called from the socket
             ' receive callback, which does not run on the UI thread.
             Me.BeginInvoke(
                 Sub()
+                    ' The tray icon is removed before closing so it does not stay behind in the
+                    ' notification area.
+                    Notify.Visible = False
+                    Notify.Dispose()
                     Me.Close()
                 End Sub)
 

@@ -600,13 +600,13 @@ Public Class frmMainTakaya
                 ClientClass.psClientClose()
             End If
 
-            Notify.Visible = False
-            Notify.Dispose()
-
-
             ' Close is queued on the UI thread, because EndProcess is also reached from socket,
             ' UDP and TCP callbacks that may run on other threads.
-            Me.BeginInvoke(Sub() Close())
+            Me.BeginInvoke(Sub()
+                               Notify.Visible = False
+                               Notify.Dispose()
+                               Close()
+                           End Sub)
         Catch ex As Exception
             Norvozo.ComLog.ErrorLogNorvozo(ex, System.Reflection.MethodBase.GetCurrentMethod())
             MessageBox.Show(ex.Message)

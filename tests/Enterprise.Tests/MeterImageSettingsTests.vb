@@ -74,13 +74,16 @@ Public Class MeterImageSettingsTests
     End Sub
 
     <Fact>
-    Public Sub NameImage_RenderAndSave_WritesPngAndSixteenColourGif()
+    Public Sub NameImage_TwoLines_RenderAndSave_WritesPngAndSixteenColourGif()
         Using frm As FrmMain = Shown()
-            Find(Of TextBox)(frm, "Txt4BitName").Text = "Yamada Taro"
+            ' Typed on two lines: Mono's multi-line box ends a line with LF alone.
+            Dim name As String = "Sato Hanako" & vbLf & "2F East"
+            Find(Of TextBox)(frm, "Txt4BitName").Text = name
             Find(Of Button)(frm, "Btn4BitSetting").PerformClick()
             Dim preview As Image = Find(Of PictureBox)(frm, "Pic4Bit").Image
             Assert.Equal(New Size(176, 64), preview.Size)
-            Assert.Equal("Yamada Taro", Settings("IMG_NAME_TEXT_4Bit"))
+            Assert.Equal(2, TextLines(CType(preview, Bitmap)))
+            Assert.Equal(name, Settings("IMG_NAME_TEXT_4Bit"))
 
             Assert.True(CBool(Invoke(frm, "SaveImage4Bit")))
             Dim png As String = Directory.GetFiles(Img4, "*_w.png").Single()
@@ -247,6 +250,21 @@ Public Class MeterImageSettingsTests
             Assert.Equal(New Size(width, height), img.Size)
         End Using
     End Sub
+
+    ''' <summary>Runs of pixel rows with dark pixels in them: the lines of text drawn.</summary>
+    Private Shared Function TextLines(ByVal bmp As Bitmap) As Integer
+        Dim lines As Integer = 0
+        Dim inRun As Boolean = False
+        For y As Integer = 0 To bmp.Height - 1
+            Dim dark As Boolean = False
+            For x As Integer = 0 To bmp.Width - 1
+                If bmp.GetPixel(x, y).GetBrightness() < 0.5F Then dark = True
+            Next
+            If dark AndAlso Not inRun Then lines += 1
+            inRun = dark
+        Next
+        Return lines
+    End Function
 
     ''' <summary>Answers each message box Yes (OK where it has only that) and keeps its caption.</summary>
     Private NotInheritable Class Answerer
