@@ -340,7 +340,8 @@ Public Class commMngForm
     End Sub
 
     Private Sub CommMngEndProcess()
-        ProcessEnd()
+        ' UNLOAD arrives on the socket thread: the close and the tray icon's removal run on the UI thread.
+        Me.BeginInvoke(Sub() ProcessEnd())
     End Sub
 
 #End Region
