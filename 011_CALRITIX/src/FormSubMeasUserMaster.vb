@@ -433,11 +433,11 @@ Public Class FormSubMeasUserMaster
             _db = Nothing
         Catch ex As Exception
         End Try
+        mLoad = False
         ClearForm()
 
         mclsInfMeasUserDao = Nothing
         mSetInfMeasUser = Nothing
-        mLoad = False
         mCurrentRowIndex = -1
         ' Closing raises FormClosing, which runs UpdateSyncUserData.
         Me.Close()

@@ -666,6 +666,33 @@ Public Class CalritixTests
         End Using
     End Sub
 
+    ' Close after a picked row: the edit is still guarded by a prompt (No keeps it), and with no edit the
+    ' list closes at once, with no prompt and no SelectionChanged on the cleared grid.
+    <Fact>
+    Public Sub StaffMaster_CloseAfterPickedRow()
+        NewDb()
+        TestDb.Exec("INSERT INTO INF_MEAS_USER (USER_ID, USER_NAME, USER_TYPE) VALUES ('N001', 'Nurse One', '2'), ('N002', 'Nurse Two', '2')")
+        Using answers As New Answerer With {.Answer = DialogResult.No}, frm As New FormSubMeasUserMaster
+            frm.Show()
+            Application.DoEvents()
+            Grid(frm, "dgMeasUserList").CurrentCell = Grid(frm, "dgMeasUserList").Item(1, 1)
+            Dim name As TextBox = CType(Member(frm, "txtMeasUserName"), TextBox)
+            Dim picked As String = name.Text
+            Assert.Contains(picked, {"Nurse One", "Nurse Two"})
+
+            name.Text = "Edited"
+            Click(frm, "btnClose_Click")
+            Assert.Equal(1, answers.Texts.Count)
+            Assert.False(frm.IsDisposed)
+            Assert.Equal("Edited", name.Text)
+
+            name.Text = picked
+            Click(frm, "btnClose_Click")
+            Assert.Equal(1, answers.Texts.Count)
+            Assert.True(frm.IsDisposed)
+        End Using
+    End Sub
+
     ' Rule: the meter ID conversion pads a short ID with zeros and keeps the rightmost digits of a long one;
     ' switched off, it leaves the ID as it is.
     <Fact>
