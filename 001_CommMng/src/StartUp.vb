@@ -4,7 +4,7 @@ Module StartUp
         Try
             If Not CheckProcess() Then
                 ShowErrMessage("It is already running. Exit the software.")
-                Application.Exit()
+                Application.Run(emf)
                 Return
             End If
             Dim CF As commMngForm = New commMngForm
