@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Net.Sockets
 Imports System.Text
 Imports System.Threading
+Imports System.Windows.Forms
 
 ''' <summary>
 ''' One instance per accepted socket. It reads commands from the socket, passes each one to the
@@ -93,12 +94,23 @@ Public Class clientHandler
             End If
 
         Catch ex As SocketException
-
+            CloseClient()
         Catch ex As IOException
-
+            CloseClient()
         Catch ex As Exception
-
+            CloseClient()
         End Try
+    End Sub
+
+    Private Sub CloseClient()
+        Try
+            _server.deleteClient(Me)
+            If Me.netWorkStream IsNot Nothing Then Me.netWorkStream.Close()
+            If _socket IsNot Nothing Then _socket.Close()
+        Catch
+        End Try
+        Me.netWorkStream = Nothing
+        _socket = Nothing
     End Sub
 
     Public Sub WriteString(ByVal buffer As Byte())
@@ -120,6 +132,11 @@ Public Class clientHandler
     End Sub
 
     Private Sub ShowErrMessage(ByVal errMsg As String)
+        Dim owner As Form = If(Application.OpenForms.Count > 0, Application.OpenForms(0), Nothing)
+        If owner IsNot Nothing AndAlso owner.InvokeRequired Then
+            owner.BeginInvoke(New Action(Of String)(AddressOf ShowErrMessage), errMsg)
+            Exit Sub
+        End If
         'フォーム表示
         If emf Is Nothing Then
             emf = New ErrMessageForm(errMsg)
