@@ -79,7 +79,14 @@ Public Class AutoCompleteBehaviors
         ' ItemsSource is left as it was.
         If Directory.Exists(text) Then
             ' Lists only the folder's immediate subfolders, not deeper levels.
-            Dim subDirectories As String() = Directory.GetDirectories(text, "*.*", SearchOption.TopDirectoryOnly)
+            Dim subDirectories As String()
+            Try
+                subDirectories = Directory.GetDirectories(text, "*.*", SearchOption.TopDirectoryOnly)
+            Catch ex As UnauthorizedAccessException
+                Return
+            Catch ex As IOException
+                Return
+            End Try
             Dim directories As New List(Of String)()
             For i As Integer = 0 To subDirectories.Count() - 1
                 ' The trailing backslash makes a chosen entry itself an existing folder, so the
