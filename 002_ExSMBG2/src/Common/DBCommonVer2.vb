@@ -66,7 +66,7 @@ Public Class DBCommonVer2
 
         Dim connected As Boolean
 
-        If _DbType = "ACCESS" Then
+        If _DbType = "ACCESS" OrElse UCase(XML.GetValueBySettingConfig("dataSources", "DBKind")) = "ACCESS" Then
 
             For i As Integer = 0 To 2
                 connected = ConnectAndCheck()
@@ -268,7 +268,7 @@ Public Class DBCommonVer2
                         CLASS_NAME, _
                         EventLogEntryType.Error, ex.Message)
 
-            rs.Close()
+            If rs.State <> ObjectStateEnum.adStateClosed Then rs.Close()
             Throw ex
         End Try
 
@@ -380,6 +380,7 @@ Public Class DBCommonVer2
         Try
             If isBeginTransaction Then
                 _con.CommitTrans()
+                isBeginTransaction = False
             End If
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Success, _
@@ -397,6 +398,7 @@ Public Class DBCommonVer2
         Try
             If isBeginTransaction Then
                 _con.RollbackTrans()
+                isBeginTransaction = False
             End If
 
         Catch ex As Exception
@@ -581,7 +583,7 @@ Public Class DBCommonVer2
                       CLASS_NAME, _
                       EventLogEntryType.Error, ex.Message)
 
-            rs.Close()
+            If rs.State <> ObjectStateEnum.adStateClosed Then rs.Close()
             Return False
         End Try
 
@@ -621,7 +623,7 @@ Public Class DBCommonVer2
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Success, _
                       CLASS_NAME, _
                       EventLogEntryType.Error, ex.Message)
-            rs.Close()
+            If rs.State <> ObjectStateEnum.adStateClosed Then rs.Close()
             Return False
         End Try
 
@@ -662,7 +664,7 @@ Public Class DBCommonVer2
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Success, _
                       CLASS_NAME, _
                       EventLogEntryType.Error, ex.Message)
-            rs.Close()
+            If rs.State <> ObjectStateEnum.adStateClosed Then rs.Close()
             Return False
         End Try
 
