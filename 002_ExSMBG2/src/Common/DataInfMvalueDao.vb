@@ -29,6 +29,7 @@ Public Class DataInfMvalueDao : Inherits BaseDao
                                     "  ,VAL_ABNORMAL" & _
                                     "  ,VAL_NORMAL" & _
                                     "  ,DISP_TZ" & _
+                                    "  ,CAL_METHOD_TRAIAL" & _
                                     " )" & _
                  "  VALUES(" & _
                                     "  '" & Replace(prmRec.ClinicName, "'", "''") & "'" & _
@@ -39,6 +40,7 @@ Public Class DataInfMvalueDao : Inherits BaseDao
                                     ", '" & prmRec.ValAbnormal & "'" & _
                                     ", '" & prmRec.ValNormal & "'" & _
                                     ", '" & prmRec.DispTz & "'" & _
+                                    ", '" & prmRec.CalMethodTraial & "'" & _
                                     " ) "
         DB.ExecuteSQL(strSQL, False)
     End Sub
