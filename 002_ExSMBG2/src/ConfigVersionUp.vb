@@ -50,7 +50,7 @@ Public Class ConfigVersionUp
         End If
         If Not (Common.XML.IsExistKey("exeName", "commMng")) Then
             Common.XML.SetKeyBySettingConfig("exeName", "commMng")
-            Common.XML.SetValueBySettingConfig("meter", "commMng", "commMng")
+            Common.XML.SetValueBySettingConfig("exeName", "commMng", "commMng")
         End If
         If Not (Common.XML.IsExistKey("exeName", "Serial")) Then
             Common.XML.SetKeyBySettingConfig("exeName", "Serial")
