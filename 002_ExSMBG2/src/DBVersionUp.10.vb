@@ -31,8 +31,9 @@ Partial Public Class DBVersionUp
 
 #Region "Db Ver 5 リファクタリング処理"
     Private Sub MakeCharengeSendInfo()
-        Dim dao As New Common.DataCharengeSendInfoDao(DB)
-        dao.CreateTbl()
+        Using dao As New Common.DataCharengeSendInfoDao(DB)
+            dao.CreateTbl()
+        End Using
     End Sub
 
     ''' <summary>
@@ -171,7 +172,7 @@ Partial Public Class DBVersionUp
             Dim dt As DataTable = DB.GetDataTable(strSQL, False)
             Dim dr As DataRow = dt.Rows(0)
 
-            If dr("MAX_LENGTH") <= ColumnLength Then
+            If IsDBNull(dr("MAX_LENGTH")) OrElse dr("MAX_LENGTH") <= ColumnLength Then
                 Return -1
             Else
                 Return 0
