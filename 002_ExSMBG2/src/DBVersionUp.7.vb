@@ -382,9 +382,8 @@ Partial Public Class DBVersionUp
                 rec.DbMajorVersion = info.FileMajorPart
                 rec.DbMinorVersion = info.FileMinorPart
                 rec.DbBuildNo = info.FileBuildPart
-                ' The fourth part is read from the product version, while the first three come
-                ' from the file version.
-                rec.DbPrivatePartNo = info.ProductPrivatePart
+                ' The fourth part is read from the file version, like the first three.
+                rec.DbPrivatePartNo = info.FilePrivatePart
 
                 ' An empty _DbVersion means no version row exists yet, so a row is inserted.
                 ' Otherwise the existing row is overwritten.
@@ -574,10 +573,10 @@ Partial Public Class DBVersionUp
             DB.ExecuteSQL(sql, False)
 
         Catch ex As Exception
-            ' Failures are handled here by logging and OutPutErr instead of being passed to the
-            ' caller.
+            ' Failures are logged and shown, then rethrown so the caller sees the failure.
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.BUSINESSLOGIC, CLASS_NAME, EventLogEntryType.Error, ex.Message)
             My.Application.OutPutErr(System.Reflection.MethodBase.GetCurrentMethod.Name + " Error", ex)
+            Throw
         End Try
     End Sub
 
