@@ -1018,11 +1018,12 @@ Partial Public Class DBVersionUp
 
         Catch ex As Exception
             ' Any failing statement ends the step here. Later statements are not attempted,
-            ' earlier ones are not undone, and the exception is not rethrown, so the caller cannot
-            ' tell success from failure. An ALTER that adds a column already present fails the
+            ' earlier ones are not undone, and the exception is rethrown after logging so the
+            ' caller sees the failure. An ALTER that adds a column already present fails the
             ' same way.
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.ADOERROR, CLASS_NAME, Diagnostics.EventLogEntryType.Error, ex.Message)
             My.Application.OutPutErr(System.Reflection.MethodBase.GetCurrentMethod().Name & " Error", ex)
+            Throw
         End Try
     End Sub
 #End Region
