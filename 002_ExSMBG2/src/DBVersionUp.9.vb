@@ -808,6 +808,7 @@ Partial Public Class DBVersionUp
         ' one the DB field holds.
         DB.ActiveConnection = Conn
 
+        Try
         For Each tbl As Object In DB.Tables
 
             ' ADOX reports views and system tables with other Type strings, so only user tables
@@ -827,6 +828,9 @@ Partial Public Class DBVersionUp
             End If
 
         Next
+        Finally
+            DB.ActiveConnection.Close()
+        End Try
 
         ' Releases the catalog reference once all keys have been handled.
         DB = Nothing
