@@ -157,8 +157,7 @@ Partial Public Class DBVersionUp
             End Using
         Catch ex As Exception
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.DEBUG_LOG, CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            ' A read failure yields this value, so the loop only finds a block if the script
-            ' has a block marked with this version.
+            ' A read failure yields this value, which the caller treats as an error.
             result = "999.999.999"
 
         End Try
@@ -193,6 +192,10 @@ Partial Public Class DBVersionUp
 
             ''現在DBバージョンを取得する
             NowDBVersion = GetNowDBVersionString()
+            If NowDBVersion = "999.999.999" Then
+                ErrMessage = ErrMessage & "DB version could not be read."
+                Return False
+            End If
             PrevDBVersion = NowDBVersion
 
             Dim SearchStartString As String = ""
@@ -224,6 +227,10 @@ Partial Public Class DBVersionUp
 
                 ' ''次のバージョンのDB
                 NowDBVersion = GetNowDBVersionString()
+                If NowDBVersion = "999.999.999" Then
+                    ErrMessage = ErrMessage & "DB version could not be read."
+                    Return False
+                End If
                 ' The loop stops when a block leaves the stored version unchanged, so each
                 ' block must update the version record itself. Without that it would stop
                 ' after one block instead of rerunning it.
@@ -271,6 +278,9 @@ Partial Public Class DBVersionUp
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.DEBUG_LOG, CLASS_NAME, EventLogEntryType.Error, ex.Message)
             ErrMessage = ErrMessage & "Error occurred when update DB version(" & NowDBVersion & ")" & vbCrLf
             ErrMessage = ErrMessage & "----    Error details    ----" & vbCrLf & ex.Message & vbCrLf
+            Comm.Dispose()
+            Conn.Close()
+            Conn.Dispose()
             Return False
         End Try
         Dim OneStmt() As String = Split(SQLCommands, "/*SQL Split*/")
@@ -297,15 +307,19 @@ Partial Public Class DBVersionUp
         ' On the first failure, every earlier statement in the block is rolled back. The
         ' stored version then stays the same, so the same block is tried again on the next
         ' start.
-        If result = False Then
-            Trans.Rollback()
-            RetBoolean = False
-        Else
-            Trans.Commit()
-            RetBoolean = True
-        End If
-        Conn.Close()
-        Conn.Dispose()
+        Try
+            If result = False Then
+                Trans.Rollback()
+                RetBoolean = False
+            Else
+                Trans.Commit()
+                RetBoolean = True
+            End If
+        Finally
+            Comm.Dispose()
+            Conn.Close()
+            Conn.Dispose()
+        End Try
         Return RetBoolean
 
     End Function
