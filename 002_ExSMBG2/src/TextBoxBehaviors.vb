@@ -76,6 +76,9 @@ Public Class TextBoxBehaviors
         Try
             ' This runs before the typed character is added, so it checks the existing text;
             ' non-numeric content is cleared, and empty text is cleared again harmlessly.
+            If TextCheck.isTxtNumeric(e.Text) = False Then
+                e.Handled = True
+            End If
             If TextCheck.isTxtNumeric(txt.Text) = False Then
                 txt.Text = ""
             End If
@@ -94,7 +97,7 @@ Public Class TextBoxBehaviors
 
         ' Only top-row and numpad digits, Delete, Backspace and Tab pass; arrows, Enter and all
         ' other keys are marked handled and ignored.
-        If (Key.D0 <= e.Key And e.Key <= Key.D9) Or (Key.NumPad0 <= e.Key And e.Key <= Key.NumPad9) Or
+        If (Key.D0 <= e.Key And e.Key <= Key.D9 And (Keyboard.Modifiers And ModifierKeys.Shift) = 0) Or (Key.NumPad0 <= e.Key And e.Key <= Key.NumPad9) Or
             Key.Delete = e.Key Or Key.Back = e.Key Or Key.Tab = e.Key Then
             e.Handled = False
         Else
