@@ -62,11 +62,10 @@ Public Class ClearData
             Dim nCount As Integer = 0
 
             HeaderStr = GetHeaderStr()
-            ' With no header, only the running flag is cleared. _ErrFlg keeps whatever value it
-            ' already had.
+            ' With no header the clear ends in error, as a download does.
             If HeaderStr = "" Then
                 'ヘッダー取得出来ないので終了
-                _ExecFlg = 0
+                _ErrFlg = -1
                 _ExecFlg = 0
                 Exit Sub
             End If
@@ -114,7 +113,13 @@ Public Class ClearData
         reciveStr = ""
         bBuffer = Nothing
         result = Send("COMMAND")
+        If Not result Then
+            Throw New Exception("Failed to send the command to the meter.")
+        End If
         reciveStr = Read(bBuffer)
+        If reciveStr.IndexOf("NAK") <> -1 Then
+            Throw New Exception("The meter refused the command.")
+        End If
 
     End Sub
 
@@ -122,7 +127,13 @@ Public Class ClearData
         reciveStr = ""
         bBuffer = Nothing
         result = Send("W101|")
+        If Not result Then
+            Throw New Exception("Failed to send the clear request to the meter.")
+        End If
         reciveStr = Read(bBuffer)
+        If reciveStr.IndexOf("NAK") <> -1 Then
+            Throw New Exception("The meter refused the clear request.")
+        End If
     End Sub
 
 
