@@ -124,8 +124,8 @@ Public Class XML
         ' because RemoveChild shrinks ChildNodes under the running index. Nothing is caught here,
         ' so a missing section throws.
         For index As Integer = 0 To xmlNode.ChildNodes.Count - 1 Step 1
-            Dim xmlElementAdd As XmlElement = xmlNode.ChildNodes(index)
-            If xmlElementAdd.GetAttribute("Key") = key Then
+            Dim xmlElementAdd As XmlElement = TryCast(xmlNode.ChildNodes(index), XmlElement)
+            If xmlElementAdd IsNot Nothing AndAlso xmlElementAdd.GetAttribute("Key") = key Then
                 xmlNode.RemoveChild(xmlElementAdd)
                 Exit For
             End If
