@@ -50,7 +50,7 @@ Public Class DataReciver
             Return _isPatientSelected
         End Get
         Set(ByVal value As Boolean)
-            _isPatientSelected = False
+            _isPatientSelected = value
         End Set
     End Property
 
