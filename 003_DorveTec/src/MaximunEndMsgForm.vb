@@ -43,7 +43,9 @@ Public Class MaximunEndMsgForm
     Private Sub SetImage()
         Try
             If IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & IMAGE_FILE_NAME) Then
-                PicImg.Image = Image.FromFile(AppDomain.CurrentDomain.BaseDirectory & IMAGE_FILE_NAME)
+                Using img As Image = Image.FromFile(AppDomain.CurrentDomain.BaseDirectory & IMAGE_FILE_NAME)
+                    PicImg.Image = New Bitmap(img)
+                End Using
             End If
 
         Catch ex As Exception
@@ -80,6 +82,12 @@ Public Class MaximunEndMsgForm
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Me.Close()
+    End Sub
+
+    Private Sub MaximunEndMsgForm_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If PicImg.Image IsNot Nothing Then
+            PicImg.Image.Dispose()
+        End If
     End Sub
 
 End Class
