@@ -76,9 +76,11 @@ Public Class MyBitmap
 
     Private Function SaveGIFWithNewColorTable(ByVal image As Image, ByVal filename As String, ByVal nColors As Integer, ByVal fTransparent As Boolean) As Boolean
 
+        Dim destBitmap As Bitmap = Nothing
+        Dim tmpBitmap As Bitmap = Nothing
+        Dim dataDest As BitmapData = Nothing
         Try
             Dim nWidth, nHeight As Integer
-            Dim destBitmap As Bitmap
             Dim palette As ColorPalette
 
             'Limit colors to between 2 and 256
@@ -136,7 +138,7 @@ Public Class MyBitmap
                 If nColor = 0 And fTransparent Then nAlpha = 0
 
                 'Palletize the colortable
-                palette.Entries(nColor) = Color.FromArgb(nAlpha, newR, newG, newB)
+                palette.Entries(nColor) = Color.FromArgb(nAlpha, Math.Min(255.0, Math.Max(0.0, newR)), Math.Min(255.0, Math.Max(0.0, newG)), Math.Min(255.0, Math.Max(0.0, newB)))
 
             Next
 
@@ -144,7 +146,7 @@ Public Class MyBitmap
             destBitmap.Palette = palette
 
             'Create working bitmap
-            Dim tmpBitmap As New Bitmap(nWidth, nHeight, PixelFormat.Format32bppArgb)
+            tmpBitmap = New Bitmap(nWidth, nHeight, PixelFormat.Format32bppArgb)
 
             'Create GDI+ object
             Dim g As Graphics = Graphics.FromImage(tmpBitmap)
@@ -160,17 +162,17 @@ Public Class MyBitmap
 
             'LockBits 
             Dim rect As Rectangle = New Rectangle(0, 0, nWidth, nHeight)
-            Dim dataDest As BitmapData = destBitmap.LockBits(rect, ImageLockMode.WriteOnly, PixelFormat.Format8bppIndexed)
+            dataDest = destBitmap.LockBits(rect, ImageLockMode.WriteOnly, PixelFormat.Format8bppIndexed)
             Dim ptrDest As IntPtr = dataDest.Scan0
 
             'Copy image data to binary array
-            Dim iDestPtr As Integer
+            Dim iDestPtr As IntPtr
             If dataDest.Stride > 0 Then
-                iDestPtr = ptrDest.ToInt32()
+                iDestPtr = ptrDest
             Else
                 ' A negative stride means rows are stored bottom-up from Scan0. This points at the
                 ' lowest address so that one contiguous copy covers the whole buffer.
-                iDestPtr = ptrDest.ToInt32() + dataDest.Stride * (nHeight - 1)
+                iDestPtr = New IntPtr(ptrDest.ToInt64() + CLng(dataDest.Stride) * (nHeight - 1))
             End If
             Dim nBitStride As Integer = Math.Abs(dataDest.Stride)
             ' Rows are padded to a multiple of 4 bytes, so width 10 gives stride 12. Padding bytes
@@ -238,7 +240,7 @@ Public Class MyBitmap
             Next
 
             'Copy binary array to destination image buffer
-            Win32API.CopyArrayTo(iDestPtr, bitData, nHeight * nBitStride)
+            Marshal.Copy(bitData, 0, iDestPtr, nHeight * nBitStride)
 
             'Unlock the bitmap bits
             destBitmap.UnlockBits(dataDest)
@@ -256,6 +258,9 @@ Public Class MyBitmap
             Return True
         Catch ex As Exception
             mMessage = ex.Message
+            If dataDest IsNot Nothing Then destBitmap.UnlockBits(dataDest)
+            If tmpBitmap IsNot Nothing Then tmpBitmap.Dispose()
+            If destBitmap IsNot Nothing Then destBitmap.Dispose()
             Return False
         End Try
 
@@ -270,9 +275,8 @@ Public Class MyBitmap
 
         Dim nEp As Integer
         Dim nSp As Integer
-        ' A pixel with alpha of 128 or more has a negative ARGB value, so the first such pixel
-        ' replaces this 0. If no pixel qualifies, nMinRGB keeps -1.
-        Dim nMin As Long = 0
+        ' This is above any Int32, so the first pixel always becomes the minimum.
+        Dim nMin As Long = 9999999999999
         ' This is below any Int32, so the first pixel always becomes the maximum.
         Dim nMax As Long = -9999999999999
         For nInit As Integer = 0 To nMinRGB.Length - 1
