@@ -126,15 +126,19 @@ Public Class MyCommon
                 Exit Sub
             End If
 
-            ' Only files directly in the folder are checked. Any error, such as a locked file,
-            ' silently ends the whole pass.
+            ' Only files directly in the folder are checked. A file that cannot be deleted, such
+            ' as a locked file, is skipped and the pass goes on with the remaining files.
             Dim FileNames As String() = IO.Directory.GetFiles(strFolder)
 
             For Count As Integer = FileNames.Length - 1 To 0 Step -1
 
                 If (DateDiff(DateInterval.Day, _
                              IO.File.GetCreationTime(FileNames(Count)), Now) > nDelDay) Then
-                    IO.File.Delete(FileNames(Count))
+                    Try
+                        IO.File.Delete(FileNames(Count))
+                    Catch exDel As Exception
+
+                    End Try
                 End If
 
             Next
@@ -165,6 +169,7 @@ Public Class MyCommon
         ' The layout width is twice nWidth, so a measured width above nWidth can still be reported
         ' and compared.
         Dim size As SizeF = g.MeasureString(strLine, f, CInt(nWidth * 2), sf)
+        sf.Dispose()
 
         If size.Width <= nWidth Then
             Return strLine
@@ -173,6 +178,10 @@ Public Class MyCommon
         ' The part that fits becomes one line. The rest is wrapped again recursively and joined
         ' with vbCrLf.
         Dim sTmpLine As String = AdjustImageString2(strLine, g, f, nWidth)
+        If sTmpLine.Length = 0 Then
+            sTmpLine = System.Globalization.StringInfo.GetNextTextElement(strLine)
+            If sTmpLine.Length = strLine.Length Then Return strLine
+        End If
         strLine = strLine.Substring(sTmpLine.Length)
         Dim sTmpLine2 As String = AdjustImageString(strLine, g, f, nWidth)
         Return sTmpLine & vbCrLf & sTmpLine2
@@ -202,11 +211,13 @@ Public Class MyCommon
             Dim size As SizeF = g.MeasureString(strLine.Substring(0, i + 1), f, CInt(nWidth * 2), sf)
 
             If size.Width > nWidth Then
+                sf.Dispose()
                 Return strLine.Substring(0, i)
             End If
 
         Next
 
+        sf.Dispose()
         Return strLine
 
     End Function
