@@ -89,15 +89,21 @@ Public Class NameImageCreater
 
         bmImgSample = New Bitmap(ImgWidth, ImgHeight, Imaging.PixelFormat.Format24bppRgb)
 
-        Dim gr = Graphics.FromImage(bmImgSample)
+        Dim gr As Graphics = Nothing
+        Dim fnt As Font = Nothing
+        Dim BackGroundBrush As SolidBrush = Nothing
+        Dim _sf As StringFormat = Nothing
+        Try
+
+        gr = Graphics.FromImage(bmImgSample)
 
         ' NAME_IMAGE_FONT_STYLE holds the FontStyle flags as a number, e.g. "3" is Bold plus
         ' Italic.
-        Dim fnt As New Font(FontName, FontSize, CType(CInt(FontStyle), System.Drawing.FontStyle))
+        fnt = New Font(FontName, FontSize, CType(CInt(FontStyle), System.Drawing.FontStyle))
         ' This brush paints the text, so it takes FontColor; the background is filled with
         ' _BackColor.
-        Dim BackGroundBrush As New SolidBrush(ColorTranslator.FromHtml(FontColor))
-        Dim _sf As New StringFormat
+        BackGroundBrush = New SolidBrush(ColorTranslator.FromHtml(FontColor))
+        _sf = New StringFormat
 
         Dim _Size As SizeF
         Dim _yAlign As Single = 0
@@ -198,22 +204,31 @@ Public Class NameImageCreater
 
         ' Repaints a one-pixel frame in the background colour, erasing glyph pixels that reached
         ' the edge. Rectangles reaching past the bitmap are clipped.
-        gr.FillRectangle(New SolidBrush(Color), New Rectangle(0, 0, bmImgSample.Width, yGap))
-        gr.FillRectangle(New SolidBrush(Color), New Rectangle(0, 0, LeftGap, bmImgSample.Height))
-        gr.FillRectangle(New SolidBrush(Color), New Rectangle(bmImgSample.Width - RightGap, 0, bmImgSample.Width, bmImgSample.Height))
-        gr.FillRectangle(New SolidBrush(Color), New Rectangle(0, bmImgSample.Height - xGap, bmImgSample.Width, bmImgSample.Height))
+        Using FrameBrush As New SolidBrush(Color)
+            gr.FillRectangle(FrameBrush, New Rectangle(0, 0, bmImgSample.Width, yGap))
+            gr.FillRectangle(FrameBrush, New Rectangle(0, 0, LeftGap, bmImgSample.Height))
+            gr.FillRectangle(FrameBrush, New Rectangle(bmImgSample.Width - RightGap, 0, bmImgSample.Width, bmImgSample.Height))
+            gr.FillRectangle(FrameBrush, New Rectangle(0, bmImgSample.Height - xGap, bmImgSample.Width, bmImgSample.Height))
+        End Using
 
         gr.Dispose()
 
-        ' The name starts with yyyyMMdd, which ImageClear reads back; two images made in the same
-        ' second get the same path.
-        PictureFilePath = AppDomain.CurrentDomain.BaseDirectory & Now.ToString("yyyyMMddHHmmss") & ProcessPingName
+        ' The name starts with yyyyMMdd, which ImageClear reads back; a GUID keeps two images
+        ' made in the same second apart.
+        PictureFilePath = AppDomain.CurrentDomain.BaseDirectory & Now.ToString("yyyyMMddHHmmss") & "_" & Guid.NewGuid().ToString("N") & ProcessPingName
         bmImgSample.Save(PictureFilePath, System.Drawing.Imaging.ImageFormat.Png)
 
         bmImgSample.Dispose()
         bmImgSample = Nothing
 
         Return PictureFilePath
+        Finally
+            If _sf IsNot Nothing Then _sf.Dispose()
+            If BackGroundBrush IsNot Nothing Then BackGroundBrush.Dispose()
+            If fnt IsNot Nothing Then fnt.Dispose()
+            If gr IsNot Nothing Then gr.Dispose()
+            If bmImgSample IsNot Nothing Then bmImgSample.Dispose()
+        End Try
 
     End Function
 
