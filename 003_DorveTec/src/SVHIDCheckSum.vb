@@ -30,7 +30,7 @@ Public Class SVHIDCheckSum
         If mInitFlg = False Then
             I = 1
             Do
-                nbyte = 255 * I
+                nbyte = (I - 1) * 256
                 Code = 0
                 J = 0
                 Do
@@ -61,7 +61,7 @@ Public Class SVHIDCheckSum
         Dim nTmp2 As Integer
         Dim strTmp As String
 
-        nCRC = 0
+        nCRC = nStartValue
         nTmp1 = 0
         nTmp2 = 0
 
