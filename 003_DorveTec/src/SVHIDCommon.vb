@@ -151,6 +151,14 @@ Public Class SVHIDCommon
                 Next
         End Select
 
+        ' The data fills a report that has no command text (SendBinary). Callers of a command
+        ' pass the command's own bytes as data, so they are not appended a second time.
+        If strCmd = "" Then
+            For i As Integer = 0 To nDataLength - 1
+                bBuffer(i) = bData(i)
+            Next
+        End If
+
         Return bBuffer
     End Function
 
