@@ -340,15 +340,17 @@ Public Class clsImageMng
 
             Dim strExt As String = LCase(strPath.Substring(strPath.LastIndexOf(".") + 1))
             Dim stream As FileStream = File.OpenRead(strPath)
+            Try
+                Dim bmpImage As Bitmap = DirectCast(Bitmap.FromStream(stream), Bitmap)
 
-            Dim bmpImage As Bitmap = DirectCast(Bitmap.FromStream(stream), Bitmap)
-            stream.Close()
-
-            Dim g As Graphics = Graphics.FromImage(mBmp16Bit)
-            g.InterpolationMode = InterpolationMode.HighQualityBicubic
-            g.DrawImage(bmpImage, 0, 0, 176, IMG_HEIGHT_16Bit)
-            bmpImage.Dispose()
-            g.Dispose()
+                Dim g As Graphics = Graphics.FromImage(mBmp16Bit)
+                g.InterpolationMode = InterpolationMode.HighQualityBicubic
+                g.DrawImage(bmpImage, 0, 0, 176, IMG_HEIGHT_16Bit)
+                bmpImage.Dispose()
+                g.Dispose()
+            Finally
+                stream.Close()
+            End Try
 
         End If
 
@@ -397,15 +399,17 @@ Public Class clsImageMng
 
             strExt = LCase(strSourcePath.Substring(strSourcePath.LastIndexOf(".") + 1))
             Dim stream As FileStream = File.OpenRead(strSourcePath)
+            Try
+                Dim bmpImage As Bitmap = DirectCast(Bitmap.FromStream(stream), Bitmap)
 
-            Dim bmpImage As Bitmap = DirectCast(Bitmap.FromStream(stream), Bitmap)
-            stream.Close()
-
-            Dim g As Graphics = Graphics.FromImage(mBmp4Bit)
-            g.InterpolationMode = InterpolationMode.HighQualityBicubic
-            g.DrawImage(bmpImage, 0, 0, 176, 64)
-            bmpImage.Dispose()
-            g.Dispose()
+                Dim g As Graphics = Graphics.FromImage(mBmp4Bit)
+                g.InterpolationMode = InterpolationMode.HighQualityBicubic
+                g.DrawImage(bmpImage, 0, 0, 176, 64)
+                bmpImage.Dispose()
+                g.Dispose()
+            Finally
+                stream.Close()
+            End Try
 
         End If
 
