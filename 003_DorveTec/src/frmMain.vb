@@ -508,6 +508,7 @@ Public Class frmMain
 
         Dim myDb As Common.DBCommon = Nothing
         myDb = ConnectDb()
+        Try
         lstLog.Items.Clear()
         BaseProcess.SetProcessCount(0)
         OpenMsgForm(25)
@@ -564,6 +565,7 @@ Public Class frmMain
 
         CloseMsgForm()
         ReleaseDb(myDb)
+        myDb = Nothing
         MessageBox.Show("Import of settings is completed. Disconnect the cable.", _
                        "Message ", _
                        MessageBoxButtons.OK, MessageBoxIcon.Information, _
@@ -574,12 +576,16 @@ Public Class frmMain
         ' Unlike the other paths, success leaves the mode at ReadSetting, so every later meter
         ' connection reads settings again until a new command changes the mode.
         _commMode = modeType.ReadSetting
+        Finally
+            ReleaseDb(myDb)
+        End Try
 
     End Sub
 
     Private Sub StartWriteSetting()
 
         Dim myDb As Common.DBCommon = ConnectDb
+        Try
         BaseProcess.SetProcessCount(0)
         OpenWriteMsgForm(25)
         Dim SettingWriter As New SettingWriter(Me, mSVHID)
@@ -649,12 +655,16 @@ Public Class frmMain
         addLog("Socket", "CommManに'" & SOCKET_RES_WRITE_SETTING & "'を送信")
         CloseWriteMsgForm()
         ReleaseDb(myDb)
+        myDb = Nothing
         MessageBox.Show("Export is completed. Disconnect the cable. Receive the current settings to set new ones. ", _
                         "Message", _
                         MessageBoxButtons.OK, MessageBoxIcon.Information, _
                         MessageBoxDefaultButton.Button1, _
                         MessageBoxOptions.DefaultDesktopOnly)
         _commMode = modeType.dataRecive
+        Finally
+            ReleaseDb(myDb)
+        End Try
     End Sub
 
     Private Sub StartDataClear()
@@ -884,7 +894,7 @@ Public Class frmMain
                 ' Runs on the socket callback thread; EndProcess marshals the Close itself.
                 EndProcess()
             Case Else
-                addLog("Socket", strMode + "は未対応コマンド!!")
+                lstLog.BeginInvoke(Sub() addLog("Socket", strMode + "は未対応コマンド!!"))
         End Select
 
     End Sub
@@ -1262,6 +1272,7 @@ Public Class frmMain
                 mMaximunEndMsgForm.lblMessage.Text = strMsg
             End If
             mMaximunEndMsgForm.ShowDialog()
+            mMaximunEndMsgForm.Dispose()
             mMaximunEndMsgForm = Nothing
         Else
             Dim mEndMessageForm As New EndMessageForm
@@ -1319,7 +1330,10 @@ Public Class frmMain
             ' Set before Close so FormClosing exits the process instead of hiding to the tray.
             isEndByContextMenu = True
             If Not (IsNothing(client)) Then
-                client.Disconnect(False)
+                Try
+                    client.Disconnect(False)
+                Catch ex As Exception
+                End Try
                 client.Close()
             End If
             mSVHID = Nothing
