@@ -473,6 +473,7 @@ Public Class PatientRegistModel
                     infCm.LoadByTemId(System.Environment.MachineName)
                     Dim cm As New DBCommonKarte()
                     cm.Connect(infCm.GetRecord)
+                    Try
 
                     Using knj As New DataKartePatientDao(cm, infCm.GetRecord.KnjTblName)
                         knj.LoadByPatientId(_PatientId)
@@ -484,7 +485,9 @@ Public Class PatientRegistModel
                             PatientRec.RoomNo = knj.GetRecord(0).RoomNo
                         End If
                     End Using
+                    Finally
                     cm.Disconnect()
+                    End Try
                 End Using
 
             End If
@@ -513,6 +516,7 @@ Public Class PatientRegistModel
             ConfigRec.DispYoubiGr1 = "1111100"
             ConfigRec.DispYoubiGr2 = "0000011"
             Dim Master As DataMasterDao.DataMaster = MasterDao.GetRecord(0)
+            MasterDao.Dispose()
 
             ConfigRec.NormalMax1 = Master.NormalMax1
             ' All three normal ranges start from the first master range. The ultra minimums keep
@@ -554,6 +558,7 @@ Public Class PatientRegistModel
             TimeZoneRec.PatientID = _PatientId
 
             Dim Master As DataMasterDao.DataMaster = MasterDao.GetRecord(0)
+            MasterDao.Dispose()
             ' Zones 01 to 06 alternate the TzTime1 and TzTime2 series for indexes 0 to 2. Zones 07
             ' and 08 take only TzTime1, for indexes 3 and 4.
             TimeZoneRec.Zone01 = Master.TzTime1_0
