@@ -173,9 +173,9 @@ Public Class DBCommon
 
         DBKind = XML.GetValueBySettingConfig("dataSources", "DBKind")
 
-        ' This comparison is case-sensitive, unlike the one in ConnectAndCheck. Any other value is
+        ' This comparison ignores case, like the one in ConnectAndCheck. Any other value is
         ' treated as Access and checked as a file.
-        If DBKind = "SQLServer" Then
+        If String.Equals(DBKind, "SQLServer", StringComparison.OrdinalIgnoreCase) Then
             '  SQlServerの場合はOK
             Return True
         End If
