@@ -328,9 +328,9 @@ Public Class DataOrderUnRegistDao
         Return (dt.Rows.Count > 0)
     End Function
     ''' <summary>
-    ''' Upserts each record by its six key columns inside one transaction. An exception from isExist
-    ''' or update rolls back every record in the list. Insert catches its own exceptions and stores
-    ''' the message in ErrMessage, so those do not reach this Catch.
+    ''' Upserts each record by its six key columns inside one transaction. An exception from isExist,
+    ''' update or Insert rolls back every record in the list. Insert stores the message in
+    ''' ErrMessage and then passes its exception on to this Catch.
     ''' </summary>
     Public Function Regist(ByVal prmList As List(Of Record)) As Boolean
 
@@ -425,6 +425,7 @@ Public Class DataOrderUnRegistDao
         Catch ex As Exception
             '例外が発生した時の処理
             ErrMessage = ex.Message
+            Throw
         End Try
     End Sub
 
