@@ -437,6 +437,7 @@ Public Class XML
                 sw.WriteLine("  </csv>")
                 sw.WriteLine("</configuration>")
             End Using
+            rtn = True
 
         End If
 
