@@ -34,7 +34,7 @@ Public Class CsvExport
     ''' Integer.Parse throws here if ID_MAX_LENGTH is not a whole number.
     ''' </summary>
     Public Function SettingRead(ByVal prmIsBgm As Boolean) As Boolean
-        Dim rtn As Boolean = False
+        Dim rtn As Boolean = True
 
         If prmIsBgm = True Then
             _TargetData = SQL.GetHinkaiData(_PatientId, _StDateTime, _EdDateTime, _Glucose)
@@ -154,8 +154,8 @@ Public Class CsvExport
         If prmIsBgm Then
             rtnStr = id & "_" & _StDateTime & "00.csv"
         Else
-            ' "hh" is the 12-hour clock with no AM/PM marker.
-            rtnStr = id & "_" & DateAndTime.Now.ToString("yyyyMMddhhmmss") & ".csv"
+            ' "HH" is the 24-hour clock.
+            rtnStr = id & "_" & DateAndTime.Now.ToString("yyyyMMddHHmmss") & ".csv"
         End If
 
         Return rtnStr
