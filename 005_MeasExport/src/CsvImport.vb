@@ -119,7 +119,7 @@ Public Class CsvImport
         End If
 
         '文字列整形
-        logFileName = _RESULT_LOG_FILE & "_" & _PatientId & "_" & _ImportDateTime.ToString("yyyyMMddhhmmss") & ".log"
+        logFileName = _RESULT_LOG_FILE & "_" & _PatientId & "_" & _ImportDateTime.ToString("yyyyMMddHHmmss") & ".log"
 
         _resultFilePath = logFolder & "\" & logFileName
 
@@ -234,7 +234,7 @@ Public Class CsvImport
     Private Function GetFileName() As String
         Dim rtnStr As String = ""
 
-        rtnStr = _PatientId & "_" & _ImportDateTime.ToString("yyyyMMddhhmmss") & ".csv"
+        rtnStr = _PatientId & "_" & _ImportDateTime.ToString("yyyyMMddHHmmss") & ".csv"
 
         Return rtnStr
 
@@ -254,10 +254,13 @@ Public Class CsvImport
 
             'データの読み込み
             oneRowText = ReadReader.ReadLine()
-            ' ReadLine gives Nothing at end of file, and in VB Nothing equals "", so both end the
-            ' loop. Lines after the first empty line are neither registered nor logged, yet Import
-            ' still deletes the file.
-            While oneRowText <> ""
+            ' ReadLine gives Nothing at end of file, which ends the loop. Empty lines are skipped
+            ' and the rows after them are still read.
+            While oneRowText IsNot Nothing
+                If oneRowText = "" Then
+                    oneRowText = ReadReader.ReadLine()
+                    Continue While
+                End If
                 ' Commas are split with no quote handling. A header line fails the date check and
                 ' is counted as an error row.
                 Dim Texts() As String = Split(oneRowText, ",")
