@@ -28,6 +28,7 @@ Public Class AppStart
             Application.Run(New FrmMain())
 
 		Catch ex As Exception
+			System.Windows.Forms.MessageBox.Show(ex.ToString(), SOURCE_NAME, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
 			Application.Exit()
 		End Try
 	End Sub
