@@ -463,7 +463,7 @@ Public Class EditPicture
 
         Dim rng As Rectangle = New Rectangle(x, y, width, height)
 
-        Dim bmp As New Bitmap(New Bitmap(PictureBox1.Image))
+        Dim bmp As New Bitmap(PictureBox1.Image)
         ' PictureBoxのサイズに変更したサムネイルを表示する
 
         ' 変換後描画先画像
@@ -474,6 +474,8 @@ Public Class EditPicture
         Dim canvas As Graphics = Graphics.FromImage(picSaveDummy.Image)
         canvas.Clear(PnlImgEditBackColor.BackColor)
         canvas.DrawImage(bmp, 0, 0, rng, GraphicsUnit.Pixel)
+        bmp.Dispose()
+        canvas.Dispose()
 
         ' リサイズ用
         Dim Rect As Rectangle
@@ -482,7 +484,7 @@ Public Class EditPicture
         Rect = New Rectangle(ofsx, ofsy, PicDispArea.Width, PicDispArea.Height)
 
         ' サムネイル作成
-        Dim bmp2 As Bitmap = New Bitmap(New Bitmap(picSaveDummy.Image), tmw, tmh)
+        Dim bmp2 As Bitmap = New Bitmap(picSaveDummy.Image, tmw, tmh)
         ' PictureBoxのサイズに変更したサムネイルを表示する
         picSaveimg2.Image = New Bitmap(PicDispArea.Width, PicDispArea.Height)
 
@@ -511,6 +513,7 @@ Public Class EditPicture
         picSaveImg.Image = Nothing
         picSaveimg2.Image = Nothing
         picSaveDummy.Image = Nothing
+        EditPicEnabled(False)
         SetEditmode(EditMode.Free)
     End Sub
     Private Sub SetEditmode(ByVal prmMode As EditMode)
@@ -553,6 +556,7 @@ Public Class EditPicture
         canvas.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         canvas.DrawImage(sImg, 0, 0, dImg.Width, dImg.Height)
         ' The old image is disposed only after it has been drawn into dImg.
+        If picSaveImg.Image Is sImg Then picSaveImg.Image = dImg
         sImg.Dispose()
         canvas.Dispose()
         PictureBox1.Image = dImg
@@ -572,6 +576,7 @@ Public Class EditPicture
         canvas.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         canvas.DrawImage(sImg, 0, 0, dImg.Width, dImg.Height)
 
+        If picSaveImg.Image Is sImg Then picSaveImg.Image = dImg
         sImg.Dispose()
         canvas.Dispose()
         PictureBox1.Image = dImg
@@ -675,7 +680,7 @@ Public Class EditPicture
             ' The output name is the source name up to its last '.', lowercased, e.g. Dial.JPG
             ' becomes dial.png. Sources that differ only in case or extension write to the same
             ' PNG and overwrite it.
-            Dim filenamewoe As String = LCase(filename.Substring(0, filename.LastIndexOf(".")))
+            Dim filenamewoe As String = LCase(Path.GetFileNameWithoutExtension(filename))
             Dim rect As Rectangle = picSaveImg.ClientRectangle
             '描画先とするImageオブジェクトを作成する
             Dim canvas As New Bitmap(PicDispArea.Width, PicDispArea.Height)
@@ -778,15 +783,14 @@ Public Class EditPicture
         ' is swallowed, so the preview just shows no text.
         Try
 
-            Dim fnt As New System.Drawing.Font(txtMessageSet.Font.Name, txtMessageSet.Font.Size, txtMessageSet.Font.Style)
+            Using fnt As New System.Drawing.Font(txtMessageSet.Font.Name, txtMessageSet.Font.Size, txtMessageSet.Font.Style), fntBrush As System.Drawing.Brush = New SolidBrush(PnlImgEditFontColor.BackColor)
             Dim msg As String = txtMessageSet.Text
-            Dim fntBrush As System.Drawing.Brush = New SolidBrush(PnlImgEditFontColor.BackColor)
             '表示メッセージがある場合
 
             If msg.Equals("") = False Then
 
                 '書式設定
-                Dim FMT As New StringFormat
+                Using FMT As New StringFormat
                 FMT.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
                 Dim g As Graphics = e.Graphics
 
@@ -869,7 +873,9 @@ Public Class EditPicture
                                       fntBrush, fntX + FontX, fntY + FontY)
 
                 FontBackBrash.Dispose()
+                End Using
             End If
+            End Using
         Catch ex As Exception
         End Try
 
@@ -877,15 +883,14 @@ Public Class EditPicture
 
     Private Sub picSaveImg2_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles picSaveimg2.Paint
         Try
-            Dim fnt As System.Drawing.Font = New System.Drawing.Font(txtMessageSet.Font.Name, txtMessageSet.Font.Size, txtMessageSet.Font.Style)
+            Using fnt As System.Drawing.Font = New System.Drawing.Font(txtMessageSet.Font.Name, txtMessageSet.Font.Size, txtMessageSet.Font.Style), fntBrush As System.Drawing.Brush = New SolidBrush(PnlImgEditFontColor.BackColor)
             Dim msg As String = txtMessageSet.Text
-            Dim fntBrush As System.Drawing.Brush = New SolidBrush(PnlImgEditFontColor.BackColor)
             '表示メッセージがある場合
 
             If msg.Equals("") = False Then
 
                 '書式設定
-                Dim FMT As New StringFormat
+                Using FMT As New StringFormat
                 FMT.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
                 Dim g As Graphics = e.Graphics
 
@@ -963,7 +968,9 @@ Public Class EditPicture
 
 
                 FontBackBrash.Dispose()
+                End Using
             End If
+            End Using
         Catch ex As Exception
         End Try
 
@@ -1112,7 +1119,7 @@ Public Class EditPicture
         '新しいColorDialogのインスタンスを作成する
         Dim cdlg As New ColorDialog()
         '初期選択色を設定する
-        cdlg.Color = PnlImgEditFontColor.BackColor
+        cdlg.Color = PnlImgEditBackColor.BackColor
 
         'ユーザー定義の色を表示可能にする
         'デフォルトでTrueなので必要はない
@@ -1152,7 +1159,7 @@ Public Class EditPicture
         '新しいColorDialogのインスタンスを作成する
         Dim cdlg As New ColorDialog()
         '初期選択色を設定する
-        cdlg.Color = PnlImgEditFontColor.BackColor
+        cdlg.Color = PnlImgEditFontBackColor.BackColor
 
         'ユーザー定義の色を表示可能にする
         'デフォルトでTrueなので必要はない
