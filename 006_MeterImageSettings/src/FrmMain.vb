@@ -292,17 +292,20 @@ Public Class FrmMain
                 pic16BitName = LCase(Path.GetFileName(strPath))
                 newpath = LCase(pic16BitName.Substring(0, pic16BitName.LastIndexOf(".")))
 
-                ' The stream is closed right away, so the source file stays free to be
-                ' replaced or deleted, for example by Btn16BitPicDef_Click.
+                ' The stream is closed as soon as the image is drawn, so the source file stays
+                ' free to be replaced or deleted, for example by Btn16BitPicDef_Click.
                 fis = File.OpenRead(strPath)
-                bmp = Bitmap.FromStream(fis)
-                fis.Close()
-                g = Graphics.FromImage(mBmp16Bit)
-                'スムージング　補間補正
-                g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
-                g.DrawImage(bmp, 0, 0, Pic16Bit.Width, Pic16Bit.Height)
-                bmp.Dispose()
-                g.Dispose()
+                Try
+                    bmp = Bitmap.FromStream(fis)
+                    g = Graphics.FromImage(mBmp16Bit)
+                    'スムージング　補間補正
+                    g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
+                    g.DrawImage(bmp, 0, 0, Pic16Bit.Width, Pic16Bit.Height)
+                    bmp.Dispose()
+                    g.Dispose()
+                Finally
+                    fis.Close()
+                End Try
                 Pic16Bit.Image = mBmp16Bit
 
                 ' The copy keeps the lower-cased original name inside the work folder. If a
@@ -322,6 +325,13 @@ Public Class FrmMain
             End If
 
         Catch ex As Exception
+            Pic16Bit.Image = Nothing
+            If Not IsNothing(mBmp16Bit) Then
+                mBmp16Bit.Dispose()
+                mBmp16Bit = Nothing
+            End If
+            mImgPath16Bit = ""
+            Chk16BitEntry.Checked = False
             Msg = "[M-21]カスタム画面ファイルの読み込みに失敗しました。" & vbCrLf & ex.Message
             MsgBox(Msg, MsgBoxStyle.Critical, "エラー")
         End Try
@@ -412,7 +422,7 @@ Public Class FrmMain
                 ' Colour picking is off in this dialog, so the text colour stays the one shown
                 ' on the colour panel.
                 Txt4BitFont.ForeColor = Pnl4BitFontColor.BackColor
-                Txt4BitFont.Text = fd.Font.Name & "," & fd.Font.Size & "pt," & GetFontStyleName(fd.Font.Style) & String.Format("#{0:X2}{1:X2}{2:X2}", Pnl4BitFontColor.BackColor.R, Pnl4BitFontColor.BackColor.G, Pnl4BitFontColor.BackColor.B)
+                Txt4BitFont.Text = fd.Font.Name & "," & fd.Font.Size & "pt," & GetFontStyleName(fd.Font.Style) & "," & String.Format("#{0:X2}{1:X2}{2:X2}", Pnl4BitFontColor.BackColor.R, Pnl4BitFontColor.BackColor.G, Pnl4BitFontColor.BackColor.B)
                 If (fd.Color.R And &HC0) = &HC0 And (fd.Color.G And &HC0) = &HC0 And (fd.Color.B And &HC0) = &HC0 Then
                     Txt4BitFont.BackColor = Color.Black
                 Else
@@ -429,14 +439,14 @@ Public Class FrmMain
         Dim CD As ColorDialog
 
         CD = New ColorDialog
-        CD.Color = Pnl4BitBackColor.BackColor   '初期選択する色
+        CD.Color = Pnl4BitFontColor.BackColor   '初期選択する色
         CD.AllowFullOpen = True
         CD.SolidColorOnly = False
         CD.CustomColors = {51, 102, 153, 204, 13056, 13107, 13158, 13209, 13260, 26112, 26163, 26214, 26265, 26316, 39168, 39219}
         If CD.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             Pnl4BitFontColor.BackColor = CD.Color
             Txt4BitFont.ForeColor = Pnl4BitFontColor.BackColor
-            Txt4BitFont.Text = Txt4BitFont.Font.Name & "," & Txt4BitFont.Font.Size & "pt," & GetFontStyleName(Txt4BitFont.Font.Style) & String.Format("#{0:X2}{1:X2}{2:X2}", Pnl4BitFontColor.BackColor.R, Pnl4BitFontColor.BackColor.G, Pnl4BitFontColor.BackColor.B)
+            Txt4BitFont.Text = Txt4BitFont.Font.Name & "," & Txt4BitFont.Font.Size & "pt," & GetFontStyleName(Txt4BitFont.Font.Style) & "," & String.Format("#{0:X2}{1:X2}{2:X2}", Pnl4BitFontColor.BackColor.R, Pnl4BitFontColor.BackColor.G, Pnl4BitFontColor.BackColor.B)
             If (Txt4BitFont.ForeColor.R And &HC0) = &HC0 And (Txt4BitFont.ForeColor.G And &HC0) = &HC0 And (Txt4BitFont.ForeColor.B And &HC0) = &HC0 Then
                 Txt4BitFont.BackColor = Color.Black
             Else
@@ -758,6 +768,7 @@ Public Class FrmMain
             mDb.CommitTransaction()
         Catch ex As Exception
             mDb.RollbackTransaction()
+            MsgBox("画像データの登録に失敗しました。" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "エラー")
             Return False
         End Try
         Return True
