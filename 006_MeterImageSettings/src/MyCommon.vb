@@ -120,12 +120,16 @@ Public Class MyCommon
                 Dim strfiles() As String = Directory.GetFiles(strFolder)
 
                 ' DateDiff by day counts calendar boundaries crossed, so a file goes only after
-                ' more than nDelDay of them. Any error ends the loop silently and leaves the
-                ' remaining files.
+                ' more than nDelDay of them. A file that cannot be deleted is skipped and the loop
+                ' goes on with the remaining files.
                 For i As Integer = strfiles.Length - 1 To 0 Step -1
                     If DateAndTime.DateDiff(DateInterval.Day, IO.File.GetCreationTime(strfiles(i)), Now) > nDelDay Then
                         '作成日時が指定日数より前になっているファイルを削除
-                        File.Delete(strfiles(i))
+                        Try
+                            File.Delete(strfiles(i))
+                        Catch exDel As Exception
+
+                        End Try
                     End If
                 Next
             End If
@@ -153,6 +157,7 @@ Public Class MyCommon
 
         '判定範囲を広げて１行目を取得する
         Dim sz As SizeF = g.MeasureString(strLine, f, CInt(nWidth * 2), sf)
+        sf.Dispose()
         If sz.Width <= nWidth Then
             Return strLine
         End If
@@ -160,6 +165,12 @@ Public Class MyCommon
         ' The longest fitting prefix becomes one line, and the rest is split again and joined with
         ' new lines.
         rs1 = AdjustImageString2(strLine, g, f, nWidth)
+        If rs1.Length = 0 Then
+            If strLine.Length <= 1 Then
+                Return strLine
+            End If
+            rs1 = strLine.Substring(0, 1)
+        End If
         strLine = strLine.Substring(rs1.Length)
         rs2 = AdjustImageString(strLine, g, f, nWidth)
         Return rs1 & vbNewLine & rs2
@@ -177,10 +188,12 @@ Public Class MyCommon
         For i As Integer = 0 To strLine.Length - 1
             Dim sz2 As SizeF = g.MeasureString(strLine.Substring(0, i + 1), f, CInt(nWidth * 2), sf)
             If sz2.Width > nWidth Then
+                sf.Dispose()
                 Return strLine.Substring(0, i)
             End If
         Next
 
+        sf.Dispose()
         Return strLine
     End Function
 
