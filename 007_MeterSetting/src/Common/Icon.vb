@@ -7,10 +7,10 @@ Public Class Icon
 
         <System.Runtime.InteropServices.DllImport("shell32.dll", EntryPoint:="SHGetFileInfo", CharSet:=System.Runtime.InteropServices.CharSet.Auto)> _
         Public Shared Function SHGetFileInfo(ByVal pszPath As String, _
-                                             ByVal dwFileAttributes As Double, _
-                                             ByRef ppshf As IShellFolder, _
-                                             ByVal cbSizeFileInfo As Double, _
-                                             ByVal uFlags As Double) As Integer
+                                             ByVal dwFileAttributes As Integer, _
+                                             ByVal ppshf As IntPtr, _
+                                             ByVal cbSizeFileInfo As Integer, _
+                                             ByVal uFlags As Integer) As Integer
         End Function
 
     End Class
@@ -108,7 +108,7 @@ Public Class Icon
         ''' </summary>
         <System.Runtime.InteropServices.PreserveSig()> _
         Function CompareIDs(ByVal lParam As IntPtr, ByVal pidl1 As IntPtr, ByVal pidl2 As IntPtr) As Integer
-        Sub CreateViewObject(ByVal hwndOwner As IntPtr, ByRef riid As Guid, ByVal ppvOut As Object)
+        Sub CreateViewObject(ByVal hwndOwner As IntPtr, ByRef riid As Guid, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.IUnknown), System.Runtime.InteropServices.Out()> ByRef ppvOut As Object)
         Sub GetAttributesOf(ByVal cidl As Integer, ByVal apidl As IntPtr, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.U4)> ByRef rgfInOut As Integer)
         Sub GetUIObjectOf(ByVal hwndOwner As IntPtr, ByVal cidl As Integer, ByRef apidl As IntPtr, ByRef riid As Guid, <System.Runtime.InteropServices.Out()> ByVal prgfInOut As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.IUnknown), System.Runtime.InteropServices.Out()> ByRef ppvOut As Object)
         Sub GetDisplayNameOf(ByVal pidl As IntPtr, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.U4)> ByVal uFlags As Integer, ByRef lpName As STRRET_CSTR)
