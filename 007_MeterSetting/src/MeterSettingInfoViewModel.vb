@@ -822,8 +822,12 @@ Public Class MeterSettingInfoViewModel
         End If
         ' Accepts 10 to 120 inclusive. The message in Item states the same range, so keep the two
         ' in step.
-        If _lowLimitValue > Integer.Parse(LowValue) Or _
-            120 < Integer.Parse(LowValue) Then
+        Dim lowNum As Integer
+        If Not Integer.TryParse(LowValue, lowNum) Then
+            Return False
+        End If
+        If _lowLimitValue > lowNum Or _
+            120 < lowNum Then
             Return False
         End If
 
@@ -1023,8 +1027,10 @@ Public Class MeterSettingInfoViewModel
                 .BuzzerVolume = "3"
             End If
 
-            ' SelectedAvg must be set here, because its ItemId is read directly.
-            .AverageDisp = SelectedAvg.ItemId                'PB(4-0)と同じ　
+            ' When no average is selected, AverageDisp keeps the record's value.
+            If SelectedAvg IsNot Nothing Then
+                .AverageDisp = SelectedAvg.ItemId                'PB(4-0)と同じ　
+            End If
             ' This rebuilds the format that SetLowGlucoseSetting reads: the flag character, then
             ' the value padded to three digits. For example, LowValue "70" becomes "070".
             .TargetValLower = common.Text.BooleanToValue(MealtimeOn) & LowValue.PadLeft(3, "0"c)
