@@ -133,9 +133,10 @@ Public Class MeterSettingModel
             _db.CommitTransaction()
 
         Catch ex As Exception
-            ' Not rethrown or shown, so the caller cannot tell a failed update from a successful
+            ' Rethrown after the rollback, so the caller can tell a failed update from a successful
             ' one.
             _db.RollbackTransaction()
+            Throw
         End Try
 
     End Sub
