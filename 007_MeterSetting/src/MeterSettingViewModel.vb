@@ -121,22 +121,21 @@ Public Class MeterSettingViewModel
         EditCheckAlert(MeterInfo.AlarmSetViewModel5, _OriginMeterInfo.AlarmSetViewModel5)
     End Sub
     ''' <summary>
-    ''' Sets IsEdit from this one alarm slot only, overwriting any earlier result. The last
-    ''' check to run decides whether Write is enabled. AlarmOn is compared first and the first
-    ''' difference stops the check.
+    ''' Sets IsEdit to True when this alarm slot differs; otherwise the page fields and the other
+    ''' alarm slots decide IsEdit. AlarmOn is compared first and the first difference stops the check.
     ''' </summary>
     Private Sub EditCheckAlert(upDateAlarmSetVM As AlarmSetViewModel, originAlarmSetVM As AlarmSetViewModel)
 
         If upDateAlarmSetVM.AlarmSetModel.AlarmOn <> originAlarmSetVM.AlarmSetModel.AlarmOn Then IsEdit = True : Exit Sub
-        IsEdit = False
         If upDateAlarmSetVM.AlarmSetModel.AlarmTime <> originAlarmSetVM.AlarmSetModel.AlarmTime Then IsEdit = True : Exit Sub
-        IsEdit = False
+        EditCheckSettingPage1()
 
     End Sub
 
     ''' <summary>
-    ''' The first field that differs sets IsEdit to True and returns. Reaching the end leaves it
-    ''' False. The result covers only these fields, not the alarm slots.
+    ''' The first field that differs sets IsEdit to True and returns. The alarm slots are compared
+    ''' last, so an edit in any slot keeps IsEdit True. Reaching the end with no difference leaves
+    ''' it False.
     ''' </summary>
     Private Sub EditCheckSettingPage1()
 
@@ -163,10 +162,10 @@ Public Class MeterSettingViewModel
         IsEdit = False
 
 
-        ' With no current selection the averaging setting counts as unchanged. When there is
-        ' one, the baseline's SelectedAvg must not be Nothing.
+        ' With no current selection the averaging setting counts as unchanged. A selection made
+        ' where the baseline has none (an empty or unknown average code) is an edit.
         If MeterInfo.SelectedAvg IsNot Nothing Then
-            If MeterInfo.SelectedAvg.ItemId <> _OriginMeterInfo.SelectedAvg.ItemId Then IsEdit = True : Exit Sub
+            If _OriginMeterInfo.SelectedAvg Is Nothing OrElse MeterInfo.SelectedAvg.ItemId <> _OriginMeterInfo.SelectedAvg.ItemId Then IsEdit = True : Exit Sub
             IsEdit = False
         End If
 
@@ -184,8 +183,18 @@ Public Class MeterSettingViewModel
         If MeterInfo.LowValue <> _OriginMeterInfo.LowValue Then IsEdit = True : Exit Sub
         IsEdit = False
 
+        If AlarmDiffers(MeterInfo.AlarmSetViewModel1, _OriginMeterInfo.AlarmSetViewModel1) OrElse _
+            AlarmDiffers(MeterInfo.AlarmSetViewModel2, _OriginMeterInfo.AlarmSetViewModel2) OrElse _
+            AlarmDiffers(MeterInfo.AlarmSetViewModel3, _OriginMeterInfo.AlarmSetViewModel3) OrElse _
+            AlarmDiffers(MeterInfo.AlarmSetViewModel4, _OriginMeterInfo.AlarmSetViewModel4) OrElse _
+            AlarmDiffers(MeterInfo.AlarmSetViewModel5, _OriginMeterInfo.AlarmSetViewModel5) Then IsEdit = True
 
     End Sub
+
+    Private Function AlarmDiffers(upDateAlarmSetVM As AlarmSetViewModel, originAlarmSetVM As AlarmSetViewModel) As Boolean
+        Return upDateAlarmSetVM.AlarmSetModel.AlarmOn <> originAlarmSetVM.AlarmSetModel.AlarmOn OrElse _
+            upDateAlarmSetVM.AlarmSetModel.AlarmTime <> originAlarmSetVM.AlarmSetModel.AlarmTime
+    End Function
 
     ''' <summary>
     ''' CanWrite reads this flag.
