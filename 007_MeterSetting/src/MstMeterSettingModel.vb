@@ -17,6 +17,8 @@ Public Class MstMeterSettingModel
 
     Private _settingLsit As ObservableCollection(Of DataMstMeterSetupDao.MeterSetup)
 
+    Private Shared _lastSetId As String = ""
+
     Public Sub New()
 
         Try
@@ -31,6 +33,7 @@ Public Class MstMeterSettingModel
             LoadData()
         Catch ex As Exception
             MessageBox.Show("New Error:" & ex.Message)
+            Throw
         End Try
 
     End Sub
@@ -147,15 +150,22 @@ Public Class MstMeterSettingModel
     Private Sub RecordInsert(ByVal prmRec As DataMstMeterSetupDao.MeterSetup)
         _db.BeginTransaction()
         Try
-            ' Gives a 14-digit local time id to the second. It is written onto the caller's object
-            ' and kept after a rollback, so a later Regist with that object takes the update path.
-            prmRec.SetId = Now.ToString("yyyyMMddHHmmss")
+            ' Gives a 14-digit local time id to the second, later than any id given before in this process.
+            ' It is written onto the caller's object and cleared after a rollback, so a later Regist with
+            ' that object takes the insert path again.
+            Dim newId As String = Now.ToString("yyyyMMddHHmmss")
+            If String.CompareOrdinal(newId, _lastSetId) <= 0 Then
+                newId = DateTime.ParseExact(_lastSetId, "yyyyMMddHHmmss", Globalization.CultureInfo.InvariantCulture).AddSeconds(1).ToString("yyyyMMddHHmmss")
+            End If
+            _lastSetId = newId
+            prmRec.SetId = newId
 
             _meterSetDao.insert(prmRec)
 
             _db.CommitTransaction()
         Catch ex As Exception
             _db.RollbackTransaction()
+            prmRec.SetId = ""
             MessageBox.Show("RecordInsert Error:" & ex.Message)
         End Try
     End Sub
