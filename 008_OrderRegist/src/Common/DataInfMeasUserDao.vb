@@ -259,7 +259,7 @@ Public Class DataInfMeasUserDao
             Next
 
         Catch ex As Exception
-
+            BlRet = False
         End Try
 
         ' An empty list returns False because no insert ran.
