@@ -25,9 +25,9 @@ Public Class DataOrderDao
     ''' テーブル作成
     ''' </summary>
     Public Sub CreateTable()
-        ' The primary key is ORDER_NO alone, so a table made by this statement holds one row per
-        ' order number.
-        Dim Sql As String = "CREATE TABLE DATA_ORDER (   ORDER_NO TEXT(15)   ,ORDER_DATE   TEXT(8)   ,PATIENT_ID   TEXT(15)  ,CONSTRAINT PrimaryKey PRIMARY KEY (ORDER_NO) )"
+        ' The primary key is ORDER_NO together with ORDER_DATE, so a table made by this statement
+        ' holds one row per order number and date.
+        Dim Sql As String = "CREATE TABLE DATA_ORDER (   ORDER_NO TEXT(15)   ,ORDER_DATE   TEXT(8)   ,PATIENT_ID   TEXT(15)  ,ORDER_STATUS TEXT  ,ORDER_TZ TEXT  ,COMPLETE_STATUS TEXT  ,LAST_ACCESS_DATETIME TEXT  ,REGIST_KBN TEXT  ,COMPLETE_DATETIME TEXT  ,CONSTRAINT PrimaryKey PRIMARY KEY (ORDER_NO, ORDER_DATE) )"
         MainWindow.DB.ExecuteSQL(Sql)
     End Sub
 #End Region
@@ -368,7 +368,7 @@ Public Class DataOrderDao
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 
@@ -396,7 +396,7 @@ Public Class DataOrderDao
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 
