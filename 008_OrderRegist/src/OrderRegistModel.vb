@@ -468,6 +468,7 @@ Public Class OrderRegistModel
     ''' <Returns>Boolean</Returns>
     ''' <remarks></remarks>
     Private Function RegistOrderData() As Boolean
+        Dim inTran As Boolean = False
         Try
             Dim ret As Boolean = False
 
@@ -488,6 +489,7 @@ Public Class OrderRegistModel
 
             '  トランザクション開始
             MainWindow.DB.BeginTransaction()
+            inTran = True
 
             ' The order, the unregistered-order date and the history row are written in this order
             ' inside one transaction. A False from any step rolls back all three.
@@ -514,6 +516,7 @@ Public Class OrderRegistModel
 
             '  トランザクション終了
             MainWindow.DB.CommitTransaction()
+            inTran = False
 
 
             With tmpRec
@@ -534,6 +537,9 @@ Public Class OrderRegistModel
 
         Catch ex As Exception
             MainWindow.AddLog(System.Reflection.MethodBase.GetCurrentMethod.Name & " Error", ex)
+            If inTran Then
+                MainWindow.DB.RollbackTransaction()
+            End If
             Return False
         End Try
     End Function
