@@ -43,9 +43,11 @@ Namespace Common
                 ' file is new.
                 fs = New IO.StreamWriter(stLogFileName, True, System.Text.Encoding.UTF8)
 
-                fs.WriteLine(strCrtLine)
-
-                fs.Close()
+                Try
+                    fs.WriteLine(strCrtLine)
+                Finally
+                    fs.Close()
+                End Try
             Catch ex As Exception
             End Try
         End Sub
