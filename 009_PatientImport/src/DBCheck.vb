@@ -113,9 +113,9 @@ Public Class DBCheck
         Try
 
 
-            ' String.Equals is ordinal and case-sensitive, so the configured host must match
-            ' MachineName exactly, or match an address's ToString text.
-            If prmHost.Equals(prmMachineName) Then
+            ' The configured host must match MachineName ignoring letter case, or match an
+            ' address's ToString text.
+            If String.Equals(prmHost, prmMachineName, StringComparison.OrdinalIgnoreCase) Then
                 RetData = True
             End If
 
