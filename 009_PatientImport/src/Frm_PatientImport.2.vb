@@ -35,7 +35,7 @@ Partial Public Class Frm_PatientImport
 
             Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
             Dim ver As Version = asm.GetName().Version
-            Lbl_Version.Text = "Ver " & ver.Major & "." & ver.Minor & ver.Revision
+            Lbl_Version.Text = "Ver " & ver.Major & "." & ver.Minor & "." & ver.Revision
 
             If CheckBeforeEntryDB(strMessage, True) = False Then   '起動時
                 If strMessage <> String.Empty Then
