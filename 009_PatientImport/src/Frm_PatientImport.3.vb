@@ -129,9 +129,10 @@ Partial Public Class Frm_PatientImport
                 '==========2007/08/31====================end
 
             Catch ex As Exception
-                ' An exception from either lookup does not end the check. Its message stays in
-                ' strErrorMsg and the folder and setting checks go on.
+                ' An exception from either lookup ends the check. Its message is returned in
+                ' strErrorMsg.
                 strErrorMsg = ex.Message
+                Return False
             End Try
 
             ' The database file is checked only when mstrKnjDyType is not "1" and
