@@ -161,7 +161,7 @@ Partial Public Class Frm_PatientImport
                                 .ID = GetRepStrSplit(Item, 0)
 
                                 'ゼロ埋め（IDの左側をゼロで埋める）
-                                .ID = .ID.PadLeft(mintIdMaxLenZeroPadding, "0"c)
+                                If .ID <> String.Empty Then .ID = .ID.PadLeft(mintIdMaxLenZeroPadding, "0"c)
 
                                 ' Both the kana name and the display name are taken from column 2.
                                 .NameKana = GetRepStrSplit(Item, 2)
@@ -313,6 +313,7 @@ Partial Public Class Frm_PatientImport
                         Call My.Computer.FileSystem.WriteAllText((mstrLog_OK & mstrLogTopChar & "_" & Format(Now, MC_YYYYMMDD) & "_R_OK.log"), strErrorMsgFile, True)
                     End If
                 Else 'If My.Computer.FileSystem.FileExists(mstrData & strFileNmWithoutExt & MC_EXT_CSV) = True
+                    MaxCount = -1
                     'INDEXファイルのみの場合もファイル移動
                     Call MoveFile(FileName, mstrIndex_OK & strFileNmWithoutExt & MC_EXT_IDX)
 
@@ -377,7 +378,7 @@ Partial Public Class Frm_PatientImport
                     End If
                 End If
             Catch ex2 As Exception
-                Call Output_LocalLogMsg("Error occurred during patient information memory clear process (2). " & ex.Message)
+                Call Output_LocalLogMsg("Error occurred during patient information memory clear process (2). " & ex2.Message)
             End Try
 
             strErrorMsg = ex.Message & " FILE:" & strFileNmWithoutExt
