@@ -606,8 +606,8 @@ Partial Public Class Frm_PatientImport
                     ' because GetRepStrSplit catches the out-of-range index and logs it.
                     .ID = GetRepStrSplit(arrStr, 0)
                     ' With a width of 8, "123" becomes "00000123". An ID already as long or
-                    ' longer, or a width of 0, leaves the ID unchanged.
-                    .ID = .ID.PadLeft(mintIdMaxLenZeroPadding, "0"c)
+                    ' longer, a blank ID, or a width of 0, leaves the ID unchanged.
+                    If .ID <> String.Empty Then .ID = .ID.PadLeft(mintIdMaxLenZeroPadding, "0"c)
                     ' Column 1 is never read, and column 2 fills both NameKana and NM.
                     .NameKana = GetRepStrSplit(arrStr, 2)
                     .NM = GetRepStrSplit(arrStr, 2)
@@ -722,10 +722,10 @@ Partial Public Class Frm_PatientImport
                     DelDeleteInfoLog()
                 End If
 
-                ' This turns True after the first row and stays True even when later rows roll
-                ' back. Only a file with no lines, or one that fails before its first row ends, is
-                ' filed as a content error.
-                F_Read_LineInput_Conv = True
+                ' This stays True only while every finished row has passed its check and
+                ' committed. A file with no lines, a failed row, or a failure before the first row
+                ' ends is filed as a content error.
+                F_Read_LineInput_Conv = Not IsError
 
             Next
 
