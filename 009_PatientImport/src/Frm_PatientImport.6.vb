@@ -87,10 +87,10 @@ Partial Public Class Frm_PatientImport
             strLogFullPath = logFolder & dtNow.ToString("yyyyMM") & MC_EXT_LOG
 
             '1行書き込む（書き込むファイルが既に存在している場合は、追記する）
-            Dim objStreamWriter = New System.IO.StreamWriter(strLogFullPath, True, _
+            Using objStreamWriter = New System.IO.StreamWriter(strLogFullPath, True, _
                                                                     System.Text.Encoding.UTF8)
-            objStreamWriter.WriteLine(strLog)
-            objStreamWriter.Close()
+                objStreamWriter.WriteLine(strLog)
+            End Using
 
             ' Only "ON", "On" and "on" enable the warn log; any other spelling, such as "oN", does
             ' not.
@@ -376,8 +376,8 @@ Partial Public Class Frm_PatientImport
             ConnectDb()
 
             ' Either import path reports failure through a non-empty strErr. On failure,
-            ' IsCmd_ExecuteStart stays set, so the next successful run shows the completion
-            ' message.
+            ' IsCmd_ExecuteStart is cleared in RunWorkerCompleted, so a later run does not show
+            ' the completion message.
             If Me.mstrOmronLink = "1" Then
                 'Omron(KTMG)専用
                 Call Me.EntryDB(strErr, e)
@@ -438,6 +438,7 @@ Partial Public Class Frm_PatientImport
             Output_LocalLogInvestigation("Asynchronous process is completed.(Worker_RunWorkerCompleted)")
         End If
 
+        IsCmd_ExecuteStart = False
         isDoWork = False
     End Sub
 
@@ -607,10 +608,10 @@ Partial Public Class Frm_PatientImport
         End Try
 
 
-        ' ファイルをコピー
-        IO.File.Copy(prmMainDbPath, filePath2)
-
         Try
+            ' ファイルをコピー
+            IO.File.Copy(prmMainDbPath, filePath2)
+
             '22:55 2015/08/05(古いバージョンのJRO「System.Runtime.InteropServices.COMException PROGID:'JRO.JetEngine' と CLSID:'{18343062-7F31-46E0-9314-A4A19432CE69}' によって示されるコンポーネントが見つかりませんでした」対応)
             'JRO.JetEngineの呼び出し方変更
             ' The class JRO.JetEngine carries the CLSID DE88C160-FF2C-11D1-BB6F-00C04FAE22DA and is made
