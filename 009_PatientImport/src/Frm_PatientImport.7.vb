@@ -164,7 +164,7 @@ Partial Public Class Frm_PatientImport
                             blnExists = True
                         End If
 
-                    Catch ex As Exception
+                    Catch ex As Exception When strSQL = String.Empty
                         '数値に変換出来ない場合
                     End Try
                 Else
@@ -217,7 +217,7 @@ Partial Public Class Frm_PatientImport
                         blnExists = True
                     End If
 
-                Catch ex As Exception
+                Catch ex As Exception When strSQL = String.Empty
                     '数値に変換出来ない場合
                 End Try
             Else
@@ -470,7 +470,9 @@ Partial Public Class Frm_PatientImport
                     strSQL += "  PATIENT_ID =  '" & Replace(.ID, "'", "''") & "'"
                 End With
 
-                Call _dbSS.ExecuteSQL(strSQL)
+                If _dbSS.ExecuteSQL(strSQL) = False Then
+                    Return False
+                End If
 
             End If
 
