@@ -165,7 +165,7 @@ Partial Public Class Frm_PatientImport
         Try
             'INF_PATIENTテーブル存在チェック
             strSQL = " SELECT * FROM INF_PATIENT"                       'INF_PATIENT
-            strSQL += " WHERE PATIENT_ID = '" & Replace(P_PatientKarte.ID, "'", "''") & "'"    '患者ID
+            strSQL += " WHERE PATIENT_ID = '" & Replace(G_PatientInf.ID, "'", "''") & "'"    '患者ID
 
 
             If _dbSS.GetDataTable(strSQL, False).Rows.Count() > 0 Then
@@ -315,7 +315,10 @@ Partial Public Class Frm_PatientImport
 
                 End With
 
-                _dbSS.ExecuteSQL(strSQL)
+                If Not _dbSS.ExecuteSQL(strSQL) Then
+                    strError = "Unable to update INF_PATIENT."
+                    Return False
+                End If
 
             Else
                 strError = "No data to update"
@@ -602,9 +605,9 @@ Partial Public Class Frm_PatientImport
             ' ログ出力
             Dim strLog As String = "[" & Now.ToString(MC_YYYYMMDDHHMMSS) & "] " & prmPatientId & "," & prmTaiinDate
             ' Opened in append mode, so repeated calls in one month add lines to the same file.
-            Dim sw As IO.StreamWriter = New IO.StreamWriter(fileName, True, System.Text.Encoding.UTF8)
-            sw.WriteLine(strLog)
-            sw.Close()
+            Using sw As IO.StreamWriter = New IO.StreamWriter(fileName, True, System.Text.Encoding.UTF8)
+                sw.WriteLine(strLog)
+            End Using
 
         Catch ex As Exception
             ' Failures are only logged as warnings and never thrown, so a failed log line does not
