@@ -103,6 +103,7 @@ Partial Public Class Frm_PatientImport
 
                 If blnRet = False Then
                     _dbSS.RollbackTransaction()
+                    Exit Sub
                 End If
             End Using
 
@@ -111,6 +112,7 @@ Partial Public Class Frm_PatientImport
 
                 If blnRet = False Then
                     _dbSS.RollbackTransaction()
+                    Exit Sub
                 End If
             End Using
 
@@ -119,6 +121,7 @@ Partial Public Class Frm_PatientImport
 
                 If blnRet = False Then
                     _dbSS.RollbackTransaction()
+                    Exit Sub
                 End If
             End Using
 
