@@ -16,7 +16,10 @@ Public Class RelayCommand
     ''' <param name="parameter">パラメータ</param>
     ''' <returns>実行可能かの真偽値</returns>
     Public Function CanExecute(parameter As Object) As Boolean Implements ICommand.CanExecute
-        ' A can-execute function must be set, or this call throws.
+        ' Without a can-execute function, the command can always run.
+        If _canExecuteAction Is Nothing Then
+            Return True
+        End If
         Return _canExecuteAction.Invoke(parameter)
     End Function
 
