@@ -27,8 +27,8 @@ Public Class CSV
 
             '2行目以降をDB登録
             RegistCsv(CsvList, prmDb)
-            ' True means the file was read; RegistCsv handles its own errors, so per-row outcomes
-            ' are only in the counters.
+            ' True means the file was read and registered; RegistCsv rethrows registration errors,
+            ' and per-row outcomes are only in the counters.
             result.result = True
             Return result
         Catch ex As Exception
@@ -70,7 +70,9 @@ Public Class CSV
             prmDb.CommitTransaction()
 
         Catch ex As Exception
+            result.ReadCnt = 0
             MessageBox.Show("Unable to register HCP information." & ex.Message, "HCP import")
+            Throw
         End Try
     End Sub
 
@@ -282,7 +284,7 @@ Public Class CSV
     ''' Every exported field, including the header, is wrapped in double quotes.
     ''' </summary>
     Private Shared Function GetEntryString(ByVal Value As String) As String
-        Return """" & Value & """"
+        Return """" & If(Value, "").Replace("""", """""") & """"
     End Function
 
 
