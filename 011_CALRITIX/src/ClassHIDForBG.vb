@@ -169,7 +169,7 @@ Public Class ClassHIDForBG
         Dim DeviceInterfaceDetailData As SP_DEVICE_INTERFACE_DETAIL_DATA
         Dim DevicePathName As String
         Dim Security As SECURITY_ATTRIBUTES
-        Dim hDevice As Integer
+        Dim hDevice As Integer = INVALID_HANDLE_VALUE
         Dim NoDataLeft As Boolean
         Dim Attributes As HIDD_ATTRIBUTES
         Dim hid_detected As Boolean
@@ -207,6 +207,7 @@ Public Class ClassHIDForBG
             lpMemberIndex = 0
 
             Do
+                hDevice = INVALID_HANDLE_VALUE
 
                 '-- Initialize size.
                 DeviceInterfaceData.cbSize = Marshal.SizeOf(DeviceInterfaceData)
@@ -314,7 +315,16 @@ Public Class ClassHIDForBG
             Loop Until NoDataLeft
             '_/_/_/ Clean up.
             SetupDiDestroyDeviceInfoList(hDeviceInfoSet)
+            hDeviceInfoSet = IntPtr.Zero
         Catch ex As Exception
+            If hDevice <> INVALID_HANDLE_VALUE Then
+                CloseHandle(hDevice)
+            End If
+            hid_detected = False
+            If hDeviceInfoSet <> IntPtr.Zero And hDeviceInfoSet <> New IntPtr(-1) Then
+                SetupDiDestroyDeviceInfoList(hDeviceInfoSet)
+            End If
+            OutputLog("ClassHIDForBG", "get_new_device_handle", 1, "exception : get_new_device_handle " & ex.Message)
         End Try
 
         '_/_/_/ Check if any HID device.
@@ -452,11 +462,11 @@ Public Class ClassHIDForBG
                 temp_buffer(i) = buffer(i)
             Next
 
-            ' len + 1 bytes are written, counting the report ID. For example, len 64 sends 65
-            ' bytes.
+            ' The full report of MY_REPORT_LENGTH + 1 bytes is always written, counting the report
+            ' ID. Bytes past len stay 0.
             Result = WriteFile(sDevList(intTableNo).intHandle, _
                                     temp_buffer(0), _
-                                    len + 1, _
+                                    MY_REPORT_LENGTH + 1, _
                                     NumberOfBytesWritten, _
                                     0 _
             )
