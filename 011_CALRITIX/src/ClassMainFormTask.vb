@@ -1935,7 +1935,7 @@ Public Class ClassMainFormTask
 
         '現在時刻の算出
         sTemp = strTranse14DateTime(Now)
-        Select Case Mid(sTemp, 11, 4)
+        Select Case Mid(sTemp, 9, 4)
             Case "2358", "2359", "0000", "0001"
                 '０時直前,後は日付をまたぐから比較やめとく
                 blRet = True
@@ -2213,9 +2213,10 @@ Public Class ClassMainFormTask
                 dt.Rows(0)("READ_MEAS_ID_DIGIT_USE"), _
                 dt.Rows(0)("READ_MEAS_ID_DIGIT"))
             End If
-            dbc.Disconnect()
         Catch ex As Exception
             MyCommon.OutputLog(CLASS_NAME, "GetAuthInfo", 1, "Error occurred during ID digit number adjustment process." + ex.Message)
+        Finally
+            dbc.Disconnect()
         End Try
 
         ' All dashes, all zeros, blank or empty mean no ID was entered, and the code is "NO"
@@ -2510,6 +2511,7 @@ Public Class ClassMainFormTask
 
         Private Shared sLogData(99) As ClsLogData
         Private Shared intLogPnt As Integer
+        Private Shared ReadOnly objLogLock As New Object()
 
         ''' <summary>
         ''' リセット
@@ -2517,11 +2519,13 @@ Public Class ClassMainFormTask
         ''' <remarks></remarks>
         Friend Shared Sub Reset()
             Dim intCnt As Integer
-            intLogPnt = -1
+            SyncLock objLogLock
+                intLogPnt = -1
 
-            For intCnt = 0 To 99
-                sLogData(intCnt) = New ClsLogData
-            Next intCnt
+                For intCnt = 0 To 99
+                    sLogData(intCnt) = New ClsLogData
+                Next intCnt
+            End SyncLock
 
         End Sub
         ''' <summary>
@@ -2534,14 +2538,16 @@ Public Class ClassMainFormTask
 
             ' The pointer starts at -1, so the first entry lands in slot 0. After 100 entries it
             ' wraps to 0 and overwrites the oldest record.
-            intLogPnt = intLogPnt + 1
+            SyncLock objLogLock
+                intLogPnt = intLogPnt + 1
 
-            If intLogPnt > 99 Then
-                intLogPnt = 0
-            End If
+                If intLogPnt > 99 Then
+                    intLogPnt = 0
+                End If
 
-            sLogData(intLogPnt).intStateNo = intStatNo
-            sLogData(intLogPnt).intEventNo = intEventNo
+                sLogData(intLogPnt).intStateNo = intStatNo
+                sLogData(intLogPnt).intEventNo = intEventNo
+            End SyncLock
 
         End Sub
     End Class
