@@ -1036,6 +1036,7 @@ Friend Class ClsThdDBAccess
             ' compared.
             If ret = -1 Then
                 OutputLog(CLASS_NAME, "blGetDBIDUpdateInfo", 1, "Error occurred during Meter auto update setting check process. " & objMyOtherSetting.Message)
+                Call dba.Disconnect()
                 objIDUpdateInfo.blEndFlag = True
                 Exit Function
             End If
@@ -1044,6 +1045,7 @@ Friend Class ClsThdDBAccess
             If bret = False Then
                 OutputLog(CLASS_NAME, "blGetDBIDUpdateInfo", 3, "Auto update setting for Meter(" & Environment.MachineName & ") is invalid. No update…")
                 blGetDBIDUpdateInfo = True
+                Call dba.Disconnect()
                 objIDUpdateInfo.blEndFlag = True
                 Exit Function
             End If
@@ -2003,7 +2005,8 @@ Friend Class ClsThdDBAccess
             End If
 
         Catch ex As Exception
-
+            Call OutputLog(CLASS_NAME, "CheckMeterLocation", 1, "Unexpected error occurred when checking meter ward." & ex.Message)
+            Exit Sub
         End Try
 
         Call OutputLog(CLASS_NAME, "CheckMeterLocation", 3, "Meter ward check is completed…")
@@ -2073,8 +2076,21 @@ Friend Class ClsThdDBAccess
         'In connection DB POCT_ID_RENEWAL_INFThe existence of the Check, does not exist, generated
         '------------------------------------------------
         'The existence of the Check, if they do not exist, generates
-        strSql = "SELECT * FROM " & strTblName & " WHERE SERIAL_NO = '" & strEscapeSql(Trim(strSerialNo)) & "'"
-        dt = dba.GetDataTable(strSql)
+        Try
+            strSql = "SELECT * FROM " & strTblName & " WHERE SERIAL_NO = '" & strEscapeSql(Trim(strSerialNo)) & "'"
+            dt = dba.GetDataTable(strSql)
+        Catch ex As Exception
+            Try
+                Call dba.Disconnect()
+            Catch exA As Exception
+                'Do nothing here ignored
+            End Try
+            'Processing status Error
+            blRenewIDInfoRenew = False
+            'Processing flag setting (end)
+            objIDInfoRenew.blEndFlag = True
+            Exit Function
+        End Try
         ' A missing meter row is created with only SERIAL_NO, so the UPDATE below has a row to
         ' change. A failed insert ends with False.
         If dt.Rows.Count = 0 Then
@@ -2132,7 +2148,7 @@ Friend Class ClsThdDBAccess
 
             ' The time is written as text, and blGetDBIDUpdateInfo compares it as text with
             ' the shared row's value. Both must therefore be written in the same fixed format.
-            strSql = "UPDATE " & strTblName & " SET " & strUpDtColName & " = '" & strNowDateTime & "' WHERE SERIAL_NO = '" & strEscapeSql(strSerialNo) & "'"
+            strSql = "UPDATE " & strTblName & " SET " & strUpDtColName & " = '" & strNowDateTime & "' WHERE SERIAL_NO = '" & strEscapeSql(Trim(strSerialNo)) & "'"
             Call OutputLog(CLASS_NAME, "blUpDateDBIDUpdateInfo", 3, "Update date for POCT_ID_RENEWAL_INF(" & strUpDtColName & ") " & strSerialNo & "'->" & strNowDateTime)
             'Reflect in the DB
             Call dba.ExecuteSQL(strSql)
