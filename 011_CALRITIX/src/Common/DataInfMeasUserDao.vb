@@ -261,7 +261,7 @@ Public Class DataInfMeasUserDao
             With prmDt
                 Dim rec As New DataInfMeasUser()
                 rec.User_Id = CStr(NullConvertNothing(.Rows(idx).Item("USER_ID")))
-                rec.User_Kananame = CStr(NullConvertNothing(.Rows(idx).Item("USER_NAME")))
+                rec.User_Kananame = CStr(NullConvertNothing(.Rows(idx).Item("USER_KANANAME")))
                 rec.User_Name = CStr(NullConvertNothing(.Rows(idx).Item("USER_NAME")))
                 rec.User_Type = CStr(NullConvertNothing(.Rows(idx).Item("USER_TYPE")))
                 rec.Last_Access_Datetime = CStr(NullConvertNothing(.Rows(idx).Item("LAST_ACCESS_DATETIME")))
@@ -425,7 +425,8 @@ Public Class DataInfMeasUserDao
             SQL = SQL & " WHERE USER_ID='" & Replace(User_Id, "'", "''") & "'"
             dtTable = DB.GetDataTable(SQL)
 
-            ' A lookup that fails returns False below, so RegistCsvData then tries an insert.
+            ' A lookup that fails throws to the caller, so RegistCsvData returns False instead of
+            ' trying an insert.
             If dtTable.Rows.Count > 0 Then
                 blnExist = True
             End If
@@ -434,7 +435,7 @@ Public Class DataInfMeasUserDao
 
         Catch ex As Exception
 
-            Return blnExist
+            Throw
 
         End Try
 
