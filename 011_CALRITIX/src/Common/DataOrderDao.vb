@@ -181,7 +181,13 @@ Namespace Common
                 "  ORDER_NO TEXT(15) " & _
                 "  ,ORDER_DATE   TEXT(8) " & _
                 "  ,PATIENT_ID   TEXT(15) " & _
-                " ,CONSTRAINT PrimaryKey PRIMARY KEY (ORDER_NO) " & _
+                "  ,ORDER_STATUS   TEXT " & _
+                "  ,ORDER_TZ   TEXT " & _
+                "  ,COMPLETE_STATUS   TEXT " & _
+                "  ,LAST_ACCESS_DATETIME   TEXT " & _
+                "  ,REGIST_KBN   TEXT " & _
+                "  ,COMPLETE_DATETIME   TEXT " & _
+                " ,CONSTRAINT PrimaryKey PRIMARY KEY (ORDER_NO, ORDER_DATE) " & _
                 ")"
             Me.DB.ExecuteSQL(sql)
         End Sub
@@ -635,7 +641,7 @@ Namespace Common
                     Return False
                 End If
             Catch ex As Exception
-                Return False
+                Throw
             End Try
         End Function
 
@@ -665,7 +671,7 @@ Namespace Common
                     Return False
                 End If
             Catch ex As Exception
-                Return False
+                Throw
             End Try
         End Function
 
@@ -697,7 +703,7 @@ Namespace Common
                     Return False
                 End If
             Catch ex As Exception
-                Return False
+                Throw
             End Try
         End Function
 
@@ -731,7 +737,7 @@ Namespace Common
                     Return False
                 End If
             Catch ex As Exception
-                Return False
+                Throw
             End Try
         End Function
 
@@ -1088,9 +1094,10 @@ Namespace Common
 
                     Dim dtOCNReg As Boolean = False
                     Dim dtOCYReg As Boolean = False
+                    Dim dtOCNDateReg As Boolean = False
 
-                    ' The two flags are set independently. An open row on another date plus a
-                    ' completed row on this date still counts as open with a matching date.
+                    ' An open row counts as matching the date only when that open row itself is on
+                    ' the requested date.
                     For i As Integer = 0 To dt.Rows.Count - 1
 
                         orderDate = Text.NullConvert(dt.Rows(i)("ORDER_DATE"))
@@ -1101,6 +1108,9 @@ Namespace Common
                         If CDbl(compStatus) = 0 Then
 
                             dtOCNReg = True
+                            If orderDate = prmOrderDate Then
+                                dtOCNDateReg = True
+                            End If
                         End If
 
                         If orderDate = prmOrderDate Then
@@ -1114,7 +1124,7 @@ Namespace Common
                     ' the two open or the two completed results.
                     If dtOCNReg = True Then
 
-                        If dtOCYReg = True Then
+                        If dtOCNDateReg = True Then
 
                             rtnOrderTMEntry = OrderEntryDiv.OrderNoDate_Complete_NG
 
