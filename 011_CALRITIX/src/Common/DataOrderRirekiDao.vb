@@ -149,9 +149,8 @@ Namespace Common
             tbl = _DB.GetDataTable(strSQL)
 
             ' An aggregate without GROUP BY returns one row even when the order has no history.
-            ' MAX is then NULL, so the +1 is NULL too, and the result depends on how
-            ' NullConvertZero maps NULL.
-            If tbl.Rows.Count > 0 Then
+            ' MAX is then NULL, so the +1 is NULL too, and 1 is returned as the first index.
+            If tbl.Rows.Count > 0 AndAlso Not tbl.Rows(0).IsNull("MAX_INDEX_NO") Then
                 Return Text.NullConvertZero(tbl.Rows(0).Item("MAX_INDEX_NO"))
             Else
                 Return 1
