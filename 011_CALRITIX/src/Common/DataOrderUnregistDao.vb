@@ -419,8 +419,8 @@ Public Class DataOrderUnregistDao
 
     ''' <summary>
     ''' All records are written in one transaction and any exception that reaches the Catch rolls
-    ''' them all back. Insert catches its own exceptions and stores the message in ErrMessage, so a
-    ''' failed insert does not cause a rollback here and the result can still be True.
+    ''' them all back. Insert stores the message of its own exceptions in ErrMessage and passes them
+    ''' on, so a failed insert also causes a rollback here and False is returned.
     ''' </summary>
     Public Function Regist(ByVal prmList As List(Of Record)) As Boolean
 
@@ -530,7 +530,7 @@ Public Class DataOrderUnregistDao
             strSql &= ",'" & EscapeSql(prmRec.MeasTime) & "'"
             strSql &= ",'" & EscapeSql(prmRec.MeasSeq) & "'"
             ' GLUCOSE is the only unquoted value. A non-numeric Glucose throws here, and the Catch
-            ' below records it in ErrMessage instead of passing it on.
+            ' below records it in ErrMessage and passes it on.
             strSql &= "," & SqlNumber(prmRec.Glucose) & ""
             strSql &= ",'" & EscapeSql(prmRec.HlFlg) & "'"
             strSql &= ",'" & EscapeSql(prmRec.Mark) & "'"
@@ -545,9 +545,10 @@ Public Class DataOrderUnregistDao
 
             DB.ExecuteSQL(strSql)
         Catch ex As Exception
-            ' The error is kept in ErrMessage and not rethrown, so callers see no exception from a
+            ' The error is kept in ErrMessage and rethrown, so callers see the exception from a
             ' failed insert.
             ErrMessage = ex.Message
+            Throw
         End Try
 
     End Sub
