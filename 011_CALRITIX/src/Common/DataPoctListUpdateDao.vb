@@ -57,10 +57,11 @@ Namespace Common
 
             strSql = "SELECT * FROM " & _TableName
             dt = DB.GetDataTable(strSql)
-            ' An empty result leaves _List untouched rather than clearing it, so GetRecordcount
-            ' keeps the count from an earlier Load.
+            ' An empty result clears _List, so GetRecordcount reports zero.
             If dt.Rows.Count > 0 Then
                 _List = ConvertDataTable(dt)
+            Else
+                _List = New List(Of Record)
             End If
         End Sub
 
@@ -121,8 +122,8 @@ Namespace Common
             Dim retBln As Boolean = False
             Try
                 Dim dt As DataTable
-                ' prmRec is not used in the query. If the query throws, False is returned and
-                ' Regist then inserts.
+                ' prmRec is not used in the query. If the query throws, the exception passes to
+                ' Regist, which returns False.
                 Dim strSql As String = "SELECT * FROM " & _TableName
 
                 dt = DB.GetDataTable(strSql) '履歴の複数返還
@@ -132,7 +133,7 @@ Namespace Common
                 End If
                 Return retBln
             Catch ex As Exception
-                Return retBln
+                Throw
             End Try
         End Function
 
