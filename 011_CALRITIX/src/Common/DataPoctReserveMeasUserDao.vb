@@ -207,8 +207,7 @@ Namespace Common
 
         ''' <summary>
         ''' Upsert keyed on BYOTO_ID and USER_ID for the record last passed to setRecord. Returns
-        ''' False when insert or update throws. A failing lookup is swallowed inside isExist and
-        ''' reads as not found, so the call then goes on to insert.
+        ''' False when the lookup, insert or update throws.
         ''' </summary>
         Public Function Regist() As Boolean
             Try
@@ -249,9 +248,8 @@ Namespace Common
                 Return rtn
 
             Catch ex As Exception
-                ' Any exception, including a failed query, is reported as not found instead of
-                ' propagating to Regist.
-                Return rtn
+                ' Any exception, including a failed query, is passed on to Regist.
+                Throw
             End Try
         End Function
 
