@@ -1115,7 +1115,7 @@ Module DefineMeterSettings
             AddNewToClassDispInternInfo(DispInfoTableA, PWAdminRetainTime, "txtPassWordNormal", PWNormal, 0, True) 'パスワード
             AddNewToClassDispInternInfo(DispInfoTableA, TempBarcodeEnable, "nudPassWdNormalKeepingTime", PWNormalRetainTime, 0, True)
             AddNewToClassDispInternInfo(DispInfoTableA, TempBarcodeDigit, "txtPassWordAdmin", PWAdmin, 0, True) 'パスワード
-            AddNewToClassDispInternInfo(DispInfoTableA, TempBarcode, "nudPassWdNormalKeepingTime", PWAdminRetainTime, 0, True)
+            AddNewToClassDispInternInfo(DispInfoTableA, TempBarcode, "nudPassWdAdminKeepingTime", PWAdminRetainTime, 0, True)
 
             AddNewToClassDispInternInfo(DispInfoTableA, MeasResultNo, "cbTempIDSensorUse", TempBarcodeEnable, 1, True)
             AddNewToClassDispInternInfo(DispInfoTableA, ControlResultNo, "nudTempIDSensorDigit", TempBarcodeDigit, 0, True)
