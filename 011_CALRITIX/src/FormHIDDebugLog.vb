@@ -113,7 +113,9 @@ Public Class FormHIDDebugLog
     End Sub
 
     Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click
-        strDispString = Nothing
+        SyncLock Me
+            strDispString = Nothing
+        End SyncLock
         txtLog.Text = Nothing
     End Sub
 
