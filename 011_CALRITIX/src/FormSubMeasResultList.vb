@@ -459,7 +459,7 @@ Public Class FormSubMeasResultList
                 End With
             Next
 
-            SetDataCount()
+            chkDelete_CheckedChanged(chkDelete, EventArgs.Empty)
 
         Catch ex As Exception
             MyCommon.OutputLog(CLASS_NAME, "LoadDataHinkaiList", 1, "Error occurred when obtaining measurement results." & ex.Message)
@@ -593,13 +593,13 @@ Public Class FormSubMeasResultList
     End Sub
     '2014.11.28
     Private Function GetDataHinkaiIndex(PatientId As String, MeasDay As String, MeasTime As String, Glucose As String) As Integer
-        Dim iIndex As Integer = 0
+        Dim iIndex As Integer = -1
 
         For i As Integer = 0 To mSetDataHinkai.Count - 1
             With mSetDataHinkai(i)
                 ' Matches on date, time, value and patient and takes the first hit. Two records
                 ' with the same four fields resolve to the earlier one. When nothing matches, the
-                ' result stays 0.
+                ' result stays -1.
                 If .MeasDay = MeasDay AndAlso .MeasTime = MeasTime AndAlso .Glucose = Glucose AndAlso .PatientId = PatientId Then
                     iIndex = i
                     Exit For
@@ -656,6 +656,10 @@ Public Class FormSubMeasResultList
                         ' visible column may hold H/L text or an mmol/L string that would never
                         ' equal the stored Glucose.
                         Dim index As Integer = GetDataHinkaiIndex(.Cells(colPatientId.Name).Value.ToString, Replace(ClickMeasDay, "/", ""), Replace(ClickMeasTime, ":", ""), .Cells(colGlucoseValue.Name).Value.ToString)
+                        If index < 0 Then
+                            Cursor.Current = Cursors.Default
+                            Exit Sub
+                        End If
 
                         ' The record is set to UnSend before the exporter runs. The exit handler
                         ' reads the flag back to decide which message to show.
@@ -841,9 +845,8 @@ Public Class FormSubMeasResultList
             ' includes rows hidden by chkDelete and any changes made since the grid was filled.
             SetDataHinkai()
 
-            ' The file is opened for append. Choosing an existing file adds a second header and
-            ' set of rows to the end of it.
-            Dim sw As New StreamWriter(FileName, True, Common.Csv.GetEncoding)
+            ' The file is opened for overwrite. Choosing an existing file replaces its content.
+            Dim sw As New StreamWriter(FileName, False, Common.Csv.GetEncoding)
             Dim textLine As String = String.Empty
             Dim sHlFlg As String = String.Empty
             Dim sMeasDay As String = String.Empty
@@ -900,10 +903,10 @@ Public Class FormSubMeasResultList
                     ' grid.
                     textLine = textLine + ",""" & CStr(.Save_Tz) & """"
                     textLine = textLine + ",""" & .PatientId & """"
-                    textLine = textLine + ",""" & mclsPatientDao.GetPatientName(.PatientId) & """"
+                    textLine = textLine + ",""" & Replace(mclsPatientDao.GetPatientName(.PatientId), """", """""") & """"
 
                     textLine = textLine + ",""" & CStr(.MeasUserId) & """"
-                    textLine = textLine + ",""" & mclsMeasUserDao.GetMeasUserName(.MeasUserId) & """"
+                    textLine = textLine + ",""" & Replace(mclsMeasUserDao.GetMeasUserName(.MeasUserId), """", """""") & """"
 
                     '2015.06.08 時間帯別グルコース設定
                     If MasterRec.BarCordId = "1" Then
@@ -1037,11 +1040,11 @@ Public Class FormSubMeasResultList
                 If e.CellValue2 = "Lo" Or e.CellValue2 = "Hi" Then
                     Exit Sub
                 End If
-                ' Both cells are converted with CInt, so mmol/L text is rounded first. "5.4"
-                ' against "5.6" gives 5 - 6 = -1, and "5.2" against "5.4" compares equal. A Lo/Hi
+                ' Both cells are converted with CDbl, so mmol/L decimals are compared as they
+                ' are. A Lo/Hi
                 ' cell or a failed conversion leaves Handled False, and the grid's default
                 ' comparison is used.
-                e.SortResult = CInt(e.CellValue1) - CInt(e.CellValue2)
+                e.SortResult = CDbl(e.CellValue1).CompareTo(CDbl(e.CellValue2))
                 e.Handled = True
             Catch ex As Exception
                 'エラーの場合デフォルトでソート動作します
@@ -1059,6 +1062,17 @@ Public Class FormSubMeasResultList
         Else
             dgMeasUserList.Columns(colTimezone.Name).Visible = False
         End If
+    End Sub
+
+    Private Sub FormSubMeasResultList_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        Try
+            If _db IsNot Nothing Then
+                _db.Disconnect()
+                _db = Nothing
+            End If
+        Catch ex As Exception
+
+        End Try
     End Sub
 
 End Class
