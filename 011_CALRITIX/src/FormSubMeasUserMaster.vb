@@ -205,7 +205,11 @@ Public Class FormSubMeasUserMaster
                         Me.isSelectionChangedSkip = True
                         ' Any visible cell works here. Column 1 is used so the selection goes back
                         ' to befRowIndex.
-                        Me.dgMeasUserList.CurrentCell = Me.dgMeasUserList.Item(1, befRowIndex)
+                        If befRowIndex >= 0 AndAlso befRowIndex < Me.dgMeasUserList.RowCount Then
+                            Me.dgMeasUserList.CurrentCell = Me.dgMeasUserList.Item(1, befRowIndex)
+                        Else
+                            Me.dgMeasUserList.CurrentCell = Nothing
+                        End If
                         Me.isSelectionChangedSkip = False
                         Return
                     End If
@@ -1229,6 +1233,15 @@ Public Class FormSubMeasUserMaster
         ' Me.Close calls in the Load error paths. Its Boolean result is ignored, so a sync failure
         ' never cancels the close.
         Call UpdateSyncUserData()
+
+        ' データベース接続解除
+        Try
+            If _db IsNot Nothing Then
+                _db.Disconnect()
+                _db = Nothing
+            End If
+        Catch ex As Exception
+        End Try
     End Sub
 
     '------------------------------------------------------------------------------
