@@ -64,6 +64,7 @@ Public Class FormSubMeterList
 
             If Not SetMasterUpdDate() Then
                 Me.Close()
+                Return
             End If
 
             UpdateByotoList()
@@ -175,6 +176,7 @@ Public Class FormSubMeterList
             retVal = byoto.GetMeterByotoList(targetmTByotoName, machineName, nkMyByoto, nkMyMachine, meterLlist)
             If retVal = -1 Then
                 MsgBox("Error occurred when obtaining meter information." & vbCrLf & byoto.Message, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, "Error")
+                dbCom.Disconnect()
                 Return False
             End If
             ' Clearing first makes a search replace the list rather than append to it.
@@ -234,6 +236,7 @@ Public Class FormSubMeterList
                             .Cells(7).Value = "Done"
                             GoTo LABEL_END
                         End If
+                        checkStatus = True
                         ' User Mster Updateされてたら
                         If CLng(mMasterUserUpDate) > CLng(mTUserUpDate) Then
                             ' The staff master is newer than this meter's copy, so the status
@@ -260,7 +263,7 @@ Public Class FormSubMeterList
                             End If
                         End If
                     Catch ex As Exception
-                        .Cells(7).Value = "Done"
+                        .Cells(7).Value = "Not Yet"
                     End Try
 ' Rows already up to date by date jump here and skip both sync checks. The monthly count below
 ' runs for every row.
