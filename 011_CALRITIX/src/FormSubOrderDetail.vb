@@ -298,6 +298,7 @@ Public Class FormSubOrderDetail
 
         ' CDate needs lblOrderDateValue to hold a date. It is filled only by a loaded request
         ' record or by a returned edit.
+        If lblOrderDateValue.Text = "" Then Return
         Dim objWin As New FormSubDataOrderRireki(_db, lblOrderNo.Text, Common.Text.GetDateYMD(CDate(lblOrderDateValue.Text)))
         objWin.ShowDialog(Me)
 
@@ -321,6 +322,7 @@ Public Class FormSubOrderDetail
     Private Sub btnDataHinkaiLog_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDataHinkaiLog.Click
 
         ' Same date requirement as the request history button.
+        If lblOrderDateValue.Text = "" Then Return
         Dim objWin As New FormSubDataHinkaiLog(_db, lblOrderNo.Text, Common.Text.GetDateYMD(CDate(lblOrderDateValue.Text)))
         objWin.ShowDialog(Me)
 
