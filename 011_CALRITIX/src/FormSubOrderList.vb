@@ -667,17 +667,26 @@ Public Class FormSubOrderList
                     Dim ary() As String = Split(frmDetail.ReturnValue, ",")
                     If ary.Length > 8 Then
                         LoadData()
-                        row.Cells(colOrderNo.Name).Value = ary(0)
-                        row.Cells(colOrderDate.Name).Value = Common.Text.GetDateByDigit8(ary(1))
-                        row.Cells(colPatientId.Name).Value = ary(2)
-                        row.Cells(colPatientNm.Name).Value = Me.PatientDao.GetPatientName(ary(2))
-                        row.Cells(colTimezone.Name).Value = Common.Text.GetTimezoneAllNameByID(CInt(ary(4)))
-                        row.Cells(colOrderStatus.Name).Value = Common.Text.GetOrderFlgName(CInt(ary(3)))
-                        row.Cells(colOrderStatusValue.Name).Value = ary(3)
-                        row.Cells(colEntryType.Name).Value = Common.Text.GetOrderEntryTypeName(CInt(ary(7)))
-                        row.Cells(colLastAccessDateTime.Name).Value = Common.Text.GetDateTimeByDigit14(ary(6))
-                        row.Cells(colCompleteDateTime.Name).Value = Common.Text.GetDateTimeByDigit14(ary(8))
-                        row.Cells(colCompleteStatus.Name).Value = Common.Text.GetOrderCompleteStatusName(CInt(ary(5)))
+                        row = Nothing
+                        For Each r As DataGridViewRow In Me.dgOrderList.Rows
+                            If r.Cells(colOrderNo.Name).Value IsNot Nothing AndAlso r.Cells(colOrderNo.Name).Value.ToString = ary(0) AndAlso CStr(r.Cells(colOrderDate.Name).Value) = Common.Text.GetDateByDigit8(ary(1)) Then
+                                row = r
+                                Exit For
+                            End If
+                        Next
+                        If row IsNot Nothing Then
+                            row.Cells(colOrderNo.Name).Value = ary(0)
+                            row.Cells(colOrderDate.Name).Value = Common.Text.GetDateByDigit8(ary(1))
+                            row.Cells(colPatientId.Name).Value = ary(2)
+                            row.Cells(colPatientNm.Name).Value = Me.PatientDao.GetPatientName(ary(2))
+                            row.Cells(colTimezone.Name).Value = Common.Text.GetTimezoneAllNameByID(CInt(ary(4)))
+                            row.Cells(colOrderStatus.Name).Value = Common.Text.GetOrderFlgName(CInt(ary(3)))
+                            row.Cells(colOrderStatusValue.Name).Value = ary(3)
+                            row.Cells(colEntryType.Name).Value = Common.Text.GetOrderEntryTypeName(CInt(ary(7)))
+                            row.Cells(colLastAccessDateTime.Name).Value = Common.Text.GetDateTimeByDigit14(ary(6))
+                            row.Cells(colCompleteDateTime.Name).Value = Common.Text.GetDateTimeByDigit14(ary(8))
+                            row.Cells(colCompleteStatus.Name).Value = Common.Text.GetOrderCompleteStatusName(CInt(ary(5)))
+                        End If
                     End If
 
                     ' ShowDialog does not dispose the form, so it is disposed here.
@@ -842,5 +851,16 @@ Public Class FormSubOrderList
     ''' </summary>
     Private Sub btnCloseDummy_Click(sender As Object, e As EventArgs) Handles btnCloseDummy.Click
         Me.Close()
+    End Sub
+
+    Private Sub FormSubOrderList_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        Try
+            If _db IsNot Nothing Then
+                _db.Disconnect()
+                _db = Nothing
+            End If
+        Catch ex As Exception
+
+        End Try
     End Sub
 End Class
