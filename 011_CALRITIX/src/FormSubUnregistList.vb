@@ -987,6 +987,7 @@ Public Class FormSubUnregistList
                 ' handler is skipped.
                 If p_UnSendFileCount <> IO.Directory.GetFiles(p_PoctUnsendDir).Length Then
                     MessageBox.Show("It was not output to send destination folder." & vbCrLf & "File is output to unsent folder.", "CALRITIX")
+                    IsCsvExport = False
                     Exit Sub
                 End If
             End If
@@ -1006,7 +1007,9 @@ Public Class FormSubUnregistList
             ' p_iCount was taken from the list before the export started. It only points at the
             ' same record if the reloaded list keeps the same order and count. Only the displayed
             ' send flag is refreshed here; the hidden colHostSendFlgValue keeps its old value.
-            dgUnregistList.Rows(p_RowIndex).Cells(colHostSendFlg.Name).Value = Common.Hinkai.GetHostSendFlgShortName(CType(CInt(SetUnregistList(p_iCount).HostSendFlg), Structures.KarteSendDiv))
+            If p_IsResend Then
+                dgUnregistList.Rows(p_RowIndex).Cells(colHostSendFlg.Name).Value = Common.Hinkai.GetHostSendFlgShortName(CType(CInt(SetUnregistList(p_iCount).HostSendFlg), Structures.KarteSendDiv))
+            End If
             ' Messages appear only for the Resend button, because registrations clear p_IsResend
             ' before exporting.
             If p_IsResend Then
@@ -1026,6 +1029,7 @@ Public Class FormSubUnregistList
 
         Catch ex As Exception
             MyCommon.OutputLog(CLASS_NAME, "p_MeasExportExited", 1, "p_MeasExportExited Error. " & ex.Message)
+            IsCsvExport = False
         End Try
     End Sub
 
@@ -1249,9 +1253,12 @@ Public Class FormSubUnregistList
                                 End If
                             End If
                         Next
-                        _db.CommitTransaction()
+                        If blnResult Then
+                            _db.CommitTransaction()
+                        End If
                     Catch ex As Exception
                         MyCommon.OutputLog(CLASS_NAME, "btnDelete_Click", 1, "Delete error" & ex.Message)
+                        blnResult = False
                     End Try
 
                     'データ削除
@@ -1338,16 +1345,17 @@ Public Class FormSubUnregistList
                                     Exit For
                                 End If
 
-                                ' Grid row i is read as SetUnregistList(i). This holds only while
-                                ' the rows stay in the order LoadData filled them from the list.
+                                ' The list entry for grid row i is looked up by its keys, so the
+                                ' grid's sort order does not matter.
                                 ' The patient ID and order date shown in the grid are copied into
                                 ' the record so ConvertHinkai writes those values.
-                                SetUnregistList(i).PatientId = .Item(colPatientId.Name, i).Value
-                                SetUnregistList(i).OrderDate = .Item(colOrderDateHinkai.Name, i).Value
+                                Dim iList As Integer = GetDgListIndex(.Item(colPatientId.Name, i).Value.ToString, Replace(.Item(colMeasDay.Name, i).Value.ToString, "/", ""), Replace(.Item(colMeasTime.Name, i).Value.ToString, ":", ""), .Item(colGlucoseValue.Name, i).Value.ToString, strOrderNo, strSerialNo)
+                                SetUnregistList(iList).PatientId = .Item(colPatientId.Name, i).Value
+                                SetUnregistList(iList).OrderDate = .Item(colOrderDateHinkai.Name, i).Value
 
                                 'DataHinkai逆変換 データ血糖,operation_logへ追加する
                                 rec = New Common.DataHinkaiDao.DataHinkai
-                                rec = ConvertHinkai(SetUnregistList(i))
+                                rec = ConvertHinkai(SetUnregistList(iList))
 
                                 'INSERT前にすでにREGISTERED_FLG=1のデータが存在するか。 
                                 If DataHinkaiDao.IsExistsOrderNo(rec.OrderNo, rec.OrderDate) Then
@@ -1431,6 +1439,8 @@ Public Class FormSubUnregistList
                         If blnIsTransacted Then
                             _db.RollbackTransaction()
                         End If
+                        MyCommon.OutputLog(CLASS_NAME, "btnRegist_Click", 1, "Registry error" & ex.Message)
+                        MessageBox.Show("Unable to register.", "CALRITIX")
                     End Try
 
                     ' リストの再検索
@@ -1517,7 +1527,7 @@ Public Class FormSubUnregistList
         Select Case prmByoto
             Case "All"
                 GetSetByotoId = "ALL"
-            Case "Ward is not set."
+            Case "Ward is not set.", ""
                 GetSetByotoId = "UN"
             Case Else
                 GetSetByotoId = GetByotoID()
@@ -1589,10 +1599,11 @@ Public Class FormSubUnregistList
                 ' copied directly.
                 dtMeasDay = TimeZoneDao.GetMeasDate(dtMeasDay, .MeasTime)
                 .SaveDay = dtMeasDay.ToString("yyyyMMdd")
-                ' Save_Tz is set only when the result carries a time zone.
+                ' When the result carries no time zone, Save_Tz is taken from the table.
                 If prmData.MeasTz = "" Then
                     'テーブルから取得
                     Dim tz As String = TimeZoneDao.GetTimeZoneIdx(prmData.MeasTime)
+                    .Save_Tz = tz
                 Else
                     .Save_Tz = prmData.MeasTz
                 End If
@@ -1634,5 +1645,16 @@ Public Class FormSubUnregistList
             Throw ex
         End Try
     End Function
+
+    Private Sub FormSubUnregistList_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        Try
+            If _db IsNot Nothing Then
+                _db.Disconnect()
+                _db = Nothing
+            End If
+        Catch ex As Exception
+
+        End Try
+    End Sub
 
 End Class
