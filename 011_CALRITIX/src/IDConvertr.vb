@@ -122,8 +122,8 @@ Public Class IDConvertr
 
             ' Digit counts are parsed only for the enabled directions, so a disabled direction
             ' keeps whatever count it had before. The flags are already assigned when parsing
-            ' starts. A parse failure, such as "" for an enabled direction, shows an error box
-            ' and is not rethrown to the caller.
+            ' starts. A parse failure, such as "" for an enabled direction, shows an error box,
+            ' turns off each direction whose digit count is not a number, and is not rethrown.
             If IsPatientIdWriteConv = True Then
                 PatientIDWriteDegit = Int32.Parse(prmPatientWriteDegit)
             End If
@@ -140,6 +140,10 @@ Public Class IDConvertr
         Catch oExcept As Exception
 
             MessageBox.Show(" Unable to obtain ID conversion argument." + oExcept.Message, "CALRITIX", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            _IsPatientIdWriteConv = _IsPatientIdWriteConv AndAlso Int32.TryParse(prmPatientWriteDegit, PatientIDWriteDegit)
+            _IsPatientIdReadConv = _IsPatientIdReadConv AndAlso Int32.TryParse(prmPatientReadDegit, PatientIDReadDegit)
+            _IsMeasIdWriteConv = _IsMeasIdWriteConv AndAlso Int32.TryParse(prmMeasWriteDegit, MeasIDWriteDegit)
+            _IsMeasIdReadConv = _IsMeasIdReadConv AndAlso Int32.TryParse(prmMeasReadDegit, MeasIDReadDegit)
 
         End Try
 
