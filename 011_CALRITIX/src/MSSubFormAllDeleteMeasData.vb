@@ -268,6 +268,10 @@ Public Class MSSubFormAllDeleteMeasData
 
                     '処理実施
                     cntHinkaiWK = mclsDataHinkaiDao.DeleteHinkaiDatabyPaitentMeasDay(PatientId, dateDelete)
+                    If cntHinkaiWK = -1 Then
+                        cntHinkai = -1
+                        Exit For
+                    End If
                     ' Running total across all patients for the final message.
                     cntHinkai = cntHinkai + cntHinkaiWK
                 Next
