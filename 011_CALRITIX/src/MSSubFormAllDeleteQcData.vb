@@ -394,6 +394,10 @@ Public Class MSSubFormAllDeleteQcData
                     Dim measday As String = CDate(Common.Text.GetDateByDigit8(recSerialMeasday)).AddYears(CInt(-CDbl(Me.txtLastMeasDate.Text))).ToString("yyyyMMdd")
                     'データの削除
                     res = mclsDataQCDataDao.DeleteDatabySerialMeasDay(serialNum, measday)
+                    If res = -1 Then
+                        cnt = -1
+                        Exit For
+                    End If
                     cnt = cnt + res
                 Next
             Else
