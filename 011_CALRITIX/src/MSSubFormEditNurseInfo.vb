@@ -99,6 +99,7 @@ Public Class MSSubFormEditNurseInfo
         If (bRData(1) = &H15) Then
             MsgBox("HCP information does not exist.", MsgBoxStyle.SystemModal)
             Me.Enabled = True
+            Exit Sub
         End If
 
         '送信文字列取得
