@@ -151,6 +151,7 @@ Public Class MSSubFormEditPatientInfo
             Case 1
                 If bRData(1) = &H15 Then
                     MsgBox("Communication is abnormal.", MsgBoxStyle.SystemModal)
+                    ReceiveProc = Nothing
                     Me.Enabled = True
                     Exit Sub
                 End If
