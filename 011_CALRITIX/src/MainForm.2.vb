@@ -67,13 +67,14 @@ Partial Public Class MainForm
                     Try
                         '終了を指示する
                         If Not pro.CloseMainWindow Then
-                            pro.Close()             '終了指示が正常にいかない場合はプロセスを抹殺する
+                            pro.Kill()              '終了指示が正常にいかない場合はプロセスを抹殺する
                             pro.Dispose()
                             blUnloaded = True
                         End If
                     Finally
                         'プロセスが終了しなかった場合は強制終了
                         If Not blUnloaded Then
+                            If Not pro.WaitForExit(5000) Then pro.Kill()
                             pro.Close()
                             pro.Dispose()
                         End If
@@ -158,17 +159,19 @@ Partial Public Class MainForm
     '**************************************************************************************************
     Private Sub MainForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim i As Int32
-        'Unregister device notification
-        HIDCommCntr.hid_unregister_notification()
-        ' Device notifications are unregistered before the threads stop, so no new arrival is
-        ' handled while the devices close.
-        HIDCommCntr.ThreadAbortAll()
+        If HIDCommCntr IsNot Nothing Then
+            'Unregister device notification
+            HIDCommCntr.hid_unregister_notification()
+            ' Device notifications are unregistered before the threads stop, so no new arrival is
+            ' handled while the devices close.
+            HIDCommCntr.ThreadAbortAll()
 
-        'Close all HID (Human Interface Device)
-        For i = 1 To 10
-            HIDCommCntr.hid_close(i)
-        Next i
-        HIDCommCntr = Nothing
+            'Close all HID (Human Interface Device)
+            For i = 1 To 10
+                HIDCommCntr.hid_close(i)
+            Next i
+            HIDCommCntr = Nothing
+        End If
         NotifyIcon1.Visible = False
         NotifyIcon1.Dispose()
     End Sub
@@ -210,6 +213,10 @@ Partial Public Class MainForm
             ' Begins receiving
             StartReceive(client)
         Catch ex As Exception
+            If client IsNot Nothing Then
+                client.Close()
+                client = Nothing
+            End If
             MessageBox.Show("InitSocket Error" + ex.Message)
         End Try
 
