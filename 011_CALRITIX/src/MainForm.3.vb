@@ -72,7 +72,8 @@ Partial Public Class MainForm
             Timer1.Start()
 
         Catch ex As Exception
-
+            MyCommon.OutputLog(CLASS_NAME, "InitForm", 1, "Error occurred when initializing the form." + ex.Message)
+            MsgBox("Error occurred when initializing the form." + vbCrLf + ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, "CALRITIX")
         End Try
     End Sub
 
@@ -589,15 +590,19 @@ Partial Public Class MainForm
 
                     '** Same as in OnComm **
                     'The initialization process of the instrument from which communication state confirmed
-                    USBOnComm(iTblNo)
+                    Try
+                        USBOnComm(iTblNo)
+                    Catch ex As Exception
+                        MyCommon.OutputLog(CLASS_NAME, "TaskProc0107", 1, "Error occurred when initializing a newly connected device." + ex.Message)
+                    End Try
 
                 Next
             Catch ex As Exception
-
+                MyCommon.OutputLog(CLASS_NAME, "TaskProc0107", 1, "Error occurred when initializing a newly connected device." + ex.Message)
             End Try
         End If
 
-        ' The countdown restarts even when the scan threw, because the exception is swallowed
+        ' The countdown restarts even when the scan threw, because the exception is caught
         ' above.
         intTimer = 100
 
