@@ -169,8 +169,9 @@ Partial Public Class MainForm
             dtList = objDBAccess.GetDataTable(strSQL)
             If dtList.Rows.Count = 1 Then
                 ' If any of UPDATE_TIME2 to UPDATE_TIME8 is missing, Item throws. The catch then
-                ' appends UPDATE_TIME after the entries already added. For example, a table with
-                ' only UPDATE_TIME yields two entries, both holding UPDATE_TIME.
+                ' removes the entries already added and appends UPDATE_TIME alone. For example, a
+                ' table with only UPDATE_TIME yields one entry holding UPDATE_TIME.
+                Dim intStartCnt As Integer = aryUpDateList.Count
                 Try
                     aryUpDateList.Add(dtList.Rows(0).Item("UPDATE_TIME").ToString & "")
                     aryUpDateList.Add(dtList.Rows(0).Item("UPDATE_TIME2").ToString & "")
@@ -181,6 +182,7 @@ Partial Public Class MainForm
                     aryUpDateList.Add(dtList.Rows(0).Item("UPDATE_TIME7").ToString & "")
                     aryUpDateList.Add(dtList.Rows(0).Item("UPDATE_TIME8").ToString & "")
                 Catch Excep As Exception
+                    aryUpDateList.RemoveRange(intStartCnt, aryUpDateList.Count - intStartCnt)
                     aryUpDateList.Add(dtList.Rows(0).Item("UPDATE_TIME").ToString & "")
                 End Try
             Else
@@ -315,10 +317,9 @@ Partial Public Class MainForm
     '                  WORK_POCT_PNAME_SYNC
     '------------------------------------------------------------------------------
     Public Function blUpdateSyncPInfoAllData() As Boolean
-        ' The DELETE is committed in its own transaction before the new rows are read and
-        ' inserted. If the select or any insert then fails, only the inserts are rolled back, so
-        ' WORK_POCT_PNAME_SYNC is left empty. The same happens when no patient rows exist, and
-        ' that case still returns True.
+        ' The DELETE and the inserts share one transaction. If the select or any insert fails,
+        ' the delete is rolled back as well. When no patient rows exist, the delete is committed,
+        ' WORK_POCT_PNAME_SYNC is left empty, and that case still returns True.
         Dim objDBAccess As CALRITIX.Common.DBCommon = New CALRITIX.Common.DBCommon
         Dim dtInfPat As New DataTable
         Dim dtInfZone As New DataTable
@@ -352,7 +353,6 @@ Partial Public Class MainForm
                 strSQL = "DELETE FROM " & strMasterTable
                 objDBAccess.BeginTransaction()
                 objDBAccess.ExecuteSQL(strSQL)
-                objDBAccess.CommitTransaction()
             Catch Excep As Exception
                 Try
                     objDBAccess.RollbackTransaction()
@@ -388,6 +388,7 @@ Partial Public Class MainForm
 
             'If no synchronous patient information exists, synchronisation process ends
             If dtInfPat.Rows.Count = 0 Then
+                objDBAccess.CommitTransaction()
                 Try
                     objDBAccess.Disconnect()
                 Catch ex As Exception
@@ -428,7 +429,6 @@ Partial Public Class MainForm
             strSQL = strSQL & ") VALUES ("
 
             Try
-                objDBAccess.BeginTransaction()
 
                 ' The loop counts from 1, so rows are read at intRecNo - 1.
                 For intRecNo = 1 To intCurrectCnt
@@ -469,7 +469,7 @@ Partial Public Class MainForm
                     Dim intVal As Integer
 
                     'Limit values
-                    intVal = CInt(Val(dtInfPat.Rows(intRecNo - 1).Item("NORMAL_MIN")))
+                    intVal = CInt(Val(dtInfPat.Rows(intRecNo - 1).Item("NORMAL_MIN").ToString))
                     'Replace (if out of range) with initial value
                     If intVal < 10 Or MAX_LOW_VALUE < intVal Then
                         intVal = Def_LOW_VALUE
@@ -479,7 +479,7 @@ Partial Public Class MainForm
                     strRow = strRow & "" & intVal.ToString & ", "
 
                     'High value
-                    intVal = CInt(Val(dtInfPat.Rows(intRecNo - 1).Item("NORMAL_MAX")))
+                    intVal = CInt(Val(dtInfPat.Rows(intRecNo - 1).Item("NORMAL_MAX").ToString))
                     'Replace (if out of range) with initial value
                     If intVal < MIN_HIGH_VALUE Or MAX_HIGH_VALUE < intVal Then
                         intVal = Def_HIGH_VALUE
@@ -509,6 +509,7 @@ Partial Public Class MainForm
 
         Catch Excep As Exception
             Try
+                objDBAccess.RollbackTransaction()
                 objDBAccess.Disconnect()
             Catch Excep2 As Exception
             End Try
