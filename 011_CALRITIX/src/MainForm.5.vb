@@ -174,7 +174,7 @@ Partial Public Class MainForm
                             ' Val reads only the leading number of the text. For example, "95.5
                             ' mg" gives 95.5, and CInt rounds it to 96. Text with no leading
                             ' number gives 0, which is below 10, so the default 70 is used.
-                            lngWork = CInt(Val(tblINF_PATIENT.Rows(i - 1).Item("NORMAL_MIN")))
+                            lngWork = CInt(Val(Convert.ToString(tblINF_PATIENT.Rows(i - 1).Item("NORMAL_MIN"), Globalization.CultureInfo.InvariantCulture)))
                             If (lngWork < 10 Or MAX_LOW_VALUE < lngWork) Then
                                 lngWork = Def_LOW_VALUE
                             End If
@@ -184,7 +184,7 @@ Partial Public Class MainForm
 
                             ' Same rule for the upper limit. For example, 150 gives 180, and 800
                             ' is kept.
-                            lngWork = CInt(Val(tblINF_PATIENT.Rows(i - 1).Item("NORMAL_MAX")))
+                            lngWork = CInt(Val(Convert.ToString(tblINF_PATIENT.Rows(i - 1).Item("NORMAL_MAX"), Globalization.CultureInfo.InvariantCulture)))
                             If (lngWork < MIN_HIGH_VALUE Or MAX_HIGH_VALUE < lngWork) Then
                                 lngWork = Def_HIGH_VALUE
                             End If
@@ -434,6 +434,7 @@ Partial Public Class MainForm
 
             intRet = objMyByoto.GetByotoInfo(tByotoInfo)
             If intRet = -1 Then
+                objDBCA.Disconnect()
                 blUpdateSyncNInfoDataPrecedence = False
                 Exit Function
             End If
@@ -444,6 +445,7 @@ Partial Public Class MainForm
                     If intRet = -1 Then
                         ' Output Log
                         MyCommon.OutputLog(CLASS_NAME, "blUpdateSyncNInfoDataPrecedence", 1, "Error occurred when obtaining user information that is set for every ward." & objMyByoto.Message)
+                        objDBCA.Disconnect()
                         blUpdateSyncNInfoDataPrecedence = False
                         Exit Function
                     End If
@@ -454,6 +456,7 @@ Partial Public Class MainForm
             If intRet = -1 Then
                 ' Output Log
                 MyCommon.OutputLog(CLASS_NAME, "blUpdateSyncNInfoDataPrecedence", 1, "Error occurred when obtaining usual user information." & objMyByoto.Message)
+                objDBCA.Disconnect()
                 blUpdateSyncNInfoDataPrecedence = False
                 Exit Function
             End If
@@ -485,15 +488,14 @@ Partial Public Class MainForm
                     ' Delete all Synchronous user information
                     ' Preparation of SQL
                     Try
-                        ' The delete commits in its own transaction before the inserts start, so a
-                        ' failed insert leaves the table empty.
+                        ' The delete stays in the transaction that the inserts below commit, so a
+                        ' failed insert rolls the delete back as well.
                         objDBCA.BeginTransaction()
                         strSQL = "DELETE FROM " & strTBL_WORK_POCT_UNAME_SYNC
 
                         ' Delete SQL
                         objDBCA.ExecuteSQL(strSQL)
 
-                        objDBCA.CommitTransaction()
                         ' Delete completion
                     Catch ex As Exception
                         Try
@@ -553,11 +555,11 @@ Partial Public Class MainForm
                 strSQLInsert = strSQLInsert & "USER_ID,"       'User_ID
                 strSQLInsert = strSQLInsert & "USER_KANANAME"       'kana Name
                 strSQLInsert = strSQLInsert & ") VALUES ("
-                ' All inserts run in one transaction, so a failure rolls back every user written
-                ' in this call.
+                ' All inserts run in one transaction, the delete's one when the table existed, so a
+                ' failure rolls back every user written in this call and the delete.
                 Try
                     ' Begin_transaction
-                    objDBCA.BeginTransaction()
+                    If blResult = False Then objDBCA.BeginTransaction()
                     For i = 1 To intRecordCount
 
                         ' Insert SQL preparation (record value addition)
