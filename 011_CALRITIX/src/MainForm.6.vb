@@ -107,16 +107,14 @@ Partial Public Class MainForm
         Try
 
             strSQL = ""
-            ' The delete commits in its own transaction before the inserts start. If a later
-            ' insert fails, the table is left empty rather than holding the old rows.
+            ' The delete and the inserts share one transaction. If the select or a later insert
+            ' fails, the delete is rolled back as well and the table keeps its old rows.
             Try
                 '全データWORK削除(DELETE)
                 strSQL = "DELETE FROM " & TABLE_NAME_SYNC
                 ' トランザクション開始宣言
                 db.BeginTransaction()
                 db.ExecuteSQL(strSQL)
-                ' トランザクションコミット
-                db.CommitTransaction()
 
             Catch ex As Exception
                 Try
@@ -141,6 +139,7 @@ Partial Public Class MainForm
 
             '読込データが 0 レコードの場合（０件）
             If dtbData.Rows.Count = 0 Then
+                db.CommitTransaction()
                 'DB切断する
                 Try
                     db.Disconnect()
@@ -168,8 +167,6 @@ Partial Public Class MainForm
                 strSQLBase = strSQLBase & ") VALUES ("
 
                 Try
-                    ' トランザクション開始宣言
-                    db.BeginTransaction()
 
                     'WORK格納SQL文を発行
                     For intRowCnt = 1 To intRecCnt
@@ -193,8 +190,7 @@ Partial Public Class MainForm
                     OutputLog(CLASS_NAME, "blUpdateSyncNInfoData", 2, intRecCnt & "data (all users)")
 
                 Catch ex As Exception
-                    ' All inserts of this call roll back together, but the delete committed
-                    ' earlier stays in effect.
+                    ' All inserts of this call roll back together with the delete.
                     Try
                         ' トランザクション処理のロールバック
                         db.RollbackTransaction()
@@ -213,6 +209,7 @@ Partial Public Class MainForm
 
         Catch ex As Exception
             Try
+                db.RollbackTransaction()
                 'DB切断する
                 db.Disconnect()
             Catch ex2 As Exception
@@ -972,7 +969,7 @@ Public Class MainModeControl
             blReqDataRecv = False
             Select Case StateValue
                 Case Status.Idle
-                    If bWaitSetting = -1 Then
+                    If bWaitSetting = 255 Then
                         blReqDataRecv = False
                         Exit Select
                     End If
@@ -981,7 +978,7 @@ Public Class MainModeControl
                     intReqCounter = 1
                 Case Status.Data_receive
                     '２つ目以降のデータ受信があるときは多重カウント
-                    If bWaitSetting = -1 Then
+                    If bWaitSetting = 255 Then
                         blReqDataRecv = False
                         Exit Select
                     End If
@@ -1008,6 +1005,7 @@ Public Class MainModeControl
                 Case Status.Idle
                     StateValue = Status.Setting
                     blReqSetting = True
+                    bWaitSetting = 0
                 Case Status.Data_receive
                     blReqSetting = False
                     bWaitSetting = 255
@@ -1064,7 +1062,7 @@ Public Class MainModeControl
 
             Select Case StateValue
                 Case Status.Idle, Status.Data_receive
-                    If bWaitSetting = -1 Then
+                    If bWaitSetting = 255 Then
                         bWaitSetting = 0
                         ' RaiseEvent runs the handlers synchronously while the lock is still held.
                         ' Another thread calling into this object waits until they return. The
@@ -1086,7 +1084,9 @@ Public Class MainModeControl
     Friend Sub ReqHID(ByVal intTblNo As Integer, ByVal intReqSoc As Integer)
         ' CByte throws OverflowException when intReqSoc is below 0 or above 255, so only values
         ' that fit in a byte can be stored as a request.
-        bReqHIDRecv(intTblNo) = CByte(intReqSoc)
+        SyncLock Me
+            bReqHIDRecv(intTblNo) = CByte(intReqSoc)
+        End SyncLock
     End Sub
 
     Friend Function intRecvHID(ByVal intTblNo As Integer) As Integer
