@@ -134,7 +134,7 @@ Public Class MasterErrorInfoDao
                 Dim sMasterError As MasterErrorData = sErrorMasPar.Value
 
                 'エラーIDで比較　＝一致した情報がある場合の処理
-                If sMasterError.strErrorNo.Equals(strErrorFullID) Then
+                If String.Equals(sMasterError.strErrorNo, strErrorFullID) Then
 
                     'エラー項目採用し終了
                     Return sMasterError.strErrorNo
@@ -205,7 +205,7 @@ Public Class MasterErrorInfoDao
                 Dim sMasterError As MasterErrorData = sErrorMasPar.Value
 
                 'エラーIDで比較　＝一致した情報がある場合の処理
-                If sMasterError.strErrorNo.Equals(strErrorFullID) Then
+                If String.Equals(sMasterError.strErrorNo, strErrorFullID) Then
 
                     'エラー項目採用し終了
                     Return sMasterError.strErrorExplanation
@@ -273,7 +273,7 @@ Public Class MasterErrorInfoDao
                 Dim sMasterError As MasterErrorData = sErrorMasPar.Value
 
                 'エラーIDで比較　＝一致した情報がある場合の処理
-                If sMasterError.strErrorNo.Equals(strErrorFullID) Then
+                If String.Equals(sMasterError.strErrorNo, strErrorFullID) Then
 
                     'エラー項目採用し終了
                     Return sMasterError.strErrorDispEnable
