@@ -161,7 +161,7 @@ Module ModuleGeneral
     ''' the bytes copied so far.
     ''' </summary>
     Public Sub ByteCopy(bSorce() As Byte, bDestination() As Byte)
-        Dim i As Byte
+        Dim i As Integer
         Try
             For i = 1 To bDestination.Count
                 bDestination(i - 1) = bSorce(i - 1)
