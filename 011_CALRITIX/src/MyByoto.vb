@@ -921,12 +921,14 @@ Public Class MyByoto
             ret = GetSyncPatientDataTable(dt_now)
             If ret = -1 Then
                 bEqualsFlg = False
+                Return
             End If
 
             '-- メータにセットされているデータを取得 --
             ret = GetNowMeterPatientDataTable(strSerialNo, dt_meter)
             If ret = -1 Then
                 bEqualsFlg = False
+                Return
             End If
 
             '-- 件数の一致チェック --
@@ -980,12 +982,14 @@ Public Class MyByoto
             ret = GetSyncUserDataTable(dt_now)
             If ret = -1 Then
                 bEqualsFlg = False
+                Return
             End If
 
             '-- メータにセットされているデータを取得 --
             ret = GetNowMeterUserDataTable(strSerialNo, dt_meter)
             If ret = -1 Then
                 bEqualsFlg = False
+                Return
             End If
 
             '-- 件数の一致チェック --
