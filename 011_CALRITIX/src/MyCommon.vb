@@ -166,14 +166,17 @@ Public Class MyCommon
     ''' </summary>
     Public Shared Sub DeleteOldFile(ByVal strFolder As String, ByVal nDelDay As Integer)
 
-        ' Any exception ends the whole pass, and files not yet reached stay until the next call.
+        ' A file that cannot be deleted is skipped and the pass goes on with the remaining files.
         Try
             If System.IO.Directory.Exists(strFolder) = True Then
                 Dim arrFiles() As String = System.IO.Directory.GetFiles(strFolder)
                 For i As Integer = arrFiles.Length - 1 To 0 Step -1
                     '何日前の制限を超えたら削除
                     If DateDiff(DateInterval.Day, System.IO.File.GetCreationTime(arrFiles(i)), Now) > nDelDay Then
-                        System.IO.File.Delete(arrFiles(i))
+                        Try
+                            System.IO.File.Delete(arrFiles(i))
+                        Catch exDel As Exception
+                        End Try
                     End If
                 Next
             End If
@@ -196,12 +199,15 @@ Public Class MyCommon
         sf.FormatFlags = Drawing.StringFormatFlags.MeasureTrailingSpaces
         '長さが収まっていればその行でOK
         sz = g.MeasureString(strLine, f, nWidth * 2, sf)
+        sf.Dispose()
         If sz.Width <= nWidth Then
             Return strLine
         End If
 
-        ' Takes the longest prefix that fits, then wraps the remainder recursively.
+        ' Takes the longest prefix that fits, or one character when none fits, then wraps the remainder recursively.
         strWk = AdjustImageString2(strLine, g, f, nWidth)
+        If strWk.Length = 0 AndAlso strLine.Length > 0 Then strWk = strLine.Substring(0, 1)
+        If strWk.Length = strLine.Length Then Return strLine
         strLine = strLine.Substring(strWk.Length)
         strNext = AdjustImageString(strLine, g, f, nWidth)
 
@@ -227,11 +233,13 @@ Public Class MyCommon
             sz = g.MeasureString(strLine.Substring(0, l + 1), f, nWidth * 2, sf)
             If sz.Width > nWidth Then
                 '１つ前の長さを返す
+                sf.Dispose()
                 Return strLine.Substring(0, l)
             End If
         Next
 
         '折り返しなしの時は、文字列全体を返す
+        sf.Dispose()
         Return strLine
 
     End Function
@@ -487,12 +495,15 @@ Public Class MyCommon
                     ' Appends in code page 932. Each line holds timestamp, level, FileName,
                     ' MethodName and Message, joined by commas with no quoting.
                     Dim d As New System.IO.StreamWriter(strFolder & strFileName, True, System.Text.Encoding.GetEncoding(932))
-                    d.WriteLine(System.DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss fff") & "," & _
+                    Try
+                        d.WriteLine(System.DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss fff") & "," & _
                                     strWriteLevel & "," & _
                                     FileName & "," & _
                                     MethodName & "," & _
                                     Message)
-                    d.Close()
+                    Finally
+                        d.Close()
+                    End Try
                 Catch ex As Exception
                 End Try
             End If
