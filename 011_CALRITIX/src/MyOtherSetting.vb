@@ -401,16 +401,25 @@ Public Class MyOtherSetting
             Else
                 strFlgVal = "OFF"
             End If
-            ' This loop repeats until the call returns True. An exception waits 100 ms before the
-            ' next try, but a False result retries at once with no pause.
+            ' This loop repeats until the call returns True, for a limited number of tries. Each
+            ' failed try, an exception or a False result, waits 100 ms before the next one.
             Do Until strFlg = True
                 Try
 
                     strFlg = CALRITIX.Common.XML.SetValueBySettingConfigSVDBCheck("env", "SVDbCheckFlg", strFlgVal)
 
                 Catch ex As Exception
-                    Threading.Thread.Sleep(100)
+                    If wk >= 30 Then Throw
                 End Try
+                If strFlg = False Then
+                    If wk >= 30 Then
+                        mMessage = "Unable to update setting file."
+                        UpdateSVDBCheckConfig = -1
+                        Exit Function
+                    End If
+                    wk = wk + 1
+                    Threading.Thread.Sleep(100)
+                End If
             Loop
             UpdateSVDBCheckConfig = 0
         Catch excpt As Exception
