@@ -994,6 +994,10 @@ Public Class MyPUSetting
                 sqlWhere &= " " & strRoomNoName & " LIKE '" & EscapeSql(RoomNo) & "%' "
             End If
 
+            If strByotoICodes = String.Empty Then
+                strByotoICodes = "NULL"
+            End If
+
             ' When isAllPatient is True the keyword lookup and this filter are both skipped, so
             ' BelongingByoto is ignored.
             If (Not isAllPatient) Then
@@ -2348,11 +2352,12 @@ Public Class MyPUSetting
                             ' written, and no local row is created.
                             If (karteOption) Then
                                 strMessage = infkarteOptionData.KnjTblName
-                                If Not SetKartePatientData(strError, blnKarteExists, tempPatient, infkarteOptionData) Then
+                                Dim strKarteError As String = ""
+                                If Not SetKartePatientData(strKarteError, blnKarteExists, tempPatient, infkarteOptionData) Then
                                     If String.Empty.Equals(strError) Then
-                                        strError = strMessage & "Unable to obtain." & Space(1) & strError
+                                        strError = strMessage & "Unable to obtain." & Space(1) & strKarteError
                                     Else
-                                        strError = strError & vbNewLine & strMessage & "Unable to obtain." & Space(1) & strError
+                                        strError = strError & vbNewLine & strMessage & "Unable to obtain." & Space(1) & strKarteError
                                     End If
                                     bErrF = True
                                 End If
@@ -2404,11 +2409,12 @@ Public Class MyPUSetting
 
                             If (karteOption) Then
                                 strMessage = infkarteOptionData.KnjTblName
-                                If Not SetKartePatientData(strError, blnKarteExists, tempPatient, infkarteOptionData) Then
+                                Dim strKarteError As String = ""
+                                If Not SetKartePatientData(strKarteError, blnKarteExists, tempPatient, infkarteOptionData) Then
                                     If String.Empty.Equals(strError) Then
-                                        strError = strMessage & "Unable to obtain." & Space(1) & strError
+                                        strError = strMessage & "Unable to obtain." & Space(1) & strKarteError
                                     Else
-                                        strError = strError & vbNewLine & strMessage & "Unable to obtain." & Space(1) & strError
+                                        strError = strError & vbNewLine & strMessage & "Unable to obtain." & Space(1) & strKarteError
                                     End If
                                     bErrF = True
                                 End If
@@ -2534,15 +2540,17 @@ Public Class MyPUSetting
                             If (karteOption) Then
                                 ' bErrCheckF receives SetInfMeasUserData's found or not-found
                                 ' result. The insert below runs in both cases.
-                                If Not SetInfMeasUserData(strError, bErrCheckF, tempInfMeasUserData, infkarteOptionData) Then
+                                Dim strKarteError As String = ""
+                                If Not SetInfMeasUserData(strKarteError, bErrCheckF, tempInfMeasUserData, infkarteOptionData) Then
                                     If String.Empty.Equals(strError) Then
-                                        strError = "Unable to obtain INF_MEAS_USER." & Space(1) & strError
+                                        strError = "Unable to obtain INF_MEAS_USER." & Space(1) & strKarteError
                                     Else
-                                        strError = strError & vbNewLine & "Unable to obtain INF_MEAS_USER." & Space(1) & strError
+                                        strError = strError & vbNewLine & "Unable to obtain INF_MEAS_USER." & Space(1) & strKarteError
                                     End If
                                     ' The first failure returns -1 straight away, so users after
                                     ' it in the list are not processed. strError is built here but
                                     ' not copied to Message.
+                                    db.Disconnect()
                                     Return ExitCodeAbnormal
                                 End If
                             End If
@@ -2552,6 +2560,7 @@ Public Class MyPUSetting
                                 Else
                                     strError = strError & vbNewLine & "Unable to add INF_MEAS_USER." & Space(1) & addData.ErrorMsg
                                 End If
+                                db.Disconnect()
                                 Return ExitCodeAbnormal
                             End If
                         End If
@@ -2570,12 +2579,14 @@ Public Class MyPUSetting
                             tempInfMeasUserData.UserId = CType(aryPUList(nCnt), UserInfo).UserID
                             tempInfMeasUserData.UpdateDate = Now.ToString("yyyyMMdd")
                             If (karteOption) Then
-                                If Not SetInfMeasUserData(strError, bErrCheckF, tempInfMeasUserData, infkarteOptionData) Then
+                                Dim strKarteError As String = ""
+                                If Not SetInfMeasUserData(strKarteError, bErrCheckF, tempInfMeasUserData, infkarteOptionData) Then
                                     If String.Empty.Equals(strError) Then
-                                        strError = "Unable to obtain INF_MEAS_USER." & Space(1) & strError
+                                        strError = "Unable to obtain INF_MEAS_USER." & Space(1) & strKarteError
                                     Else
-                                        strError = strError & vbNewLine & "Unable to obtain INF_MEAS_USER." & Space(1) & strError
+                                        strError = strError & vbNewLine & "Unable to obtain INF_MEAS_USER." & Space(1) & strKarteError
                                     End If
+                                    db.Disconnect()
                                     Return ExitCodeAbnormal
                                 End If
                             End If
@@ -2585,6 +2596,7 @@ Public Class MyPUSetting
                                 Else
                                     strError = strError & vbNewLine & "Unable to update INF_MEAS_USER." & Space(1) & semiData.ErrorMsg
                                 End If
+                                db.Disconnect()
                                 Return ExitCodeAbnormal
                             End If
                         End If
