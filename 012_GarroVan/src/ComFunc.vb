@@ -69,7 +69,7 @@ Public Module ComFunc
         ''' ADDRESSから5件前のデータを読み込み、チェックを行います。
         ''' ビープ音が鳴り、写真を取り直します。
         ''' 写真を取り直し後には、次のアドレスの分から測定データを読み出し、MEAS_DATA_CALCへジャンプ</summary>
-        MEAS_DATA_CALC_RETRY = 7
+        MEAS_DATA_CALC_RETRY
 
         ''' <summary>チェックサム更新目的(gmn_hyoji_fileのみ再度更新) </summary>
         UPDATE_CHECK_SUM_GMN_HYOJI_SHIJI = 20
