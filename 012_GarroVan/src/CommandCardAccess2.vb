@@ -40,9 +40,9 @@ Public Class CommandCardAccess2
         ' Runs to LEN + 5, one byte past the data. That byte is the still-zero checksum slot, so
         ' it adds nothing.
         For i As Integer = 5 To aryByteCmd(3) + 5
-            SumCheck = SumCheck + aryByteCmd(i)
+            SumCheck = CByte((CInt(SumCheck) + aryByteCmd(i)) And &HFF)
         Next
-        aryByteCmd(intIndex) = (Not SumCheck) + 1
+        aryByteCmd(intIndex) = CByte((CInt(Not SumCheck) + 1) And &HFF)
         intIndex = intIndex + 1
         aryByteCmd(intIndex) = &H0
         Return aryByteCmd
