@@ -29,7 +29,11 @@ Public Class CommandPresentPassword2
             aryByteCmd(13) = PASSWORD2
             aryByteCmd(14) = PASSWORD3
             aryByteCmd(15) = PASSWORD4
-            aryByteCmd(16) = &H82
+            Dim intSum As Integer = 0
+            For i As Integer = 5 To 15
+                intSum += aryByteCmd(i)
+            Next
+            aryByteCmd(16) = CByte((&H100 - (intSum And &HFF)) And &HFF)
             aryByteCmd(17) = &H0
             Return aryByteCmd
         Catch ex As Exception
