@@ -28,7 +28,7 @@ Public MustInherit Class MemBase
         mRecvDtIndex = 0
     End Sub
     Public Function isGetFullData() As Boolean
-        If mBytRecvData.Length >= mRecvDtIndex Then
+        If mRecvDtIndex >= mBytRecvData.Length Then
             Return True
         Else
             Return False
@@ -39,6 +39,7 @@ Public MustInherit Class MemBase
         ' takes the length of value, not the size given to the constructor.
         mBytRecvData = CType(value.Clone(), Byte())
         mBytRecvDataForCalcChecksum = CType(value.Clone(), Byte())
+        mRecvDtIndex = value.Length
     End Sub
 
   
