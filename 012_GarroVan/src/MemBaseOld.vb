@@ -98,7 +98,7 @@ Public MustInherit Class MemBaseOld
         mRecvDtIndex = 0
     End Sub
     Public Function isGetFullData() As Boolean
-        If mBytRecvData.Length >= mRecvDtIndex Then
+        If mRecvDtIndex >= MemByteSizeAll() Then
             Return True
         Else
             Return False
