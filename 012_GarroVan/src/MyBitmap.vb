@@ -96,6 +96,9 @@ Public Class MyBitmap
     ''' <remarks></remarks>
     Private Function SaveGIFWithNewColorTable(ByVal image As Image, ByVal filename As String, ByVal nColors As Integer, ByVal fTransparent As Boolean) As Boolean
 
+        Dim bmpIdx As Bitmap = Nothing
+        Dim bmp As Bitmap = Nothing
+        Dim bmpLock As System.Drawing.Imaging.BitmapData = Nothing
         Try
             ' Keeps nColors within what an 8bpp palette can hold, with at least 2 entries.
             If nColors > 256 Then
@@ -109,7 +112,7 @@ Public Class MyBitmap
             Dim height As Integer = image.Height						'書き込む画像の高さ
 
             'インデックスカラー形式（8bppIndexed）Bitmapの作成
-            Dim bmpIdx As Bitmap = New Bitmap( _
+            bmpIdx = New Bitmap( _
                                         width, height, System.Drawing.Imaging.PixelFormat.Format8bppIndexed)
 
             'カスタムパレットの取得
@@ -167,7 +170,7 @@ Public Class MyBitmap
                     nAlpha = 0
                 End If
                 paletteCopy.Entries(i) = _
-                    System.Drawing.Color.FromArgb(nAlpha, CInt(ave_col_b), CInt(ave_col_g), CInt(r))
+                    System.Drawing.Color.FromArgb(nAlpha, CInt(Math.Min(255.0, Math.Max(0.0, ave_col_b))), CInt(Math.Min(255.0, Math.Max(0.0, ave_col_g))), CInt(Math.Min(255.0, Math.Max(0.0, r))))
 
             Next
 
@@ -177,7 +180,7 @@ Public Class MyBitmap
 
             ' Redrawing into 32bpp ARGB at an explicit width and height gives GetPixel a single
             ' format and keeps the source resolution from scaling the image.
-            Dim bmp As New Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+            bmp = New Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
             Dim g As Graphics = Graphics.FromImage(bmp)
             g.PageUnit = GraphicsUnit.Pixel
             g.DrawImage(image, 0, 0, width, height)
@@ -186,14 +189,14 @@ Public Class MyBitmap
             Dim rect As New Rectangle(0, 0, width, height)
             ' Rows are padded to a multiple of 4 bytes: width 10 gives stride 12, and bytes 10–11
             ' of each row stay 0.
-            Dim bmpLock As System.Drawing.Imaging.BitmapData = bmpIdx.LockBits(rect, System.Drawing.Imaging.ImageLockMode.WriteOnly, System.Drawing.Imaging.PixelFormat.Format8bppIndexed)
+            bmpLock = bmpIdx.LockBits(rect, System.Drawing.Imaging.ImageLockMode.WriteOnly, System.Drawing.Imaging.PixelFormat.Format8bppIndexed)
 
             Dim ptr As IntPtr = bmpLock.Scan0
-            Dim addr As Integer
+            Dim addr As IntPtr
             If bmpLock.Stride > 0 Then
-                addr = ptr.ToInt32()
+                addr = ptr
             Else
-                addr = ptr.ToInt32() + bmpLock.Stride * (height - 1)
+                addr = New IntPtr(ptr.ToInt64() + CLng(bmpLock.Stride) * (height - 1))
             End If
 
             Dim sPos As Integer
@@ -264,9 +267,10 @@ Public Class MyBitmap
             Next
 
             'ピクセルを対象のイメージへコピー
-            Win32API.CopyArrayTo(addr, pixs, height * sPos)
+            Marshal.Copy(pixs, 0, addr, height * sPos)
 
             bmpIdx.UnlockBits(bmpLock)
+            bmpLock = Nothing
 
             ' The indexed bitmap is discarded; only the palette and the index bytes are kept in
             ' the fields.
@@ -281,13 +285,23 @@ Public Class MyBitmap
         Catch ex As Exception
             mMessage = ex.Message
             Return False
+        Finally
+            If bmpLock IsNot Nothing Then
+                bmpIdx.UnlockBits(bmpLock)
+            End If
+            If bmp IsNot Nothing Then
+                bmp.Dispose()
+            End If
+            If bmpIdx IsNot Nothing Then
+                bmpIdx.Dispose()
+            End If
         End Try
     End Function
 
     ''' <summary>
     ''' Pixels are ordered by their signed ToArgb value, so for opaque pixels red dominates, then
-    ''' green, then blue. minColor starts at 0, so only pixels with a negative ARGB value (alpha 128
-    ''' or more) can set the low colour. maxColor starts below any Integer, so the first pixel
+    ''' green, then blue. minColor starts above any Integer, so the first pixel always sets the low
+    ''' colour. maxColor starts below any Integer, so the first pixel
     ''' always sets the high colour.
     ''' </summary>
     Private Sub GetPaletteMinMaxColor(ByVal bmp As Bitmap, ByVal nColors As Integer, ByRef nMinRGB() As Integer, ByRef nMaxRGB() As Integer, ByRef nAvgRGB() As Integer, ByRef nPaletteKbn As Integer)
@@ -299,7 +313,7 @@ Public Class MyBitmap
         Dim y As Integer
         Dim i As Integer
 
-        minColor = 0
+        minColor = 9999999999999
         maxColor = -9999999999999
 
         For i = 0 To nMinRGB.Length - 1
