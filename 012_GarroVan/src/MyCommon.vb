@@ -130,10 +130,14 @@ Public Class MyCommon
                 For i = fList.Length - 1 To 0 Step -1
                     ' DateDiff by Day counts calendar-day boundaries crossed, not 24-hour spans.
                     ' Because the test is strictly greater, nDelDay = 7 keeps files created up to
-                    ' 7 days ago. The Try wraps the whole loop, so the first failing delete ends
-                    ' the loop and the remaining files are left.
+                    ' 7 days ago. A file that cannot be deleted is skipped and the loop goes on
+                    ' with the remaining files.
                     If DateDiff(DateInterval.Day, System.IO.File.GetCreationTime(fList(i)), Now()) > nDelDay Then
-                        IO.File.Delete(fList(i))
+                        Try
+                            IO.File.Delete(fList(i))
+                        Catch exDel As Exception
+
+                        End Try
                     End If
                 Next
             End If
@@ -163,6 +167,7 @@ Public Class MyCommon
         ' wider than nWidth then shows as a width above it. MeasureTrailingSpaces makes trailing
         ' spaces count.
         szMeasure = g.MeasureString(strLine, f, CInt(nWidth * 2), sf)
+        sf.Dispose()
 
         '入力された文字次元比較　幅より小さい場合　そのまま返す
         If szMeasure.Width <= nWidth Then
@@ -172,6 +177,10 @@ Public Class MyCommon
             ' Splits off the longest prefix that fits, then wraps the rest the same way. The
             ' pieces are joined with vbNewLine, one piece per line.
             strLine1 = AdjustImageString2(strLine, g, f, nWidth)
+            If strLine1.Length = 0 AndAlso strLine.Length > 0 Then
+                strLine1 = strLine.Substring(0, 1)
+                If strLine1.Length = strLine.Length Then Return strLine
+            End If
             strLine = strLine.Substring(strLine1.Length)
             strLine2 = AdjustImageString(strLine, g, f, nWidth)
 
@@ -205,11 +214,13 @@ Public Class MyCommon
             szMeasure = g.MeasureString(strLine.Substring(0, i + 1), f, CInt(nWidth * 2), sf)
             '文字チェック　超えたときに前の分を返す
             If szMeasure.Width > nWidth Then
+                sf.Dispose()
                 Return strLine.Substring(0, i)
             End If
         Next
 
         '全部小さい場合にそのまま返す
+        sf.Dispose()
         Return strLine
 
     End Function
