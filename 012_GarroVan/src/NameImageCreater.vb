@@ -95,8 +95,12 @@ Public Class NameImageCreater
 
         'ビットマップインスタンス生成
         Dim deschul As Bitmap = New Bitmap(width, Height, PixelFormat.Format24bppRgb)
+        Dim grp As Graphics = Nothing
+        Dim sf As StringFormat = Nothing
+        Dim backBrush As System.Drawing.SolidBrush = Nothing
+        Try
 
-        Dim grp As Graphics = Graphics.FromImage(deschul)
+        grp = Graphics.FromImage(deschul)
 
 
         'フォント情報
@@ -107,7 +111,7 @@ Public Class NameImageCreater
 
         Dim nYPos As Single
 
-        Dim sf As StringFormat = New StringFormat
+        sf = New StringFormat
 
         Dim nTopMarginHeight As Single = 0.0!
         Dim nY As Single = 0.0!
@@ -232,25 +236,34 @@ Public Class NameImageCreater
         Next
 
         'デフォルト色を設定する
+        backBrush = New System.Drawing.SolidBrush(tmpBackColor)
         '上部
-        grp.FillRectangle(New System.Drawing.SolidBrush(tmpBackColor), New Drawing.Rectangle(0, 0, deschul.Width, nTopMarginHeight))
+        grp.FillRectangle(backBrush, New Drawing.Rectangle(0, 0, deschul.Width, nTopMarginHeight))
         '左部
-        grp.FillRectangle(New System.Drawing.SolidBrush(tmpBackColor), New Drawing.Rectangle(0, 0, nSidemargin, deschul.Height))
+        grp.FillRectangle(backBrush, New Drawing.Rectangle(0, 0, nSidemargin, deschul.Height))
         '右部
-        grp.FillRectangle(New System.Drawing.SolidBrush(tmpBackColor), New Drawing.Rectangle(deschul.Width - nSidemargin, 0, deschul.Width, deschul.Height))
+        grp.FillRectangle(backBrush, New Drawing.Rectangle(deschul.Width - nSidemargin, 0, deschul.Width, deschul.Height))
         '下部
-        grp.FillRectangle(New System.Drawing.SolidBrush(tmpBackColor), New Drawing.Rectangle(0, deschul.Height - nBottomMargin, deschul.Width, deschul.Height))
+        grp.FillRectangle(backBrush, New Drawing.Rectangle(0, deschul.Height - nBottomMargin, deschul.Width, deschul.Height))
 
         'Resource解放
         grp.Dispose()
 
         '画像を保存する
-        imageFile = AppDomain.CurrentDomain.BaseDirectory & DateAndTime.Now.ToString("yyyyMMddHHmmss") & ProcessPingName
+        imageFile = AppDomain.CurrentDomain.BaseDirectory & DateAndTime.Now.ToString("yyyyMMddHHmmss") & "_" & Guid.NewGuid().ToString("N") & ProcessPingName
         deschul.Save(imageFile, System.Drawing.Imaging.ImageFormat.Png)
         deschul.Dispose()
         deschul = Nothing
 
         Return imageFile
+        Finally
+            If backBrush IsNot Nothing Then backBrush.Dispose()
+            If sf IsNot Nothing Then sf.Dispose()
+            If statBrush IsNot Nothing Then statBrush.Dispose()
+            If rowTitleFont IsNot Nothing Then rowTitleFont.Dispose()
+            If grp IsNot Nothing Then grp.Dispose()
+            If deschul IsNot Nothing Then deschul.Dispose()
+        End Try
     End Function
 
     Public Shared Sub ImageClear()
