@@ -4,6 +4,7 @@ Imports System.Configuration
 
 
 Public Class PgRfidXML
+    Private Shared CONFIG_FULL_FILE_NAME As String = AppDomain.CurrentDomain.BaseDirectory & "PgRfid.config"
 
     ''' <summary>
     ''' GetValueBySettingConfig :  AppSettingsにより、iniファイルの読込を行う
@@ -22,7 +23,7 @@ Public Class PgRfidXML
         Try
 
             dsPgRfidexe = New DataSet
-            dsPgRfidexe.ReadXml("PgRfid.config", XmlReadMode.Auto)
+            dsPgRfidexe.ReadXml(CONFIG_FULL_FILE_NAME, XmlReadMode.Auto)
 
             Dim dr As DataRow
 
@@ -66,7 +67,7 @@ Public Class PgRfidXML
         Try
 
             dsPgRfidexe = New DataSet
-            dsPgRfidexe.ReadXml("PgRfid.config", XmlReadMode.Auto)
+            dsPgRfidexe.ReadXml(CONFIG_FULL_FILE_NAME, XmlReadMode.Auto)
 
             Dim dr As DataRow
             For Each dr In dsPgRfidexe.Tables(section).Rows(0).GetChildRows(section & "_add")(0).Table.Select("Key='" & key & "'")
@@ -92,7 +93,7 @@ Public Class PgRfidXML
         Try
 
             dsPgRfidexe = New DataSet
-            dsPgRfidexe.ReadXml("PgRfid.config", XmlReadMode.Auto)
+            dsPgRfidexe.ReadXml(CONFIG_FULL_FILE_NAME, XmlReadMode.Auto)
 
             retObj = dsPgRfidexe.Tables(section)
             If Not IsNothing(retObj) Then
@@ -121,7 +122,7 @@ Public Class PgRfidXML
         Try
 
             dsPgRfidexe = New DataSet
-            dsPgRfidexe.ReadXml("PgRfid.config", XmlReadMode.Auto)
+            dsPgRfidexe.ReadXml(CONFIG_FULL_FILE_NAME, XmlReadMode.Auto)
 
             Dim dr As DataRow
 
@@ -144,24 +145,24 @@ Public Class PgRfidXML
 
     Public Shared Sub RemoveKeyBySettingConfig(ByVal section As String, ByVal key As String)
         Dim xDoc As XmlDocument = New XmlDocument
-        xDoc.Load("PgRfid.config")
+        xDoc.Load(CONFIG_FULL_FILE_NAME)
         Dim docElement As XmlElement = xDoc.DocumentElement
         Dim xPNode As XmlNode = xDoc.Item("configuration").Item(section)
         For j As Integer = 0 To xPNode.ChildNodes.Count - 1
-            Dim xElement As XmlElement = CType(xPNode.ChildNodes(j), XmlElement)
-            If (xElement.GetAttribute("Key") = key) Then
+            Dim xElement As XmlElement = TryCast(xPNode.ChildNodes(j), XmlElement)
+            If xElement IsNot Nothing AndAlso (xElement.GetAttribute("Key") = key) Then
                 xPNode.RemoveChild(xElement)
                 Exit For
             End If
         Next
 
-        xDoc.Save("PgRfid.config")
+        xDoc.Save(CONFIG_FULL_FILE_NAME)
     End Sub
 
     Public Shared Sub SetSectionBySettingConfig(ByVal section As String)
 
         Dim xDoc As XmlDocument = New XmlDocument
-        xDoc.Load("PgRfid.config")
+        xDoc.Load(CONFIG_FULL_FILE_NAME)
         Dim node As XmlElement = xDoc.DocumentElement
         Dim PNode As XmlNode = xDoc.Item("configuration")
 
@@ -170,12 +171,12 @@ Public Class PgRfidXML
         sectionNode = xDoc.CreateElement(section)
 
         PNode.AppendChild(sectionNode)
-        xDoc.Save("PgRfid.config")
+        xDoc.Save(CONFIG_FULL_FILE_NAME)
     End Sub
 
     Public Shared Sub SetKeyBySettingConfig(ByVal section As String, ByVal key As String)
         Dim xDoc As XmlDocument = New XmlDocument
-        xDoc.Load("PgRfid.config")
+        xDoc.Load(CONFIG_FULL_FILE_NAME)
         Dim node As XmlElement = xDoc.DocumentElement
         Dim PNode As XmlNode = xDoc.Item("configuration").Item(section)
 
@@ -187,7 +188,7 @@ Public Class PgRfidXML
         keyNode.SetAttribute("Value", "")
         PNode.AppendChild(keyNode)
 
-        xDoc.Save("PgRfid.config")
+        xDoc.Save(CONFIG_FULL_FILE_NAME)
     End Sub
 
     Public Shared Function SetValueBySettingConfig(ByVal section As String, ByVal key As String, ByVal Value As String) As Boolean
@@ -196,18 +197,23 @@ Public Class PgRfidXML
         Try
 
             dsPgRfidexe = New DataSet
-            dsPgRfidexe.ReadXml("PgRfid.config", XmlReadMode.Auto)
+            dsPgRfidexe.ReadXml(CONFIG_FULL_FILE_NAME, XmlReadMode.Auto)
 
             Dim dr As DataRow
+            Dim boFound As Boolean = False
             For Each dr In dsPgRfidexe.Tables(section).Rows(0).GetChildRows(section & "_add")(0).Table.Select("key='" & key & "'")
                 Dim parentRow As DataRow = dr.GetParentRow(section & "_add")
                 If Not IsNothing(parentRow) Then
                     If section = parentRow.Table.TableName Then
                         dr.Item("Value") = Value
+                        boFound = True
                     End If
                 End If
             Next
-            dsPgRfidexe.WriteXml("PgRfid.config")
+            If Not boFound Then
+                Return False
+            End If
+            dsPgRfidexe.WriteXml(CONFIG_FULL_FILE_NAME)
 
         Catch ex As Exception
             Return False
