@@ -151,8 +151,8 @@ Public Class PgRfidexeXML
         Dim docElement As XmlElement = xDoc.DocumentElement
         Dim xPNode As XmlNode = xDoc.Item("configuration").Item(section)
         For j As Integer = 0 To xPNode.ChildNodes.Count - 1
-            Dim xElement As XmlElement = CType(xPNode.ChildNodes(j), XmlElement)
-            If (xElement.GetAttribute("Key") = key) Then
+            Dim xElement As XmlElement = TryCast(xPNode.ChildNodes(j), XmlElement)
+            If xElement IsNot Nothing AndAlso (xElement.GetAttribute("Key") = key) Then
                 xPNode.RemoveChild(xElement)
                 Exit For
             End If
@@ -202,14 +202,19 @@ Public Class PgRfidexeXML
             dsPgRfidexe.ReadXml(CONFIG_FULL_FILE_NAME, XmlReadMode.Auto)
 
             Dim dr As DataRow
+            Dim boFound As Boolean = False
             For Each dr In dsPgRfidexe.Tables(section).Rows(0).GetChildRows(section & "_add")(0).Table.Select("key='" & key & "'")
                 Dim parentRow As DataRow = dr.GetParentRow(section & "_add")
                 If Not IsNothing(parentRow) Then
                     If section = parentRow.Table.TableName Then
                         dr.Item("Value") = Value
+                        boFound = True
                     End If
                 End If
             Next
+            If Not boFound Then
+                Return False
+            End If
             dsPgRfidexe.WriteXml(CONFIG_FULL_FILE_NAME)
 
         Catch ex As Exception
