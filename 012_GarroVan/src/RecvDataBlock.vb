@@ -19,7 +19,7 @@ Public Class RecvDataBlock
     Protected mCommandStatus As Integer 'コマンドステータス 2Byte
     Protected mDataLength As Integer 'データ長 2Byte
     Protected mDt As Byte()  '受信データ ?Byte
-    Protected mCRC(2) As Byte 'CRCチェック 2Byte
+    Protected mCRC(1) As Byte 'CRCチェック 2Byte
 
     Protected mResponseFlg As Boolean = True  'レスポンスのＯＫ、ＮＧ　True OK; False NG
 
@@ -60,24 +60,26 @@ Public Class RecvDataBlock
 
     ''' <summary>
     ''' Reads dt(0) as the sequence number, dt(1) as the status, dt(2) and dt(3) as the data length,
-    ''' and the payload from dt(4). Exceptions are swallowed and leave earlier field values.
+    ''' and the payload from dt(4). Exceptions are swallowed, leave earlier field values and set ResponseFlg to False.
     ''' </summary>
     Public Overridable Sub SetRecvData(ByVal dt As Byte())
         Try
             mRenBan = dt(0)
             mCommandStatus = dt(1)
-            mDataLength = dt(3) * 255 + dt(2)
+            mDataLength = dt(3) * 256 + dt(2)
 
             Dim w_dt As Byte() = New Byte(mDataLength * 2) {}
-            Array.Copy(dt, 4, w_dt, 0, w_dt.Length)
+            Array.Copy(dt, 4, w_dt, 0, Math.Min(w_dt.Length, dt.Length - 4))
             Dim arrList As New ArrayList(w_dt)
 
             ' Each doubled DLE collapses to one. Because the index moves past a removal, a run of
             ' four DLE bytes becomes two.
             Dim w_RecCnt As Integer = 1
+            Dim w_EscCnt As Integer = 0
             While w_RecCnt < (arrList.Count)
                 If CByte(arrList(w_RecCnt)) = ComDefGL.DLE And CByte(arrList(w_RecCnt - 1)) = ComDefGL.DLE Then
                     arrList.RemoveAt(w_RecCnt)
+                    If w_RecCnt <= mDataLength Then w_EscCnt += 1
                 End If
                 w_RecCnt += 1
             End While
@@ -106,10 +108,10 @@ Public Class RecvDataBlock
             End Select
 
 
-            Array.Copy(dt, 4 + mDataLength, mCRC, 0, mCRC.Length)
+            Array.Copy(dt, 4 + mDataLength + w_EscCnt, mCRC, 0, mCRC.Length)
 
         Catch ex As Exception
-
+            mResponseFlg = False
         End Try
     End Sub
 
