@@ -75,7 +75,7 @@ Public Class RecvDataBlock2
             Dim arrList As New ArrayList(w_dt)
             mDt = arrList.ToArray(GetType(Byte))
 
-            Select Case mDataLength
+            Select Case CInt(dt(9))
                 Case 1
                     mResponseFlg = False
                     mErrType = em_ErrType.CONNECT_ERR_TYPE
