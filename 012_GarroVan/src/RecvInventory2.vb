@@ -23,11 +23,12 @@ Public Class RecvInventory2
 
 
     ''' <summary>
-    ''' The base parser is not called. The error kind comes from dt(9), and the error fields come
+    ''' The base parser is called first. The error kind comes from dt(9), and the error fields come
     ''' from dt(9) to dt(11).
     ''' </summary>
     Public Overrides Sub SetRecvData(ByVal dt As Byte())
         Try
+            MyBase.SetRecvData(dt)
 
             ' When dt(9) is 1 or 3, mResponseFlg goes False and the UID fields below keep their
             ' earlier values.
@@ -49,7 +50,7 @@ Public Class RecvInventory2
                 mCollPos = mDt(16)
                 mDSFID = mDt(17)
                 ReDim mUID(7)
-                Array.Copy(mDt, 3, mUID, 0, mUID.Length)
+                Array.Copy(mDt, 18, mUID, 0, mUID.Length)
 
             End If
 
