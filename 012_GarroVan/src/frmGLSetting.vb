@@ -50,27 +50,27 @@ Public Class frmGLSetting
         Try
 
             If (Me.chkBuzzarOnConnected.Checked = True) Then
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnConnected", "1")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnConnected", "1") Then Throw New IO.IOException("BuzzarOnConnected")
             Else
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnConnected", "0")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnConnected", "0") Then Throw New IO.IOException("BuzzarOnConnected")
             End If
 
             If (Me.chkBuzzarOnErrDisconnected.Checked = True) Then
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnErrDisconnected", "1")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnErrDisconnected", "1") Then Throw New IO.IOException("BuzzarOnErrDisconnected")
             Else
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnErrDisconnected", "0")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnErrDisconnected", "0") Then Throw New IO.IOException("BuzzarOnErrDisconnected")
             End If
 
             If (Me.chkBuzzarOnDisconnected.Checked = True) Then
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnDisconnected", "1")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnDisconnected", "1") Then Throw New IO.IOException("BuzzarOnDisconnected")
             Else
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnDisconnected", "0")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnDisconnected", "0") Then Throw New IO.IOException("BuzzarOnDisconnected")
             End If
 
 
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -154,12 +154,12 @@ Public Class frmGLSetting
             Call SaveConfig()
 
             'Save Buzzar volume.
-            PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarVol", Me.trkVolume.Value.ToString)
+            If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarVol", Me.trkVolume.Value.ToString) Then Throw New IO.IOException("BuzzarVol")
 
             Me.Close()
 
         Catch ex As Exception
-
+            MessageBox.Show(Me, "設定を保存できませんでした。" & Environment.NewLine & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
