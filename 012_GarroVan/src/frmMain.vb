@@ -656,7 +656,7 @@ Public Class frmMain
                             End If
                         End If
                         'passcodeを解除出来ない場合
-                        If mReceiveDataIndex >= 8 Then
+                        If mReceiveDataIndex >= 8 AndAlso mReceiveDataIndex < 11 Then
                             If mReceiveData(2) <> 48 Then '待機状態中タグ無 自動復帰 ReadyToControl
                                 mLoopBuffer += 1
                                 Me.Invoke(mSetTxtLogDelegate, "****************************************")
@@ -1477,9 +1477,8 @@ Public Class frmMain
 
     Private Function GetDBReadIndex(ByVal SerialNO As String) As Integer
         ' Returns the measurement number last stored for SerialNO. In value mode it returns
-        ' numMeasNOValue; it returns -1 for no row, a null column or any error, and 0 for an empty
-        ' value.
-        Dim rtn As Integer = 0
+        ' numMeasNOValue; it returns -1 for no row, a null or empty column or any error.
+        Dim rtn As Integer = -1
 
         Dim sql As String = ""
         Dim myDB As DBCommon = Nothing
