@@ -1544,11 +1544,12 @@ Public Class frmMainGL
                                                 End If
 
                                             Catch ex
+                                                Throw
                                             Finally
                                                 ' The timeout is re-enabled whether or not file
-                                                ' creation threw. An exception there is dropped, and
-                                                ' the run still reports MAKE_FILE and moves on to
-                                                ' the clock check.
+                                                ' creation threw. An exception there is passed on to
+                                                ' the outer handler, which ends the run in
+                                                ' ERROR_STEP.
                                                 mTimTimeout.Enabled = True
                                             End Try
 
@@ -2084,8 +2085,8 @@ Public Class frmMainGL
 
         Catch pEx As Exception
             ' Any exception in this handler ends the run in ERROR_STEP with mMsgBoxFlg False,
-            ' since this system-error message replaces the usual one. No STX is sent here, and the
-            ' Finally block restarts only on START.
+            ' since this system-error message replaces the usual one. STX is sent here so the cycle
+            ' goes on, and the Finally block restarts only on START.
             If IsBuzzarOnErrDisconnected() Then
                 SetBuzzarVol()
                 PlaySound()
@@ -2096,6 +2097,9 @@ Public Class frmMainGL
             emSendCommand = EmSEND_COMMAND.ERROR_STEP
             mMsgBoxFlg = False
             MyMsgBox("System error occurred." & ControlChars.NewLine & "Error details:" & pEx.Message & ControlChars.NewLine & "Measuring devices away from the reader, please hold to the leader again", MsgBoxStyle.OkOnly, "System error occurred.")
+            emSendMode = EmSEND_MODE.SEND_STX
+            mReceiveDataIndex = 0
+            SerialSend(STX)
             Me.MyInvoke(mSetTxtLogDelegate, pEx.Message)
             Norvozo.ComLog.ErrorLogNorvozo(pEx, System.Reflection.MethodBase.GetCurrentMethod)
         Finally
@@ -2591,10 +2595,10 @@ Public Class frmMainGL
             If IsDBNull(ds.Rows(0)("LASTMEASSEQ")) Then
                 Return -1
             Else
-                ' An empty LASTMEASSEQ skips both Returns, and the function then yields 0.
                 If ds.Rows(0)("LASTMEASSEQ") <> "" Then
                     Return Integer.Parse(ds.Rows(0)("LASTMEASSEQ"))
                 End If
+                Return -1
 
             End If
 
@@ -2636,10 +2640,10 @@ Public Class frmMainGL
             If IsDBNull(ds.Rows(0)("LAST_MEAS_SEQ")) Then
                 Return -1
             Else
-                ' An empty LAST_MEAS_SEQ skips both Returns, and the function then yields 0.
                 If ds.Rows(0)("LAST_MEAS_SEQ") <> "" Then
                     Return Integer.Parse(ds.Rows(0)("LAST_MEAS_SEQ"))
                 End If
+                Return -1
 
             End If
 
@@ -2775,6 +2779,10 @@ Public Class frmMainGL
             'Return only numbers
             If IsNumeric(sTemp) = False Then
                 'Only pass
+                Using myAudio As New CAEndpointVolume
+                    def_mute = myAudio.Mute
+                    def_volume = myAudio.MasterVolume
+                End Using
                 Exit Sub
             End If
             Vol = Integer.Parse(sTemp)
