@@ -1152,6 +1152,7 @@ Public Class frmMainGL2
                                             Me.MyInvoke(mSetTxtLogDelegate, "****************************************")
                                             mDeviceMemory.ResetReadMemoryMapFlg()
                                             mDeviceMemory.NowMemoryMapIndex = 0
+                                            GetNewData()
                                         Else
                                             mDeviceMemory.ResetReadMemoryMapFlg()
                                             ' At this stage only the chunks for the newest record
@@ -1377,8 +1378,7 @@ Public Class frmMainGL2
                                         ' files are written, because that work can take longer
                                         ' than 10 seconds with no serial traffic. The Finally
                                         ' turns it back on whatever happens. An exception in
-                                        ' between is swallowed, and the sequence still goes on to
-                                        ' the clock check.
+                                        ' between is logged and ends this contact in ERROR_STEP.
                                         Try
                                             '2018/02/26 長時間対応
                                             mTimTimeout.Enabled = False
@@ -1449,8 +1449,7 @@ Public Class frmMainGL2
                                                     fc.MakeDatFile(mDeviceMemory.GetHeaderCSVData(True), csv)
                                                     ' mCSVListCount was set to 0 above and is updated
                                                     ' only after MakeDatFile returns. If writing throws
-                                                    ' it stays 0, and the completion balloon reports no
-                                                    ' new data.
+                                                    ' it stays 0, and the import ends in ERROR_STEP.
                                                     mCSVListCount = csv.Count
                                                 Else
                                                     Dim fc As New FileCreaterNorvozo
@@ -1491,6 +1490,12 @@ Public Class frmMainGL2
                                                 End Using
                                             End If
                                         Catch ex As Exception
+                                            Me.MyInvoke(mSetTxtLogDelegate, "ComPort_DataReceived make file error:" & ex.Message)
+                                            Norvozo.ComLog.ErrorLogNorvozo(ex, System.Reflection.MethodBase.GetCurrentMethod)
+                                            mMsgBoxFlg = True
+                                            Inventory()
+                                            emSendCommand = EmSEND_COMMAND.ERROR_STEP
+                                            Exit Sub
                                         Finally
                                             mTimTimeout.Enabled = True
                                         End Try
@@ -1754,7 +1759,7 @@ Public Class frmMainGL2
 
                                             Me.MyInvoke(mSetTxtLogDelegate, "****************************************")
 
-                                            UpdateCheckSumGmnHyojiShiji() 'チェックサムの更新
+                                            UpdateRFControlHostSide(MemRFControl.HOST_SIDE.DEVICE_ONLY)
 
                                             emSendCommand = EmSEND_COMMAND.UPDATE_RF_CONTROL_HOSTSIDE_ONLY_GMN_HYOJI_SHIJI
 
@@ -1793,7 +1798,7 @@ Public Class frmMainGL2
                                             Me.MyInvoke(mSetTxtLogDelegate, "* Change time and setting start instruction (checksum update). ")
 
                                             Me.MyInvoke(mSetTxtLogDelegate, "****************************************")
-                                            UpdateCheckSumStartShiji() 'チェックサムの更新
+                                            UpdateRFControlHostSide(MemRFControl.HOST_SIDE.DEVICE_ONLY)
 
                                             emSendCommand = EmSEND_COMMAND.UPDATE_RF_CONTROL_HOSTSIDE_ONLY_START_SHIJI
 
@@ -1839,7 +1844,7 @@ Public Class frmMainGL2
 
                                             Me.MyInvoke(mSetTxtLogDelegate, "****************************************")
 
-                                            UpdateCheckSumStartShiji() 'チェックサムの更新
+                                            UpdateCheckSumGmnHyojiShiji() 'チェックサムの更新
 
                                             emSendCommand = EmSEND_COMMAND.UPDATE_CHECK_SUM_GMN_HYOJI_SHIJI
 
@@ -1869,6 +1874,7 @@ Public Class frmMainGL2
                                 Else
                                     Select Case objWriteSingleResp.ErrType
                                         Case RecvDataBlock2.em_ErrType.RETURN_CODE_TYPE
+                                            UpdateCheckSumStartShiji() 'チェックサムの更新
                                             emSendCommand = EmSEND_COMMAND.UPDATE_CHECK_SUM_START_SHIJI
 
                                         Case RecvDataBlock2.em_ErrType.CONNECT_ERR_TYPE
@@ -2167,7 +2173,7 @@ Public Class frmMainGL2
                                         With Notify
                                             .BalloonTipIcon = ToolTipIcon.Info
                                             .BalloonTipTitle = "Information"
-                                            ' 0 also covers an import whose file creation threw.
+                                            ' 0 means no rows were written to the file.
                                             If mCSVListCount = 0 Then
                                                 .BalloonTipText = "Newly imported data does not exist." & vbNewLine &
                                         "S/N:" & Me.mDeviceMemory.mem_kiki_info.SerialNo
@@ -2766,6 +2772,7 @@ Public Class frmMainGL2
                 ' A non-numeric value makes Parse throw, and the Catch returns -1.
                 Return Integer.Parse(luseq)
             End If
+            Return -1
 
 
         Catch ex As Exception
@@ -2817,6 +2824,7 @@ Public Class frmMainGL2
             If luseq <> "" Then
                 Return Integer.Parse(luseq)
             End If
+            Return -1
 
 
         Catch ex As Exception
@@ -2958,7 +2966,7 @@ Public Class frmMainGL2
     ''' <summary>
     ''' Must be paired with SetDefaultVol. This saves the current system volume and mute state into
     ''' def_volume and def_mute and sets the configured volume, which SetDefaultVol restores after
-    ''' the sound. A non-numeric setting leaves the volume and the saved values untouched.
+    ''' the sound. A non-numeric setting leaves the volume as it is and saves it for SetDefaultVol.
     ''' </summary>
     Private Sub SetBuzzarVol()
         Try
@@ -2968,6 +2976,10 @@ Public Class frmMainGL2
             Dim bsVol As String = PgRfidexeXML.GetValueBySettingConfig(
                 "RfidSetting", "BuzzarVol")
             If Not IsNumeric(bsVol) Then
+                Using MYCAEV As New MMDeviceApi.CAEndpointVolume
+                    def_mute = MYCAEV.Mute
+                    def_volume = MYCAEV.MasterVolume
+                End Using
                 Return
             End If
 
