@@ -674,6 +674,7 @@ Public Class frmMainTakaya
             ' mReceiveMode must be set before SerialSend, because the reply can arrive on the
             ' serial event thread as soon as the bytes are written.
             mReceiveMode = ComFunc.SERIAL_RECEIVE_MODE.CONTINUOUS_INVENTRY_RET
+            mReceiveDataIndex = 0
             SerialSend(SendCommand.SendDt)
         Catch ex As Exception
             Me.Invoke(mSetTxtLogDelegate, ex.Message)
@@ -1371,7 +1372,7 @@ Public Class frmMainTakaya
                 Case ComFunc.SERIAL_RECEIVE_MODE.PRESENT_SECTOR_PASSWORD
                     If mReceiveDataIndex > 0 Then
                         ' An OK pass-code reply is complete at 11 bytes.
-                        If mReceiveDataIndex >= 11 Then
+                        If mReceiveDataIndex >= 11 AndAlso mReceiveData(2) = 48 Then
                             If mReceiveData(2) = 48 Then
                                 'パスワード認証完了
                                 '0で確定
@@ -2069,7 +2070,7 @@ Public Class frmMainTakaya
                         ' The device measurement number wraps at 65536, so a negative difference
                         ' is brought back into range. For example, device number 3 against a
                         ' stored 65534 gives 3 - 65534 + 65536 = 5 new records. When
-                        ' GetDBReadIndex returns -1 (no row, a null or an error), the difference
+                        ' GetDBReadIndex returns -1 (no row, a null, an empty value or an error), the difference
                         ' is the device number plus one, and the caps below then limit it.
                         If mDeviceMemory.mem_meas_data(lastindex).MeasNoNotReset - GetDBReadIndex(mDeviceMemory.mem_kiki_info.SerialNo) < 0 Then
                             DataCount = mDeviceMemory.mem_meas_data(lastindex).MeasNoNotReset - GetDBReadIndex(mDeviceMemory.mem_kiki_info.SerialNo) + 65536
@@ -2299,8 +2300,8 @@ Public Class frmMainTakaya
             ' Any quote inside the serial number is doubled, as SQL string literals require.
             SQL = "SELECT * FROM PGRFIDDIFFMAS WHERE SERIALNO ='" & Replace(SerialNO, "'", "''") & "'"
             Dim dt As DataTable = mDB.GetDataTable(SQL)
-            ' This returns -1 when there is no row, the column is null, or the query fails. An
-            ' empty value falls through to the end and returns 0, the Integer default.
+            ' This returns -1 when there is no row, the column is null or empty, or the query
+            ' fails.
             If dt.Rows.Count = 0 Then Return -1
 
             If IsDBNull(dt.Rows(0)("LASTMEASSEQ")) Then
@@ -2310,6 +2311,7 @@ Public Class frmMainTakaya
                 If wk <> "" Then
                     Return Integer.Parse(wk)
                 End If
+                Return -1
             End If
 
         Catch ex As Exception
@@ -2343,6 +2345,7 @@ Public Class frmMainTakaya
                 If wk <> "" Then
                     Return Integer.Parse(wk)
                 End If
+                Return -1
             End If
 
         Catch ex As Exception
