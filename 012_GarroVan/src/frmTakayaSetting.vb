@@ -29,30 +29,30 @@ Public Class frmTakayaSetting
         End Try
     End Sub
     ''' <summary>
-    ''' Writes 1 or 0 under RfidSetting. Errors are swallowed here, so if a write fails, the keys
-    ''' written before it stay changed and btnUpdate still closes the form.
+    ''' Writes 1 or 0 under RfidSetting. Errors are passed on to the caller, so if a write fails,
+    ''' the keys written before it stay changed and btnUpdate reports it and keeps the form open.
     ''' </summary>
     Private Sub SaveConfig()
         Try
             If chkBuzzarOnConnected.Checked = True Then
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnConnected", "1")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnConnected", "1") Then Throw New IO.IOException("BuzzarOnConnected")
             Else
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnConnected", "0")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnConnected", "0") Then Throw New IO.IOException("BuzzarOnConnected")
             End If
 
             If chkBuzzarOnErrDisconnected.Checked = True Then
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnErrDisconnected", "1")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnErrDisconnected", "1") Then Throw New IO.IOException("BuzzarOnErrDisconnected")
             Else
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnErrDisconnected", "0")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnErrDisconnected", "0") Then Throw New IO.IOException("BuzzarOnErrDisconnected")
             End If
 
             If chkBuzzarOnDisconnected.Checked = True Then
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnDisconnected", "1")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnDisconnected", "1") Then Throw New IO.IOException("BuzzarOnDisconnected")
             Else
-                PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnDisconnected", "0")
+                If Not PgRfidexeXML.SetValueBySettingConfig("RfidSetting", "BuzzarOnDisconnected", "0") Then Throw New IO.IOException("BuzzarOnDisconnected")
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
@@ -75,7 +75,7 @@ Public Class frmTakayaSetting
             SaveConfig()
             Me.Close()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
