@@ -46,6 +46,7 @@ Partial Public Class CalcUserRegist
 
     Private Sub CalcUserRegist_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         Try
+            Me._timer.Stop()
             If IsFormClose Then
                 'POCT検査画面を再表示、上位許可画面を表示
                 POCTCom.PoctViewOpen()
@@ -78,6 +79,7 @@ Partial Public Class CalcUserRegist
                 '単に"ENTER"キーのみの場合
                 If e.Key = Key.Enter Then
                     Dim c = TryCast(sender, UIElement)
+                    RemoveHandler c.PreviewLostKeyboardFocus, AddressOf txtMeasUserId_PreviewLostKeyboardFocus
                     AddHandler c.PreviewLostKeyboardFocus, AddressOf txtMeasUserId_PreviewLostKeyboardFocus
                 End If
             End If
@@ -210,7 +212,7 @@ Partial Public Class CalcUserRegist
                 '測定者が未認証の場合のみ
                 If (.MeasUserAuthType = Structures.POCTAuthType.NO) Then
                     .MeasUserName = txtMeasUserName.Text
-                    .CalcUserId = POCTCom.getConvMeasIdDigit(txtMeasUserId.Text)
+                    .CalcUserId = POCTCom.getConvMeasIdDigit(Trim(txtMeasUserId.Text))
                     .MeasUserAuthType = Structures.POCTAuthType.OK
                     .MeasUserAuth = "OK"
                     '2014.05.04 端末許可（未登録）の場合に対応
