@@ -495,7 +495,7 @@ Public Class DBCommon
         Catch exp As Exception
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.COMMONLOG, CLASS_NAME, System.Diagnostics.EventLogEntryType.Error, exp.Message)
             Log.AddErrLog(exp, "")
-            Return False
+            Return String.Empty
         End Try
     End Function
 
