@@ -70,7 +70,7 @@ Public Class DBCommonKarte
                 _DbType = "ACCESS"
                 prmConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Persist Security Info=False; Data Source="
                 prmConnectionString += If(String.IsNullOrEmpty(_Mdb), prmRec.KnjDbPath, _Mdb)
-                _con.ConnectionString = prmConnectionString + _PassWordString
+                prmConnectionString += _PassWordString
             End If
             _con.ConnectionString = prmConnectionString
             _con.Open()
@@ -114,9 +114,10 @@ Public Class DBCommonKarte
             dt = GetDataTableMainDel.EndInvoke(iar)
         Catch exp As Exception
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.COMMONLOG, CLASS_NAME, System.Diagnostics.EventLogEntryType.Error, exp.Message + "sql:" + sql)
-            ' Errors are not rethrown, so the caller gets an empty DataTable and cannot tell a
-            ' failure from a query with no rows.
+            ' Errors are logged, shown and then rethrown, so the caller can tell a failure from
+            ' a query with no rows.
             My.Application.ErrMsg("DBAccessKarte." + System.Reflection.MethodBase.GetCurrentMethod.Name + " Error:", exp, True)
+            Throw
         End Try
 
         Return dt
