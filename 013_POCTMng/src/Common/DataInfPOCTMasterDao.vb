@@ -244,6 +244,10 @@ Public Class DataInfPOCTMasterDao
                 .ByotoUseKbn = 0
                 .MeasUserAuthKbn = 0
                 .MeasUserAllAuthKbn = 0
+                .MeasNameCheckKbn = 0
+                .PatientNameCheckKbn = 0
+                .NameCheckUseKbn = 0
+                .UsePoctUnregist = 0
                 .AlertSameMeasDatetime = 0
                 .AlertHighValueOver = 0
                 .AlertLowValueUnder = 0
