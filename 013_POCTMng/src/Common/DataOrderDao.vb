@@ -47,7 +47,13 @@ Namespace Common
                    & "  ORDER_NO TEXT(15)  " _
                    & " ,ORDER_DATE   TEXT(8)  " _
                    & " ,PATIENT_ID   TEXT(15) " _
-                   & " ,CONSTRAINT PrimaryKey PRIMARY KEY (ORDER_NO) " _
+                   & " ,ORDER_STATUS   TEXT(1) " _
+                   & " ,ORDER_TZ   TEXT(1) " _
+                   & " ,COMPLETE_STATUS   TEXT(1) " _
+                   & " ,LAST_ACCESS_DATETIME   TEXT(14) " _
+                   & " ,REGIST_KBN   TEXT(1) " _
+                   & " ,COMPLETE_DATETIME   TEXT(14) " _
+                   & " ,CONSTRAINT PrimaryKey PRIMARY KEY (ORDER_NO, ORDER_DATE) " _
                    & ")"
             DB.ExecuteSQL(strSql)
 
