@@ -11,13 +11,14 @@ Namespace Common
 Public Class Elements
 
     ''' <summary>
-    ''' PointToScreen returns device pixels while RenderSize is in WPF units, so at other than 96
-    ''' DPI the position and size use different scales. The element must be connected to a
+    ''' PointToScreen returns device pixels, so both corners are converted with it and the
+    ''' rectangle is in device pixels at any DPI. The element must be connected to a
     ''' presentation source, or PointToScreen throws.
     ''' </summary>
     Public Shared Function GetRectOnScreen(prmControl As UIElement) As Rect
         Dim pos As Point = prmControl.PointToScreen(New Point(0, 0))
-        Return New Rect(pos.X, pos.Y, prmControl.RenderSize.Width, prmControl.RenderSize.Height)
+        Dim endPos As Point = prmControl.PointToScreen(New Point(prmControl.RenderSize.Width, prmControl.RenderSize.Height))
+        Return New Rect(pos, endPos)
     End Function
 
     ''' <summary>
