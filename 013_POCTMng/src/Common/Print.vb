@@ -110,7 +110,7 @@ Public Class Print
     ''' <param name="pcbNeeded">必要なバッファのバイト数</param>
     ''' <returns>TRUE=成功、FALSE =失敗</returns>
     ''' <remarks></remarks>
-    <DllImport("winspool.drv", SetLastError:=True)> _
+    <DllImport("winspool.drv", CharSet:=CharSet.Auto, SetLastError:=True)> _
     Private Shared Function GetPrinter( _
     ByVal hPrinter As IntPtr, ByVal dwLevel As Integer, _
     ByVal pPrinter As IntPtr, _
