@@ -182,13 +182,13 @@ Public Class XML
     '*
     '* 機能:　SMBG.config ファイル内で指定sectionとkeyに対応する値をセットする。
     '*         失敗する場合、3回までチャレンジする。
-    '* 戻り値:　 True
+    '* 戻り値:　 成功：True　失敗：False
     '*
     '******************************************************************************
     Public Shared Function SetValueBySettingConfig3(ByVal section As String, ByVal key As String, _
                                       ByVal Value As String) As Object
+        Dim ret As Boolean = False
         Try
-            Dim ret As Boolean = False
             Dim cnt As Integer = 0
 
             ' There are up to three attempts, with a 2-second pause after each failure, including
@@ -212,8 +212,8 @@ Public Class XML
             LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Place1, CLASS_NAME, EventLogEntryType.Error, ex.Message)
             Log.AddErrLog(ex)
         End Try
-        ' Returns True whatever the outcome of the attempts.
-        Return True
+        ' Returns True only when one of the attempts succeeded.
+        Return ret
 
     End Function
 
