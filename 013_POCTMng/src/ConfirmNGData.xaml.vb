@@ -93,6 +93,11 @@ Public Class ConfirmNGData
 
     End Sub
 
+    Private Sub ConfirmNGData_Closed(sender As Object, e As System.EventArgs) Handles Me.Closed
+        Me._timer.Stop()
+        RemoveHandler Me._timer.Tick, AddressOf TimerTick
+    End Sub
+
     Private Sub ConfirmNGData_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
 
         Try
