@@ -826,6 +826,7 @@ Public Class OrderCalcData
             PatientName = frm.PatientName
             CalcId = frm.CalcId
             CalcName = frm.CalcName
+            IsExistsOrderNo = frm.IsExistsOrderNo
             OrderNo = frm.OrderNo
             OrderUnreadFlg = frm.OrderUnreadFlg
             OrderDate = frm.OrderDate
