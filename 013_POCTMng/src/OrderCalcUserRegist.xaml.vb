@@ -53,6 +53,8 @@ Partial Public Class OrderCalcUserRegist
     End Sub
 
     Private Sub OrderCalcUserRegist_Closed(sender As Object, e As EventArgs) Handles Me.Closed
+        _timer.Stop()
+        RemoveHandler _timer.Tick, AddressOf TimerTick
         Try
             If IsFormClose Then
                 POCTCom.OrderViewOpen()
@@ -81,6 +83,7 @@ Partial Public Class OrderCalcUserRegist
         Try
             If System.Windows.Input.Keyboard.Modifiers = ModifierKeys.None And e.Key = Key.Enter Then
                 Dim control As UIElement = TryCast(sender, UIElement)
+                RemoveHandler control.PreviewLostKeyboardFocus, AddressOf txtMeasUserId_PreviewLostKeyboardFocus
                 AddHandler control.PreviewLostKeyboardFocus, AddressOf txtMeasUserId_PreviewLostKeyboardFocus
             End If
         Catch ex As Exception
@@ -189,7 +192,7 @@ Partial Public Class OrderCalcUserRegist
             ' measurer keep it.
             If rec.MeasUserAuthType = Structures.POCTAuthType.No Then
                 rec.MeasUserName = txtMeasUserName.Text
-                rec.CalcUserId = POCTCom.getConvMeasIdDigit(txtMeasUserId.Text)
+                rec.CalcUserId = POCTCom.getConvMeasIdDigit(Trim(txtMeasUserId.Text))
                 rec.MeasUserAuthType = Structures.POCTAuthType.Ok
                 rec.MeasUserAuth = "OK"
                 rec.EditBtnType = POCTCom.GetEditBtnTypeOrder(rec.MeasUserAuthType, rec.OrderUnreadFlg, rec.IsExistsOrderNo)
