@@ -82,7 +82,7 @@ Public Class OrderEditData : Inherits Window
 
             ' The same getConvMeasIdDigit conversion is applied when seeding the user search, so
             ' both paths hand on the ID in one form.
-            Me.CalcId = POCTCom.getConvMeasIdDigit(txtMeasUserId.Text)
+            Me.CalcId = POCTCom.getConvMeasIdDigit(Trim(txtMeasUserId.Text))
 
             Me.PatientId = lblPatientId.Text
             Me.PatientName = lblPatientName.Text
@@ -171,7 +171,7 @@ Public Class OrderEditData : Inherits Window
             ' label is cleared.
             If Not POCTCom.IsUserIdOk(Trim(txtMeasUserId.Text)) Then
                 userName = POCTCom.GetUserName(POCTCom.getConvMeasIdDigit(Trim(txtMeasUserId.Text)))
-                If userName = String.Empty AndAlso POCTCom.IsUserIdOk(Trim(txtMeasUserId.Text)) AndAlso Trim(txtMeasUserId.Text) = String.Empty Then
+                If userName = String.Empty AndAlso Trim(txtMeasUserId.Text) <> String.Empty Then
                     userName = "SV not registered data"
                 End If
             End If
@@ -190,6 +190,7 @@ Public Class OrderEditData : Inherits Window
         Try
             If Keyboard.Modifiers = ModifierKeys.None And e.Key = Key.Enter Then
                 Dim obj As UIElement = TryCast(sender, UIElement)
+                RemoveHandler obj.PreviewLostKeyboardFocus, AddressOf Me.txtMeasUserId_PreviewLostKeyboardFocus
                 AddHandler obj.PreviewLostKeyboardFocus, AddressOf Me.txtMeasUserId_PreviewLostKeyboardFocus
             End If
         Catch ex As Exception
@@ -234,6 +235,7 @@ Public Class OrderEditData : Inherits Window
         Try
             If Keyboard.Modifiers = ModifierKeys.None And e.Key = Key.Enter Then
                 Dim obj As UIElement = TryCast(sender, UIElement)
+                RemoveHandler obj.PreviewLostKeyboardFocus, AddressOf Me.txtOrderId_PreviewLostKeyboardFocus
                 AddHandler obj.PreviewLostKeyboardFocus, AddressOf Me.txtOrderId_PreviewLostKeyboardFocus
             End If
         Catch ex As Exception
@@ -539,7 +541,7 @@ Public Class OrderEditData : Inherits Window
             ' The values are read back after Display returns, whatever the outcome of the
             ' registration.
             txtOrderId.Text = registOrder.OrderId
-            lblOrderDate.Text = Common.Text.GetDateByDigit8(registOrder.OrderDate)
+            lblOrderDate.Text = Common.Text.GetDateYMDKanjibyStr(Common.Text.GetDateByDigit8(registOrder.OrderDate))
             lblPatientId.Text = registOrder.PatientId
             lblPatientName.Text = registOrder.PatientName
 
