@@ -1124,8 +1124,7 @@ Public Class POCTCommon
     Public Sub UpdateMeasUserFlg(ByRef DataUnit As POCTDataDao.BGDataUnit)
 
         Dim IsExists As Boolean = False
-        Dim clsDataInfMeasUserDao As POCTMng.Common.DataInfMeasUserDao
-        clsDataInfMeasUserDao = New POCTMng.Common.DataInfMeasUserDao
+        Using clsDataInfMeasUserDao As POCTMng.Common.DataInfMeasUserDao = New POCTMng.Common.DataInfMeasUserDao
 
         ' データリスト全件数分ループし、
         ' 測定者マスタに登録されているか否か(True/False)をデータユニットにセットする
@@ -1176,6 +1175,7 @@ Public Class POCTCommon
             Me.SetAlertLowValueUnder(DataUnit.DataList.Item(i))
 
         Next
+        End Using
 
         ' The same-time alert runs after the loop because it needs the whole list.
         SetAlertSameMeasDatetime(DataUnit)
@@ -1232,7 +1232,7 @@ Public Class POCTCommon
         Dim prmPatientId As String = PatientId
 
         ' マスタの設定値が１以外（１以外：IDの先頭コードを登録しないマスタ設定）ならば通過する
-        If CDbl(MasterRec.IdMaxLength) > 0 And MasterRec.IdZeroPaddingEntry = "1" Then
+        If MasterRec.IdMaxLength <> "" AndAlso CDbl(MasterRec.IdMaxLength) > 0 And MasterRec.IdZeroPaddingEntry = "1" Then
 
             ' 読み込んだ値をマスタの設定値分の桁数にし、先頭をゼロパディングする
             prmPatientId = prmPatientId.ToString.PadLeft(CInt(MasterRec.IdMaxLength), "0")
@@ -1501,7 +1501,7 @@ Public Class POCTCommon
 
                 '【一般】カルテ連携する の場合
                 If MasterRec.PatientInfoLink = "1" Then
-                    Dim InfKarteOptionDao As New POCTMng.Common.DataInfKarteOptionDao()
+                    Using InfKarteOptionDao As New POCTMng.Common.DataInfKarteOptionDao()
                     InfKarteOptionDao.LoadByTemId(Environment.MachineName)
                     Dim DBCommonKarte As New POCTMng.Common.DBCommonKarte()
                     Try
@@ -1525,6 +1525,7 @@ Public Class POCTCommon
                     Finally
                         DBCommonKarte.Disconnect()
                     End Try
+                    End Using
                 End If
 
                 _MeasUserDao.SetRecord(rcdmeasuser)
@@ -1607,7 +1608,7 @@ Public Class POCTCommon
 
             '【一般】カルテ連携する の場合
             If MasterRec.PatientInfoLink = "1" Then
-                Dim InfKarteOptionDao As New POCTMng.Common.DataInfKarteOptionDao()
+                Using InfKarteOptionDao As New POCTMng.Common.DataInfKarteOptionDao()
                 InfKarteOptionDao.LoadByTemId(Environment.MachineName)
                 Dim DBCommonKarte As New POCTMng.Common.DBCommonKarte()
                 Try
@@ -1639,6 +1640,7 @@ Public Class POCTCommon
                 Finally
                     DBCommonKarte.Disconnect()
                 End Try
+                End Using
             End If
 
             _MeasUserDao.SetRecord(rcdmeasuser)
@@ -1673,7 +1675,7 @@ Public Class POCTCommon
 
         'カルテ連携するの場合
         If MasterRec.PatientInfoLink = "1" Then
-            Dim clsInfKarteOptionDao As New POCTMng.Common.DataInfKarteOptionDao()
+            Using clsInfKarteOptionDao As New POCTMng.Common.DataInfKarteOptionDao()
             clsInfKarteOptionDao.LoadByTemId(Environment.MachineName)
 
             Dim mstrKnjDbPath As String = clsInfKarteOptionDao.GetRecord.KnjDbPath
@@ -1706,6 +1708,7 @@ Public Class POCTCommon
             Finally
                 m_clsDBCommonKarte.Disconnect()
             End Try
+            End Using
 
 
         End If
@@ -1838,9 +1841,9 @@ Public Class POCTCommon
             result = clsDataMasterDao.GetStartDateByKaisekiKikan(CDate(Common.Text.GetDateByDigit8(_EndDate))).ToString(My.Application.Resources("Date8"))
         Else
             tmpTermDiv = Structures.TermDiv.Day
-            ' The patient DAO is loaded only when it is empty, so a record it already holds is
-            ' used as it is.
-            If _PatientDao.GetRecordCount = 0 Then
+            ' The patient DAO is loaded only when it is empty or holds another patient, so a
+            ' record it already holds for this patient is used as it is.
+            If _PatientDao.GetRecordCount = 0 OrElse _PatientDao.GetRecord(0).PatientID <> prmPatientID Then
                 _PatientDao.LoadByPatientId(prmPatientID)
             End If
             PatientRec = _PatientDao.GetRecord(0)
