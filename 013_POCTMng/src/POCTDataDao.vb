@@ -344,8 +344,8 @@ Public Class POCTDataDao
     ''' <returns>True:成功/False:失敗</returns>
     ''' <remarks>ログファイル読込み</remarks>
     Public Function ConvertOrderDataUnitWithDB(ByVal prmFileType As PoctDataFileMng.FileType) As Boolean
-        ' Any exception from the converter is swallowed and False is returned with nothing logged,
-        ' unlike the load methods, which log before returning False.
+        ' Any exception from the converter is logged and False is returned, as in the load
+        ' methods.
         Try
             Select Case Me._FileType
                 Case PoctDataFileMng.FileType.HidDat
@@ -359,6 +359,10 @@ Public Class POCTDataDao
             End Select
             Return True
         Catch ex As Exception
+            LogWriter.WriteActionLog(LogWriter.OccuerdPointID.DataConvertError, CLASS_NAME, EventLogEntryType.Error, ex.Message)
+
+            Common.Log.AddErrLog(ex, "")
+
             Return False
         End Try
     End Function
@@ -366,7 +370,7 @@ Public Class POCTDataDao
 
     ''' <summary>
     ''' This works like LoadPoctDBDataList but uses the order conversion. When it fails,
-    ''' BGDBDataUnit is left as an empty unit and nothing is logged.
+    ''' BGDBDataUnit is left as an empty unit and the error is logged.
     ''' </summary>
     Public Function LoadPoctDBDataListOrder(ByVal UnRegistData As List(Of Common.DataPoctUnRegistDao.Record)) As Boolean
         Me._BGDBDataUnit = New BGDataUnit
@@ -377,6 +381,10 @@ Public Class POCTDataDao
 
             Return True
         Catch ex As Exception
+            LogWriter.WriteActionLog(LogWriter.OccuerdPointID.DataConvertError, CLASS_NAME, EventLogEntryType.Error, ex.Message)
+
+            Common.Log.AddErrLog(ex, "")
+
             Return False
         End Try
     End Function
