@@ -727,6 +727,7 @@ Public Class POCTReserveCalcData
             dialog.Load()
 
             ' The dialog is modal, so the code below runs only after it has closed.
+            Mouse.OverrideCursor = Nothing
             dialog.ShowDialog()
 
             '入力内容を反映する
