@@ -164,16 +164,16 @@ Public Class POCTReserveDataView
                 Select Case wParam.ToInt32
                     Case 1, 2
                         ' 左右であれば
-                        rect.bottom = rect.top + CInt(HEIGHT_RATIO * Me.Width / WIDTH_RATIO) ' 高さを幅から計算
+                        rect.bottom = rect.top + CInt(HEIGHT_RATIO * (rect.right - rect.left) / WIDTH_RATIO) ' 高さを幅から計算
                     Case 3, 6
                         ' 上下であれば
-                        rect.right = rect.left + CInt(WIDTH_RATIO * Me.Height / HEIGHT_RATIO) ' 幅を高さから計算
+                        rect.right = rect.left + CInt(WIDTH_RATIO * (rect.bottom - rect.top) / HEIGHT_RATIO) ' 幅を高さから計算
                     Case 8
                         ' 右下であれば
-                        rect.bottom = rect.top + CInt(HEIGHT_RATIO * Me.Width / WIDTH_RATIO) ' 高さを幅から計算
+                        rect.bottom = rect.top + CInt(HEIGHT_RATIO * (rect.right - rect.left) / WIDTH_RATIO) ' 高さを幅から計算
                     Case 4
                         ' 左上であれば
-                        rect.left = rect.right - CInt(WIDTH_RATIO * Me.Height / HEIGHT_RATIO) ' 幅を高さから計算
+                        rect.left = rect.right - CInt(WIDTH_RATIO * (rect.bottom - rect.top) / HEIGHT_RATIO) ' 幅を高さから計算
                 End Select
                 ' The rectangle is a copy, so it must be written back for Windows to see the
                 ' change. handled stays False, so WPF still processes the message.
