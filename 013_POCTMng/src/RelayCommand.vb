@@ -12,8 +12,8 @@ Public Class RelayCommand
     Private _executeAction As Action(Of Object)
 
     ''' <summary>
-    ''' CanExecute and Execute call these delegates directly, so each must be set before its member
-    ''' runs.
+    ''' Execute calls its delegate directly, so it must be set before Execute runs. CanExecute
+    ''' reports True when no predicate is set.
     ''' </summary>
     Public Sub New(executeAction As Action(Of Object), canExecuteAction As Func(Of Object, Boolean))
         Me._executeAction = executeAction
@@ -22,6 +22,9 @@ Public Class RelayCommand
 
     ''' <summary>実行可否をチェックし、その結果を返します</summary>
     Public Function CanExecute(parameter As Object) As Boolean Implements ICommand.CanExecute
+        If Me._canExecuteAction Is Nothing Then
+            Return True
+        End If
         Return Me._canExecuteAction(parameter)
     End Function
 
