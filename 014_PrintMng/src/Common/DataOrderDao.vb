@@ -47,8 +47,8 @@ Public Class DataOrderDao
     ''' </summary>
     ''' <remarks></remarks>
     Public Function IsExistsOrderId(ByVal prmOrderNo As String) As Boolean
-        ' Matches on ORDER_NO alone, across all dates and terminals. Any exception is reported as
-        ' False, the same answer as no match, so a failed lookup reads as a missing order.
+        ' Matches on ORDER_NO alone, across all dates and terminals. Any exception is passed on
+        ' to the caller, so a failed lookup is not read as a missing order.
         Try
 
             Dim strSQL As String = ""
@@ -65,7 +65,7 @@ Public Class DataOrderDao
             End If
 
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 
@@ -77,7 +77,7 @@ Public Class DataOrderDao
     Public Function IsExistsAlertOtherMeasDate(ByVal prmOrderNo As String _
                                                , ByVal prmOrderDate As String) As Boolean
         ' True only when the order number exists under a date other than prmOrderDate. No order at
-        ' all, orders only on that date, and any exception all give False.
+        ' all, or orders only on that date, give False; any exception is passed on to the caller.
         Try
             Dim strSQL As String = ""
             strSQL = "SELECT * FROM " & _TableName & ""
@@ -98,7 +98,7 @@ Public Class DataOrderDao
             End If
 
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 
