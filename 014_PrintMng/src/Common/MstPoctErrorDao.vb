@@ -169,7 +169,7 @@ Public Class MstPoctErrorDao
             For Each sError As KeyValuePair(Of String, DataMstPoctError) In Me.sMasterErrorList
                 sErrorData = sError.Value
 
-                If sErrorData.ErrorNo.Equals(strErrorNoName) Then
+                If strErrorNoName.Equals(sErrorData.ErrorNo) Then
                     ' The return value equals the built name, so it is either that name or "" when
                     ' the master does not contain it.
                     strGetErrorNo2 = sErrorData.ErrorNo
@@ -229,7 +229,7 @@ Public Class MstPoctErrorDao
             For Each sError As KeyValuePair(Of String, DataMstPoctError) In Me.sMasterErrorList
                 sErrorData = sError.Value
 
-                If sErrorData.ErrorNo.Equals(strErrorNoName) Then
+                If strErrorNoName.Equals(sErrorData.ErrorNo) Then
                     ' The first entry whose ErrorNo matches supplies the explanation.
                     strGetErrorExplanation2 = sErrorData.ErrorExplanation
                     Exit For
