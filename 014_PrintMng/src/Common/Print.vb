@@ -237,8 +237,8 @@ Public Class Print
         ' Matches WMI Win32_Printer entries by exact name. With no match nothing changes and no
         ' error is raised; a non-zero return from SetDefaultPrinter throws.
         Try
-            Dim searcher As New Management.ManagementObjectSearcher("Select * from Win32_Printer")
-            Dim printers As Management.ManagementObjectCollection = searcher.Get()
+            Using searcher As New Management.ManagementObjectSearcher("Select * from Win32_Printer")
+            Using printers As Management.ManagementObjectCollection = searcher.Get()
             For Each printer As Management.ManagementObject In printers
                 If CStr(printer("Name")) = printerName Then
                     Dim args As Management.ManagementBaseObject = printer.InvokeMethod("SetDefaultPrinter", Nothing, Nothing)
@@ -248,6 +248,8 @@ Public Class Print
                     End If
                 End If
             Next
+            End Using
+            End Using
             Exit Sub
 
         Catch ex As Exception
@@ -266,6 +268,8 @@ Public Class Print
 
         Dim printed As Boolean
         Dim myPrintQueue As PrintQueue = Nothing
+        Dim myPrintServer As PrintServer = Nothing
+        Dim pi As Process = Nothing
 
         Dim backupPrintTicket As PrintTicket = Nothing
         Dim bError As Boolean = False
@@ -282,7 +286,7 @@ Public Class Print
                 ' Administrative access is needed to replace the queue's user ticket. If opening
                 ' or committing fails, the catch uses the dialog's queue as it is and leaves the
                 ' ticket unchanged.
-                Dim myPrintServer As New PrintServer(PrintSystemDesiredAccess.AdministrateServer)
+                myPrintServer = New PrintServer(PrintSystemDesiredAccess.AdministrateServer)
 
 
                 myPrintQueue = New PrintQueue(myPrintServer, myPrintDialog.PrintQueue.FullName, PrintSystemDesiredAccess.AdministratePrinter)
@@ -301,6 +305,7 @@ Public Class Print
                 bError = True
 
             Catch ex As Exception
+                If Not myPrintQueue Is Nothing Then myPrintQueue.Dispose()
                 myPrintQueue = myPrintDialog.PrintQueue
                 WriteActionLog(OccuerdPointID.Window, CLASS_NAME, EventLogEntryType.Error, ex.Message)
             End Try
@@ -313,7 +318,7 @@ Public Class Print
             Dim strFilePath As String = prmFilepath
 
             'プロセス
-            Dim pi As Process = New Process()
+            pi = New Process()
 
             'プロセス起動に関する設定を行う
             With pi
@@ -434,6 +439,9 @@ BREAK_LOOP2:
                 myPrintQueue.UserPrintTicket = backupPrintTicket
                 myPrintQueue.Commit()
             End If
+            If Not myPrintQueue Is Nothing Then myPrintQueue.Dispose()
+            If Not myPrintServer Is Nothing Then myPrintServer.Dispose()
+            If Not pi Is Nothing Then pi.Dispose()
 
         End Try
 
