@@ -108,6 +108,17 @@ Public Class MainWindow
             ' InitializeComponent() 呼び出しの後で初期化を追加します。
             Call InitializeComponent()
 
+            ' Each report keeps its own DAO. The same instance is used later for deletion in the
+            ' Closed handler.
+            mDataPoctRpt001Dao = New DataPoctRpt001Dao
+            mDataQcRpt001Dao = New DataQcRpt001Dao
+            mDataMeterRpt001Dao = New DataMeterRpt001Dao
+            mDataMeterRpt002Dao = New DataMeterRpt002Dao
+            mDataUnregistRpt001Dao = New DataUnregistRpt001Dao
+            mDataOrderRpt001Dao = New DataOrderRpt001Dao
+            mDataQcRpt002Dao = New DataQcRpt002Dao
+            mDataQcRpt003Dao = New DataQcRpt003Dao
+
             '帳票用のマスタを取得する。
             Using MasterDao As New DataMasterDao
                 Call MasterDao.Load()
@@ -121,16 +132,6 @@ Public Class MainWindow
             ' The environment row is looked up by machine name, and the first match supplies the
             ' printer name and copy count.
             EnvRec = EnvDao.GetRecord(0)
-            ' Each report keeps its own DAO. The same instance is used later for deletion in the
-            ' Closed handler.
-            mDataPoctRpt001Dao = New DataPoctRpt001Dao
-            mDataQcRpt001Dao = New DataQcRpt001Dao
-            mDataMeterRpt001Dao = New DataMeterRpt001Dao
-            mDataMeterRpt002Dao = New DataMeterRpt002Dao
-            mDataUnregistRpt001Dao = New DataUnregistRpt001Dao
-            mDataOrderRpt001Dao = New DataOrderRpt001Dao
-            mDataQcRpt002Dao = New DataQcRpt002Dao
-            mDataQcRpt003Dao = New DataQcRpt003Dao
         Catch ex As Exception
             Call LogLib.LogWriter.WriteActionLog(OccuerdPointID.ExceptionError, CLASS_NAME, EventLogEntryType.Error, ex.Message)
         End Try
@@ -154,9 +155,10 @@ Public Class MainWindow
     Public Sub PrintExecute()
 
         Try
-            ' Nothing is built or shown when no printer can be used, and the cursor is never
-            ' changed.
+            ' Nothing is built or shown when no printer can be used, the cursor is never
+            ' changed, and the window is closed.
             If Not CheckPrintInfo() Then
+                Call Me.Close()
                 Exit Sub
             End If
             '処理を外にださないように
@@ -211,8 +213,8 @@ Public Class MainWindow
             'プリンターの取得が出来ていない場合
             If EnvRec.PrintName = "" Then
                 If System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count = 0 Then
-                    ' The message is shown before returning False, so the caller just stops
-                    ' without any further notice.
+                    ' The message is shown before returning False, so the caller just closes
+                    ' the window without any further notice.
                     Messager.ShowAc(Me, "E013", "Printer")
                     Return CheckPrintInfo
                 End If
@@ -222,6 +224,7 @@ Public Class MainWindow
 
         Catch ex As Exception
             Call LogLib.LogWriter.WriteActionLog(OccuerdPointID.ExceptionError, CLASS_NAME, EventLogEntryType.Error, ex.Message)
+            Messager.ShowAc(Me, "E013", "Printer")
             Return False
         End Try
 
