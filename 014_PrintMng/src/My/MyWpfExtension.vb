@@ -291,7 +291,11 @@ Namespace My
                     ' My.Windows access to T from that constructor is then caught above.
                     s_WindowBeingCreated.Add(GetType(T), Nothing)
                     ' The new window is returned, not stored; the calling getter stores it.
-                    Return New T()
+                    Try
+                        Return New T()
+                    Finally
+                        s_WindowBeingCreated.Remove(GetType(T))
+                    End Try
                 End If
                 ' An existing instance is returned unchanged, so the constructor runs once per
                 ' cached window.
