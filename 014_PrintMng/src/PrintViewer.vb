@@ -202,6 +202,7 @@ Public Class PrintViewer
 
         Catch ex As Exception
             Call LogWriter.WriteActionLog(LogWriter.OccuerdPointID.Law, CLASS_NAME, EventLogEntryType.Error, ex.Message)
+            Throw
         Finally
             ' Runs after success or failure, so the default printer, cursor and flag are always
             ' reset.
@@ -255,6 +256,8 @@ Public Class PrintViewer
 
         Catch ex As Exception
             Call LogWriter.WriteActionLog(LogWriter.OccuerdPointID.Law, CLASS_NAME, EventLogEntryType.Error, ex.Message)
+            MessageBox.Show(Me, ex.Message, Me.Title, MessageBoxButton.OK, MessageBoxImage.Error)
+            Throw
         End Try
     End Sub
 
