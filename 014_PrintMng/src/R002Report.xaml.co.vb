@@ -176,7 +176,9 @@ Public Class R002Report
                 ' The row receives i + 1, the 1-based position of the record in the whole list,
                 ' not its position on the page.
                 Dim ReportChild As Canvas = GetRowCanvas(RowSetCount, ReportData(i), i)
-                ReportCanvas.Children.Add(ReportChild)
+                If ReportChild IsNot Nothing Then
+                    ReportCanvas.Children.Add(ReportChild)
+                End If
 
                 '32行目の場合
                 If RowSetCount = PAGE_MAXROW Then
