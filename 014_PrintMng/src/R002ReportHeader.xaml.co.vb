@@ -44,11 +44,13 @@ Public Class R002ReportHeader
 
             ' Set here because the XAML Height is Auto (NaN when read), and R002Report uses Height
             ' and Width to place the column heading and size the footer. If an earlier line
-            ' throws, these two lines are skipped.
+            ' throws, the Catch block sets them instead.
             Me.Height = 100
             Me.Width = 1053
 
         Catch ex As Exception
+            Me.Height = 100
+            Me.Width = 1053
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.DEBUG01, _
                                             CLASS_NAME, _
                                             EventLogEntryType.Error, _
