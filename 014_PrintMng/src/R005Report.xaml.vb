@@ -261,7 +261,9 @@ Partial Public Class R005Report
 
 
                 Dim lRowCanvas As Canvas = GetRowCanvas(DataCount, ReportData(i), i)
-                c.Children.Add(lRowCanvas)
+                If lRowCanvas IsNot Nothing Then
+                    c.Children.Add(lRowCanvas)
+                End If
 
                 ' A page is closed when it holds PAGE_MAXROW rows or the last row has been placed.
                 ' The grid lines and footer are added only then, after every row, so RowEnd
