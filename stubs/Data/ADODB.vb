@@ -189,14 +189,23 @@ Namespace Global.ADODB
     ''' <summary>A forward-only recordset over the rows its query returned.</summary>
     Friend NotInheritable Class Recordset
         Private _position As Integer
+        Private _open As Boolean
 
+        ''' <summary>A recordset not opened yet (State closed).</summary>
         Public Sub New()
             Table = New DataTable
         End Sub
 
         Friend Sub New(ByVal table As DataTable)
             Me.Table = table
+            _open = True
         End Sub
+
+        Public ReadOnly Property State As ObjectStateEnum
+            Get
+                Return If(_open, ObjectStateEnum.adStateOpen, ObjectStateEnum.adStateClosed)
+            End Get
+        End Property
 
         Friend Property Table As DataTable
 
@@ -224,6 +233,7 @@ Namespace Global.ADODB
         End Sub
 
         Public Sub Close()
+            _open = False
         End Sub
 
         ''' <summary>OleDbDataAdapter.Fill(table, recordset): the remaining rows, columns added as needed.</summary>
