@@ -126,6 +126,20 @@ Public Class CommMngTests
     End Sub
 
     <Fact>
+    Public Sub Disconnect_ProgramResetsItsConnection_IsNoLongerListed()
+        OpenForm()
+        ConnectTarget()
+        Dim lstClient As ListBox = Ctl(Of ListBox)("lstClient")
+        Assert.True(WaitFor(Function() lstClient.Items.Count = 1))
+
+        ' A program that ends abruptly resets its connection instead of closing it.
+        _target.LingerState = New LingerOption(True, 0)
+        _target.Close()
+        Assert.True(WaitFor(Function() lstClient.Items.Count = 0))
+        Assert.False(_mng.ServerList(0).IsArrive)
+    End Sub
+
+    <Fact>
     Public Sub Start_WithoutHost_ShowsNotConnectedAndWritesTheActionLog()
         Dim port As Integer = HostPort
         _host.Stop()

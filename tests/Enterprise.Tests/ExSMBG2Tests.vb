@@ -143,6 +143,8 @@ Public Class ExSMBG2Tests
                           XML.GetValueBySettingConfig("exeName", "BGRfid"), XML.GetValueBySettingConfig("dataSources", "connectTimeout"),
                           XML.GetValueBySettingConfig("dataSources", "commandTimeout"), XML.GetValueBySettingConfig("CSV", "SmbgEncoding"),
                           XML.GetValueBySettingConfig("application", "LogRotate"), XML.GetValueBySettingConfig("exeName", "Ble")})
+            ' The commMng key added under exeName gets its value there.
+            Assert.Equal("commMng", XML.GetValueBySettingConfig("exeName", "commMng"))
 
             ' A second run finds everything in place and leaves the file as it is.
             Dim once As String = File.ReadAllText(smbg)
@@ -173,6 +175,35 @@ Public Class ExSMBG2Tests
         ' The SQL Server string it saves is the one SetDBSettingInput takes apart again.
         Dim conStr As String = db.GetSQlServerConnectionString("127.0.0.1\SQLEXPRESS", "SMBG", "sa", "p;w")
         Assert.Equal({"127.0.0.1\SQLEXPRESS", "SMBG", "sa", "p;w"}, {db.GetServerName(conStr), db.GetDbName(conStr), db.GetUserName(conStr), db.GetPassword(conStr)})
+        db.Disconnect()
+    End Sub
+
+    <Fact>
+    Public Sub ExecuteSQL_FailingAfterACommittedTransaction_ThrowsItsOwnError()
+        Dim db As DBCommonVer2 = Connected()
+        db.BeginTransaction()
+        db.ExecuteSQL("INSERT INTO INF_PATIENT (PATIENT_ID, PATIENT_NM) VALUES ('P1', 'A')")
+        db.CommitTransaction()
+
+        ' The same key again, outside any transaction: the insert's error, not a rollback of the finished one.
+        Dim ex As Exception = Record.Exception(Sub() db.ExecuteSQL("INSERT INTO INF_PATIENT (PATIENT_ID, PATIENT_NM) VALUES ('P1', 'B')"))
+        Assert.NotNull(ex)
+        Assert.Contains("UNIQUE", ex.Message)
+        Assert.Equal({"A"}, Column("SELECT PATIENT_NM FROM INF_PATIENT"))
+        db.Disconnect()
+    End Sub
+
+    <Fact>
+    Public Sub AlterClinicColumn_KeepsTheSavedRowsValues_UnderTheClinicName()
+        Dim db As DBCommonVer2 = Connected()
+        TestDb.Exec("CREATE TABLE INF_MVALUE (FORMULA TEXT(50), FORMULA_ADD TEXT(1), CAL_METHOD TEXT(1), VAL_STD TEXT(3), VAL_ABNORMAL TEXT(3)," &
+                    " VAL_NORMAL TEXT(3), DISP_TZ TEXT(8), CAL_METHOD_TRAIAL TEXT(1));" &
+                    "INSERT INTO INF_MVALUE VALUES ('F1', '1', '2', '100', '180', '140', '10000000', '1')")
+
+        Call New DataInfMvalueDao(db).AlterClinicColumn("Clinic A")
+
+        Assert.Equal({"Clinic A|F1|2|140|10000000|1"},
+                     Column("SELECT CLINIC_NAME || '|' || FORMULA || '|' || CAL_METHOD || '|' || VAL_NORMAL || '|' || DISP_TZ || '|' || IFNULL(CAL_METHOD_TRAIAL, 'NULL') FROM INF_MVALUE"))
         db.Disconnect()
     End Sub
 
