@@ -42,7 +42,13 @@ Public Class DBSettingView
         If System.IO.Directory.Exists(TargetDir) = False Then Return
 
         ' ディレクトリ一覧の取得
-        SubDirectorys = System.IO.Directory.GetDirectories(TargetDir, "*.*", IO.SearchOption.TopDirectoryOnly)
+        Try
+            SubDirectorys = System.IO.Directory.GetDirectories(TargetDir, "*.*", IO.SearchOption.TopDirectoryOnly)
+        Catch ex As UnauthorizedAccessException
+            Return
+        Catch ex As IO.IOException
+            Return
+        End Try
         Dim ImageCol As New List(Of String)
         For i As Integer = 0 To (From x In SubDirectorys).Count - 1
             ' The trailing backslash makes a picked folder a valid path, so the next populate
