@@ -223,6 +223,11 @@ Public Class server
     ''' <param name="errMsg"></param>
     ''' <remarks></remarks>
     Private Sub ShowErrMessage(ByVal errMsg As String)
+        Dim owner As Form = If(Application.OpenForms.Count > 0, Application.OpenForms(0), Nothing)
+        If owner IsNot Nothing AndAlso owner.InvokeRequired Then
+            owner.BeginInvoke(New Action(Of String)(AddressOf ShowErrMessage), errMsg)
+            Exit Sub
+        End If
         ' At most one error window exists. Later errors replace its text until it is closed, and
         ' closing clears emf.
         If Me.emf Is Nothing Then 'すでに表示されている場合は上書き
