@@ -135,9 +135,8 @@ Public Class SettingReader
 
             ' ヘッダーが正常に受信できていない場合
             If HeaderStr = "" Then
-                ' This path ends without changing _ErrFlg or Message. Only _ExecFlg shows that the
-                ' read has finished.
-                Me._ExecFlg = BaseProcess.StatusCode.Complete
+                ' No header ends the read in error, as a download does.
+                Me._ErrFlg = BaseProcess.StatusCode.Error_Cable_OffLine
                 Me._ExecFlg = BaseProcess.StatusCode.Complete
                 Exit Sub
             End If
