@@ -92,6 +92,9 @@ Public Class MyBitmap
 	'-----------------------------------------------
 	Private Function SaveGIFWithNewColorTable(ByVal image As Image, ByVal filename As String, ByVal nColors As Integer, ByVal fTransparent As Boolean) As Boolean
 
+		Dim newImage As Bitmap = Nothing
+		Dim newImage32 As Bitmap = Nothing
+		Dim data As System.Drawing.Imaging.BitmapData = Nothing
 		Try
 
 			Dim nMaxRGB() As Integer
@@ -113,7 +116,7 @@ Public Class MyBitmap
 
             '新しい8ビット画像を作る
             '(このとき、カラーテーブルがデフォルトのものに初期化される)
-            Dim newImage As New Bitmap(width, height, nPixelFormat)
+            newImage = New Bitmap(width, height, nPixelFormat)
 
 			'新しいカラーパレットの作成
 			Dim colPalette As ColorPalette = GetColorPalette(nColors)
@@ -157,14 +160,14 @@ Public Class MyBitmap
 					nAlpha = 0
 				End If
 
-				colPalette.Entries(i) = Color.FromArgb(nAlpha, r, g, b)
+				colPalette.Entries(i) = Color.FromArgb(nAlpha, Math.Min(255.0, Math.Max(0.0, r)), Math.Min(255.0, Math.Max(0.0, g)), Math.Min(255.0, Math.Max(0.0, b)))
 
 			Next
 
 			newImage.Palette = colPalette
 
 			'#########
-			Dim newImage32 As New Bitmap(width, height, PixelFormat.Format32bppArgb)
+			newImage32 = New Bitmap(width, height, PixelFormat.Format32bppArgb)
 			' Drawing the source onto a 32bpp ARGB copy lets GetPixel values be compared with the
 			' palette entries' ToArgb.
 			Dim g2 = Graphics.FromImage(newImage32)
@@ -175,7 +178,6 @@ Public Class MyBitmap
 			Dim myRectangle As New Rectangle(0, 0, width, height)
 
 			'ロックする
-			Dim data As System.Drawing.Imaging.BitmapData
 			data = newImage.LockBits(myRectangle, ImageLockMode.WriteOnly, PixelFormat.Format8bppIndexed)
 
 			Dim ptr As IntPtr = data.Scan0
@@ -255,6 +257,7 @@ Public Class MyBitmap
 			MyBitmap.Win32API.CopyArrayTo(pos, b2, height * w)
 
 			newImage.UnlockBits(data)
+			data = Nothing
 
 			newImage.Save(filename, ImageFormat.Gif)
 
@@ -270,6 +273,9 @@ Public Class MyBitmap
 
 		Catch ex As Exception
 			mMessage = ex.Message
+			If data IsNot Nothing Then newImage.UnlockBits(data)
+			If newImage32 IsNot Nothing Then newImage32.Dispose()
+			If newImage IsNot Nothing Then newImage.Dispose()
 			Return False
 
 		End Try

@@ -118,11 +118,11 @@ Public Class XML
         Dim element As System.Xml.XmlElement = doc.DocumentElement
         Dim target = doc("configuration")(section)
 
-        ' Every child must be an element, since a comment node makes the cast throw. Only the
-        ' first matching Key is removed, and the attribute name is case-sensitive.
+        ' Children that are not elements, such as comments, are skipped. Only the first
+        ' matching Key is removed, and the attribute name is case-sensitive.
         For i As Integer = 0 To target.ChildNodes.Count - 1
-            Dim addnode As System.Xml.XmlElement = target.ChildNodes(i)
-            If addnode.GetAttribute("Key") = key Then
+            Dim addnode As System.Xml.XmlElement = TryCast(target.ChildNodes(i), System.Xml.XmlElement)
+            If addnode IsNot Nothing AndAlso addnode.GetAttribute("Key") = key Then
                 target.RemoveChild(addnode)
                 Exit For
             End If
