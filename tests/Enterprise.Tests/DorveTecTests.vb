@@ -224,7 +224,8 @@ Public Class DorveTecTests
         Assert.Equal(3, BaseProcess.GetProcessCount)
     End Sub
 
-    ' A refused record, a refused write and a missing settings row end in error, with nothing written.
+    ' A refused record, a refused write and a missing settings row end in error, with nothing written;
+    ' so do a refused clear and a meter that does not answer [ENQ], for a clear and for a settings read.
     <Fact>
     Public Sub MeterRefusals_EndInError()
         TestDb.Create()
@@ -263,6 +264,19 @@ Public Class DorveTecTests
         End Try
         Assert.True(writer.ErrFlg)
         Assert.Contains("W001", writer.Message)
+
+        For Each answer As Func(Of String, String) In {Function(cmd As String) If(cmd = "[ENQ]", HEADER, If(cmd = "W101|", NAK, Nothing)), Function(cmd As String) CStr(Nothing)}
+            Dim clear As New ClearData(frm, New TestMeter(answer))
+            clear.ExecFlg = True
+            clear.ClearStart(ClearData.clearType.MeasData)
+            WaitEnd(clear)
+            Assert.True(clear.ErrFlg)
+        Next
+        Dim reader As New SettingReader(frm, New TestMeter(Function(cmd) Nothing))
+        reader.ExecFlg = True
+        reader.ReadStart()
+        WaitEnd(reader)
+        Assert.True(reader.ErrFlg)
     End Sub
 
     ' Job 5: the read progress screen is the full-screen lock screen when INF_ENVIRONMENT has
@@ -326,6 +340,23 @@ Public Class DorveTecTests
         Application.DoEvents()
     End Sub
 
+    ' Name images: a line narrower than one character puts each character on its own line, and a
+    ' 16-colour GIF is made of a picture whose extremes differ by a few steps of red near 255.
+    <Fact>
+    Public Sub NameImage_NarrowLine_AndCloseColours()
+        Using bmp As New Drawing.Bitmap(2, 1), g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp), f As New Drawing.Font(Drawing.FontFamily.GenericSansSerif, 20)
+            Assert.Equal("A" & vbCrLf & "B", DorveTec.MyCommon.AdjustImageString("AB", g, f, 1))
+            bmp.SetPixel(0, 0, Drawing.Color.FromArgb(246, 0, 0))
+            bmp.SetPixel(1, 0, Drawing.Color.FromArgb(255, 0, 0))
+            Dim png As String = Path.Combine(Path.GetTempPath(), "p003_red_" & Guid.NewGuid.ToString("N") & ".png")
+            bmp.Save(png, Drawing.Imaging.ImageFormat.Png)
+            Dim converter As New DorveTec.MyBitmap
+            Assert.True(converter.Create4bppIndexedGifBy24RGB(png, png & ".gif"), converter.Message)
+            Assert.Equal(16, converter.GetPalette.Entries.Length)
+            File.Delete(png)
+        End Using
+    End Sub
+
     ' The CRC (CCITT, initial 0) and the frames: HID reports of 64 bytes with [ENQ]/[EOT] as one control
     ' byte and control bytes read back as tags; image blocks STX, number, complement, 1024 bytes, CRC high first.
     <Fact>
@@ -339,6 +370,9 @@ Public Class DorveTecTests
         Assert.Equal({5, 0}, report.Take(2).Select(Function(b) CInt(b)))
         Assert.Equal("R102007|", System.Text.Encoding.UTF8.GetString(SVHIDCommon.GetWriteBuffer("R102007|", Nothing), 0, 8))
         Assert.Equal("[STX]AB[ETX][0]", SVHIDCommon.GetByteToString(New Byte() {2, 65, 66, 3, 0}))
+        ' A binary report (SendBinary) carries its data; a command given with its own bytes goes once.
+        Assert.Equal({2, 70, 185, 0}, SVHIDCommon.GetWriteBuffer("", New Byte() {2, 70, 185}).Take(4).Select(Function(b) CInt(b)))
+        Assert.Equal("U|" & ChrW(0), System.Text.Encoding.UTF8.GetString(SVHIDCommon.GetWriteBuffer("U|", System.Text.Encoding.UTF8.GetBytes("U|")), 0, 3))
 
         Dim png As String = Path.Combine(Path.GetTempPath(), "p003_bk_" & Guid.NewGuid.ToString("N") & ".png")
         Using bmp As New Drawing.Bitmap(8, 8)

@@ -74,6 +74,20 @@ Public Class MeterImageSettingsTests
     End Sub
 
     <Fact>
+    Public Sub CustomImage_PickedFileNotAnImage_ClearsTheSelection()
+        Dim notImage As String = Path.Combine(Work, "notes.txt")
+        File.WriteAllText(notImage, "not a picture")
+        Using frm As FrmMain = Shown()
+            Invoke(frm, "Set16BitImage", _photo)
+            Invoke(frm, "Set16BitImage", notImage)
+            Assert.False(Find(Of CheckBox)(frm, "Chk16BitEntry").Checked)
+            Assert.Null(Find(Of PictureBox)(frm, "Pic16Bit").Image)
+            CloseForm(frm)
+        End Using
+        Assert.Contains("エラー", _answerer.Captions)
+    End Sub
+
+    <Fact>
     Public Sub NameImage_TwoLines_RenderAndSave_WritesPngAndSixteenColourGif()
         Using frm As FrmMain = Shown()
             ' Typed on two lines: Mono's multi-line box ends a line with LF alone.
@@ -150,6 +164,27 @@ Public Class MeterImageSettingsTests
     End Sub
 
     <Fact>
+    Public Sub EditPicture_DragModeWaitsForASelection_AndZoomedWholeImageSaves()
+        Using edit As New EditPicture
+            edit.Show()
+            Invoke(edit, "DispImage", _photo)
+            Invoke(edit, "editControl")
+            Dim picture As PictureBox = Find(Of PictureBox)(edit, "PictureBox1")
+            Pump(Function() picture.Image IsNot Nothing AndAlso picture.Image IsNot picture.InitialImage)
+            Dim save As Button = Find(Of Button)(edit, "btnSaveImage")
+            Find(Of Button)(edit, "btnCutRng").PerformClick()
+            Find(Of Button)(edit, "btnRngeSelf").PerformClick()
+            Assert.False(save.Enabled)
+
+            Find(Of Button)(edit, "btnAllRange").PerformClick()
+            Find(Of Button)(edit, "btnExpansion").PerformClick()
+            save.PerformClick()
+            Assert.Equal(DialogResult.OK, edit.DialogResult)
+            AssertImage(edit.GetSaveFilePath(), 176, 198)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Register_WritesWorkRow_AndClosingWithoutRegisterEmptiesIt()
         Using frm As FrmMain = Shown()
             Invoke(frm, "Set16BitImage", _photo)
@@ -200,6 +235,22 @@ Public Class MeterImageSettingsTests
         Assert.False(converter.Create4bppIndexedGifBy24RGB(Path.Combine(Work, "none.png"), Path.Combine(Img4, "none.gif")))
         Assert.NotEmpty(converter.Message)
         Assert.False(File.Exists(Path.Combine(Img4, "none.gif")))
+    End Sub
+
+    <Fact>
+    Public Sub NameImage_NarrowLine_AndCloseColours()
+        Using bmp As New Bitmap(2, 1), g As Graphics = Graphics.FromImage(bmp), f As New Font(FontFamily.GenericSansSerif, 20)
+            ' A line narrower than one character puts each character on its own line.
+            Assert.Equal("A" & vbNewLine & "B", MyCommon.AdjustImageString("AB", g, f, 1))
+            ' Extremes a few steps of red apart near 255 still give a 16-colour GIF.
+            bmp.SetPixel(0, 0, Color.FromArgb(246, 0, 0))
+            bmp.SetPixel(1, 0, Color.FromArgb(255, 0, 0))
+            Dim png As String = Path.Combine(Work, "red.png")
+            bmp.Save(png, ImageFormat.Png)
+            Dim converter As New MyBitmap
+            Assert.True(converter.Create4bppIndexedGifBy24RGB(png, Path.Combine(Img4, "red.gif")), converter.Message)
+            AssertImage(Path.Combine(Img4, "red.gif"), 2, 1)
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
