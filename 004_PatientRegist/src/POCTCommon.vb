@@ -145,6 +145,7 @@ Public Class POCTCommon
                 '共通処理インスタンス作成
                 Dim clsComdb As New DBCommonKarte
                 clsComdb.Connect(optionDao.GetRecord)
+                Try
                 '患者データテーブルアクセスクラスインスタンス作成
                 Using clsPatientDao As New DataKartePatientDao(clsComdb, "KARTE_PATIENT")
                     '全件ロード
@@ -154,7 +155,9 @@ Public Class POCTCommon
                         result = clsPatientDao.GetRecord(0).NameKanji
                     End If
                 End Using
+                Finally
                 clsComdb.Disconnect()
+                End Try
             End Using
         End If
         Return result
