@@ -11,8 +11,8 @@ Public Class RelayCommand
     Private _executeAction As Action(Of Object)
 
     ''' <summary>
-    ''' Both delegates are invoked without a null check, so a Nothing delegate throws when the
-    ''' command is run or queried.
+    ''' The execute delegate is invoked without a null check. Without a can-execute delegate the
+    ''' command can always run.
     ''' </summary>
     Public Sub New(executeAction As Action(Of Object), canExecuteAction As Func(Of Object, Boolean))
         _executeAction = executeAction
@@ -22,6 +22,9 @@ Public Class RelayCommand
 
     Public Function CanExecute(parameter As Object) As Boolean Implements ICommand.CanExecute
         '実行可能かどうかの判定処理
+        If _canExecuteAction Is Nothing Then
+            Return True
+        End If
         Return _canExecuteAction.Invoke(parameter)
     End Function
 
