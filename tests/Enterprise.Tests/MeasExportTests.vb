@@ -196,6 +196,14 @@ Public Class MeasExportTests
     End Sub
 
     <Fact>
+    Public Sub Import_BlankLineBetweenRows_LaterRowsStillRegistered()
+        Import("P001", WriteCsv("2024/04/01,08:30,130,,", "", "2024/04/02,00:30,170,M,1"))
+
+        Assert.Equal("2", Flags("SELECT COUNT(*) FROM DATA_HINKAI WHERE INPUT_FLG = '2'"))
+        Assert.Equal({"2024/04/01,08:30,130,,", "2024/04/02,00:30,170,M,1"}, IO.File.ReadAllLines(Directory.GetFiles(_out & "LOG").Single()))
+    End Sub
+
+    <Fact>
     Public Sub Import_RowChecks_ShortBadTimeBadGlucoseAndDuplicateRowsRejected()
         Dim bad As String() = {"2024/04/01,08:30,130,", "2024/04/01,9:30,130,,", "2024/04/01,10:30,abc,,", "2024/03/01,07:30,120,,"}
         Import("P001", WriteCsv(bad.Concat({"2024/04/01,11:30,140,,"}).ToArray()))

@@ -73,6 +73,39 @@ Public Class MeterSettingTests
         Assert.Empty(WpfMessageBox.Take())
     End Sub
 
+    ' A typing slip (letters) in the low limit is reported like an out-of-range value, not thrown from IDataErrorInfo.
+    <Fact>
+    Public Sub LowLimitNotANumber_IsReported_WriteOff()
+        AddReadRow(Environment.MachineName, "S0001")
+        Dim vm As New Mtr.MeterSettingViewModel
+        Dim info As ComponentModel.IDataErrorInfo = vm.MeterInfo
+
+        vm.MeterInfo.LowValue = "7o"
+        Assert.Equal("Please input value 10 ～ 120.", info("LowValue"))
+        Assert.False(vm.CmdWrite.CanExecute(Nothing))
+    End Sub
+
+    ' Write stays on while an edit is pending, whichever field or alarm slot was touched last without a change.
+    <Fact>
+    Public Sub PendingEdit_TouchingAnotherFieldUnchanged_KeepsWriteOn()
+        AddReadRow(Environment.MachineName, "S0001")
+        Dim vm As New Mtr.MeterSettingViewModel
+        Dim readDate As String = vm.MeterInfo.SetDate
+        vm.MeterInfo.SetDate = "2025/01/16"
+        Assert.True(vm.CmdWrite.CanExecute(Nothing))
+        vm.MeterInfo.AlarmSetViewModel2.AlarmSetModel.AlarmOn = vm.MeterInfo.AlarmSetViewModel2.AlarmSetModel.AlarmOn
+        Assert.True(vm.CmdWrite.CanExecute(Nothing))
+
+        vm.MeterInfo.SetDate = readDate
+        Assert.False(vm.CmdWrite.CanExecute(Nothing))
+        vm.MeterInfo.AlarmSetViewModel1.AlarmSetModel.AlarmTime = "08:15"
+        vm.MeterInfo.AlarmSetViewModel2.AlarmSetModel.AlarmOn = vm.MeterInfo.AlarmSetViewModel2.AlarmSetModel.AlarmOn
+        Assert.True(vm.CmdWrite.CanExecute(Nothing))
+        vm.MeterInfo.SetTime = vm.MeterInfo.SetTime
+        Assert.True(vm.CmdWrite.CanExecute(Nothing))
+        Assert.Empty(WpfMessageBox.Take())
+    End Sub
+
     ' Job 2: Write stores the edited record (STATUS 1, as DataUpdate sets it) on its terminal and serial only.
     <Fact>
     Public Sub Write_UpdatesTheRowWithStatus1()
@@ -115,6 +148,22 @@ Public Class MeterSettingTests
         AddReadRow(Environment.MachineName, "S0001")
         dao.Update(New Mtr.Common.DataWorkMeterSetupDao.WorkMeterSetup With {.TermId = Environment.MachineName, .SerialNo = "S0001", .MeterSetting1840_3 = "02"})
         Assert.Equal("02", TestDb.Scalar("SELECT METER_SETTING_1840_3 FROM WORK_METER_SETUP"))
+    End Sub
+
+    ' Two new saved settings registered in the same second both get stored, each under its own SET_ID.
+    <Fact>
+    Public Sub MstMeterSetting_TwoNewRecordsAtOnce_BothSaved()
+        Dim model As New Mtr.MstMeterSettingModel
+        Dim a As Mtr.Common.DataMstMeterSetupDao.MeterSetup = model.GetInitData
+        a.SetName = "Ward A"
+        Dim b As Mtr.Common.DataMstMeterSetupDao.MeterSetup = model.GetInitData
+        b.SetName = "Ward B"
+        model.Regist(a)
+        model.Regist(b)
+
+        Assert.Empty(WpfMessageBox.Take())
+        Assert.Equal("Ward A,Ward B", TestDb.Scalar("SELECT GROUP_CONCAT(SET_NAME) FROM (SELECT SET_NAME FROM MST_METER_SETUP ORDER BY SET_ID)"))
+        Assert.NotEqual(a.SetId, b.SetId)
     End Sub
 
     ' Saved meter settings (MST_METER_SETUP): a new record has no SET_ID (Regist inserts it), then update and delete by SET_ID.

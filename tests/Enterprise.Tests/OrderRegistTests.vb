@@ -95,6 +95,18 @@ Public Class OrderRegistTests
         Assert.Equal(0L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_ORDER_RIREKI"))
     End Sub
 
+    ' The table the DAO makes itself holds what Regist writes, one row per order number and date.
+    <Fact>
+    Public Sub CreateTable_TakesOrdersOfOneNumberOnTwoDates()
+        TestDb.Exec("DROP TABLE DATA_ORDER")
+        Dim dao As New OrderRegist.Common.DataOrderDao
+        dao.CreateTable()
+        Assert.True(dao.Regist(New OrderRegist.Common.DataOrderDao.Record With {.OrderNo = "A001", .OrderDate = "20240501", .PatientId = "P1", .OrderTz = "3", .CompleteStatus = "1"}))
+        Assert.True(dao.Regist(New OrderRegist.Common.DataOrderDao.Record With {.OrderNo = "A001", .OrderDate = "20240502", .PatientId = "P1", .OrderTz = "5", .CompleteStatus = "0"}))
+
+        Assert.Equal("A001:20240501:P1:3:1 A001:20240502:P1:5:0", Orders())
+    End Sub
+
     <Fact>
     Public Sub DataSave_Update_ChangesTheRowOfThatDateAndAddsHistory()
         TestDb.Exec("INSERT INTO DATA_ORDER (ORDER_NO, ORDER_DATE, PATIENT_ID, ORDER_TZ, COMPLETE_STATUS) VALUES ('A001', '20240501', 'P1', '1', '0')")
