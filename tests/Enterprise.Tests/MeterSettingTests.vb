@@ -106,6 +106,21 @@ Public Class MeterSettingTests
         Assert.Empty(WpfMessageBox.Take())
     End Sub
 
+    ' A row whose average code matches no option: Write's DataUpdate keeps the code, and picking an option is an edit.
+    <Fact>
+    Public Sub UnknownAverageCode_WriteKeepsIt_PickingOneIsAnEdit()
+        AddReadRow(Environment.MachineName, "S0001")
+        TestDb.Exec("UPDATE WORK_METER_SETUP SET AVERAGE_DISP = ''")
+        Dim vm As New Mtr.MeterSettingViewModel
+        Assert.Null(vm.MeterInfo.SelectedAvg)
+
+        vm.MeterInfo.DataUpdate()
+        Assert.Equal("", vm.MeterInfo.Record.AverageDisp)
+        vm.MeterInfo.SelectedAvg = vm.MeterInfo.AvgList(0)
+        Assert.True(vm.CmdWrite.CanExecute(Nothing))
+        Assert.Empty(WpfMessageBox.Take())
+    End Sub
+
     ' Job 2: Write stores the edited record (STATUS 1, as DataUpdate sets it) on its terminal and serial only.
     <Fact>
     Public Sub Write_UpdatesTheRowWithStatus1()
