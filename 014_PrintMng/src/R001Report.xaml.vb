@@ -325,7 +325,9 @@ Partial Public Class R001Report
                 ' SetCount is the row position within the page (1 to 24). The index i is global,
                 ' so the printed number runs on across pages.
                 RowCanvas = GetRowCanvas(SetCount, ReportData(i), i)
-                ReportCanvas.Children.Add(RowCanvas)
+                If RowCanvas IsNot Nothing Then
+                    ReportCanvas.Children.Add(RowCanvas)
+                End If
 
                 ' A full page is closed here, and the next row then opens a new one.
                 If SetCount = PAGE_MAXROW Then

@@ -371,7 +371,9 @@ Partial Public Class R003Report
                 'データ行の取得
                 Dim row As Canvas = GetRowCanvas(nowRowCount, ReportData(RowCount), RowCount)
                 'データ行の追加
-                canvas.Children.Add(row)
+                If row IsNot Nothing Then
+                    canvas.Children.Add(row)
+                End If
 
                 ' 21行目ならフッターを描く
                 If nowRowCount = PAGE_MAXROW Then

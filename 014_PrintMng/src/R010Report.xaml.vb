@@ -224,9 +224,11 @@ Partial Public Class R010Report
 
                 '各行のキャンバスを作成
                 Dim rowCanvas As Canvas = GetRowCanvas(tRowCnt, ReportData(tRow), tRow)
-                ' GetRowCanvas returns Nothing after a logged failure. Adding Nothing throws, the
-                ' outer Catch ends the build, and later records get no page.
-                tCanvas.Children.Add(rowCanvas)
+                ' GetRowCanvas returns Nothing after a logged failure. That row is left out, and
+                ' later records are still placed.
+                If rowCanvas IsNot Nothing Then
+                    tCanvas.Children.Add(rowCanvas)
+                End If
 
                 '1ページの行数が最大行数に達すると、ページが変わる
                 If tRowCnt = PAGE_MAXROW Then

@@ -220,10 +220,11 @@ Public Class R011Report
                 'データの印字
                 Dim pn As Canvas
                 pn = GetRowCanvas(dtl_number, ReportData(intRecIdx), intRecIdx)
-                ' GetRowCanvas returns Nothing if a row fails to build. Children.Add rejects
-                ' Nothing, so the Catch below ends page building and only the pages already added
-                ' stay in ReportList.
-                pageCanvas.Children.Add(pn)
+                ' GetRowCanvas returns Nothing if a row fails to build. That row is left out, and
+                ' page building goes on with the next one.
+                If pn IsNot Nothing Then
+                    pageCanvas.Children.Add(pn)
+                End If
 
                 If dtl_number = PAGE_MAXROW Then                     '最大明細数毎の改ページ
                     isSetLine = True

@@ -236,10 +236,11 @@ Public Class R012Report
                     SetLineinRowCanvas(ResultCanvas, 0, 1045, 285, 285)
                 End If
 
-                ' If a row builder returned Nothing, this Add throws and the outer Catch ends the
-                ' loop. Pages already in ReportList are kept, the current page is dropped, and no
-                ' later charts are placed.
-                ReportCanvas.Children.Add(ResultCanvas)
+                ' If a row builder returned Nothing, that chart is left out and the later charts
+                ' are still placed.
+                If ResultCanvas IsNot Nothing Then
+                    ReportCanvas.Children.Add(ResultCanvas)
+                End If
 
                 ''行データが規定行数に達したか()
                 If PageRow = PAGE_MAXROW Then

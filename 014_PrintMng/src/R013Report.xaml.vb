@@ -233,7 +233,9 @@ Public Class R013Report
                 End If
                 clsRowCount += 1
                 Dim clsCanvasRow As Canvas = GetRowCanvas(clsRowCount, ReportData(i), i)
-                clsCanvas.Children.Add(clsCanvasRow)
+                If clsCanvasRow IsNot Nothing Then
+                    clsCanvas.Children.Add(clsCanvasRow)
+                End If
 
                 ' A page is closed (grid lines, footer, added to ReportList) when it holds
                 ' PAGE_MAXROW rows or the last item is placed. Example: 50 items give pages of 23,
