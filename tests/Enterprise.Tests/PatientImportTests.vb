@@ -194,6 +194,23 @@ Public Class PatientImportTests
     End Sub
 
     <Fact>
+    Public Sub CsvWithARejectedRow_IsFiledAsError_AndABlankIdIsNotPaddedToZeros()
+        Dim frm As Frm_PatientImport = Start(prepare:=Sub() TestDb.Exec("UPDATE INF_MASTER SET ID_ZERO_PADDING_ENTRY = '1', ID_MAX_LENGTH = '8'"))
+        Try
+            File.WriteAllText(Path.Combine(_csv, "PDATA20250115120000.csv"),
+                              "123,,Padded,19600102,1,,,,,," & vbCrLf & ",,No Id,19600102,1,,,,,," & vbCrLf)
+            Tick(frm)
+
+            Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM INF_PATIENT"))
+            Assert.Equal(0L, Karte("SELECT COUNT(*) FROM KARTE_PATIENT WHERE PATIENT_ID = '00000000'").Rows(0)(0))
+            ' A row failed its check, so the file goes to the error files, not to the done ones.
+            Assert.True(File.Exists(Path.Combine(_csv, "Log", Now.ToString("yyyyMM"), "ErrPDATA20250115120000.csv")))
+        Finally
+            Finish(frm)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RunNow_OmronLink_MovesPairsToOkAndNg_WithTheirLogs()
         Dim frm As Frm_PatientImport = Start("1")
         Try

@@ -150,6 +150,17 @@ Public Class PrintMngTests
         Dim rpt As Pm.Common.DataMeterRpt002Dao = Dao(Of Pm.Common.DataMeterRpt002Dao)()
         rpt.Loadbyp(Term, "5")
         Assert.Equal({"E1", "E2"}, rpt.DataMeterRpt002s.Select(Function(r) r.ErrorId))
+
+        ' R004Row: number and text of an error from the master, also past a master row without a number.
+        TestDb.Exec("INSERT INTO MST_POCT_ERROR (ERROR_ID, ERROR_EXPLANATION) VALUES ('01', 'No number');" &
+                    "INSERT INTO MST_POCT_ERROR (ERROR_ID, ERROR_NO, ERROR_EXPLANATION) VALUES ('26', 'E-26', 'Sensor error')")
+        Dim errs As Pm.Common.MstPoctErrorDao = Dao(Of Pm.Common.MstPoctErrorDao)()
+        errs.Load()
+        Dim bf As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
+        errs.GetType.GetMethod("GetTable", bf).Invoke(errs, Nothing)
+        Assert.Equal("E-26", errs.GetType.GetMethod("strGetErrorNo2", bf).Invoke(errs, {"026", "0"}))
+        Assert.Equal("Sensor error", errs.GetType.GetMethod("strGetErrorExplanation2", bf).Invoke(errs, {"026", "0"}))
+
         AssertClosedGroup("DATA_METER_RPT_002", AddressOf rpt.deletebyp)
     End Sub
 
@@ -207,6 +218,10 @@ Public Class PrintMngTests
         Assert.Equal("Registered", Pm.Common.Text.GetOrderRegistName(Pm.Structures.OrderRegistDiv.Regist))
         Assert.True(orders.IsExistsAlertOtherMeasDate(row.OrderNo, row.MeasDay))
         Assert.False(orders.IsExistsAlertOtherMeasDate(row.OrderNo, "20240104"))
+        ' A lookup that cannot reach the database does not read as "no order".
+        Dim unreachable As New Pm.Common.DataOrderDao With {.DB = New Pm.Common.DBCommon}
+        Assert.ThrowsAny(Of Exception)(Function() unreachable.IsExistsOrderId(row.OrderNo))
+        Assert.ThrowsAny(Of Exception)(Function() unreachable.IsExistsAlertOtherMeasDate(row.OrderNo, row.MeasDay))
 
         AssertClosedGroup("DATA_UNREGIST_RPT_001", AddressOf rpt.deletebyp)
     End Sub
