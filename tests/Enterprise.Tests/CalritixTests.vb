@@ -777,4 +777,93 @@ Public Class CalritixTests
         End Using
     End Sub
 
+    ' Rule: a staff name with double quotes is exported as valid CSV and reads back unchanged.
+    <Fact>
+    Public Sub StaffCsv_NameWithQuotes_RoundTrips()
+        NewDb()
+        TestDb.Exec("INSERT INTO INF_MEAS_USER (USER_ID, USER_NAME, USER_TYPE, LAST_ACCESS_DATETIME, USE_START_DATE, USE_END_DATE, UPDATE_DATE) VALUES ('N001', 'Ann ""Nan"" Lee', '2', '20261201080000', '20260101', '20301231', '20261201')")
+        Dim csvFile As String = Path.Combine(Path.GetDirectoryName(TestDb.DbPath), "quoted.csv")
+        Dim db As New CALRITIX.Common.DBCommon
+        db.Connect()
+        Try
+            Dim dao As New CALRITIX.Common.DataInfMeasUserDao(db)
+            dao.Load()
+            Dim errMsg As String = ""
+            Assert.True(CALRITIX.CSV.MeasUserExport(csvFile, dao, errMsg))
+            TestDb.Exec("DELETE FROM INF_MEAS_USER")
+            Dim result As CALRITIX.CSV.ImportResult = New CALRITIX.CSV().MeasUserImport(csvFile, db)
+            Assert.True(result.result)
+            Assert.Equal(1, result.ReadCnt)
+            Assert.Equal("Ann ""Nan"" Lee", TestDb.Scalar("SELECT USER_NAME FROM INF_MEAS_USER WHERE USER_ID = 'N001'"))
+        Finally
+            db.Disconnect()
+        End Try
+    End Sub
+
+    ' Rule: the results CSV written over an existing file replaces it (one header, one row).
+    <Fact>
+    Public Sub MeasResults_CsvReplacesExistingFile()
+        NewDb()
+        SeedOrders()
+        Using answers As New Answerer
+            WithListForm(New FormSubMeasResultList, Sub(frm)
+                Click(frm, "btnSearch_Click")
+                Dim csvFile As String = Path.Combine(Path.GetDirectoryName(TestDb.DbPath), "results.csv")
+                Assert.True(CBool(CallPrivate(frm, "OutputCsv", csvFile)))
+                Assert.True(CBool(CallPrivate(frm, "OutputCsv", csvFile)))
+                Assert.Equal(2, File.ReadAllLines(csvFile).Length)
+            End Sub)
+        End Using
+    End Sub
+
+    ' Rule: a reading for an order number whose row on that date is completed, while another date is
+    ' still open, is matched to the open order on the other date.
+    <Fact>
+    Public Sub OrderEntry_CompletedOnDateOpenElsewhere()
+        NewDb()
+        TestDb.Exec("INSERT INTO DATA_ORDER VALUES ('O009', '20261201', 'P001', '1', '1', '1', '202612010800', '1', '');" &
+                    "INSERT INTO DATA_ORDER VALUES ('O009', '20261202', 'P001', '1', '1', '0', '202612020800', '1', '');")
+        Dim db As New CALRITIX.Common.DBCommon
+        db.Connect()
+        Try
+            Dim dao As New CALRITIX.Common.DataOrderDao(db)
+            Assert.Equal(CALRITIX.Common.DataOrderDao.OrderEntryDiv.OrderNo_Complete_NG_Aru, dao.GetOrderEntryDiv("O009", "20261201"))
+            Assert.Equal(CALRITIX.Common.DataOrderDao.OrderEntryDiv.OrderNoDate_Complete_NG, dao.GetOrderEntryDiv("O009", "20261202"))
+        Finally
+            db.Disconnect()
+        End Try
+    End Sub
+
+    ' Rule: the meter's normal and administrator password retain times are shown each in its own field.
+    <Fact>
+    Public Sub MeterSettings_ReadShowsBothPasswordRetainTimes()
+        NewDb()
+        Using answers As New Answerer
+            Dim frm As MainForm = NewMainForm()
+            Try
+                ConnectMeter(frm, "GT0001", "1.00")
+                Click(frm, "lblBtnSetting_Click")
+                Dim setting As FormSetParam = CType(Member(frm, "sFormSetCtrl"), FormSetParam)
+                CallPrivate(setting, "StartRead", 1)
+                Dim readTable As IDictionary = CType(Member(GetType(MainForm).Assembly.GetType("CALRITIX.DefineMeterSettings"), "MeterSettingInfoTableA"), IDictionary)
+                For Each key As Integer In CType(Member(setting, "lstReadKey"), List(Of Integer))
+                    Dim length As Integer = CInt(Member(readTable(key), "intRecvLen"))
+                    Select Case key
+                        Case 20 : MeterAnswers(frm, ("0000000015").PadRight(length, "0"c))   ' normal retain time at 9-10
+                        Case 21 : MeterAnswers(frm, ("0000000030").PadRight(length, "0"c))   ' administrator retain time at 9-10
+                        Case Else : MeterAnswers(frm, New String("0"c, length))
+                    End Select
+                Next
+                Dim dg As DataGridView = Grid(setting, "dgSetting")
+                Dim values As Dictionary(Of String, String) = dg.Rows.Cast(Of DataGridViewRow)().GroupBy(Function(r) CStr(r.Cells(0).Value)).ToDictionary(Function(g) g.Key, Function(g) CStr(g.First().Cells(1).Value))
+                Assert.Equal("15", values("nudPassWdNormalKeepingTime"))
+                Assert.Equal("30", values("nudPassWdAdminKeepingTime"))
+                setting.Close()
+            Finally
+                frm.Close()
+                frm.Dispose()
+            End Try
+        End Using
+    End Sub
+
 End Class
