@@ -866,4 +866,102 @@ Public Class CalritixTests
         End Using
     End Sub
 
+    ' Rule: Register takes the reading of the ticked row also after the list was sorted; a reading without a
+    ' time zone is saved under the patient's time zone for its time (12:05 is zone 3, 11:00 to 13:00).
+    <Fact>
+    Public Sub Unregistered_SortedList_RegistTakesTheTickedReading()
+        NewDb()
+        SeedOrders()
+        TestDb.Exec("INSERT INTO DATA_ORDER VALUES ('O003', '" & TODAY & "', 'P001', '1', '3', '0', '" & TODAY & "1200', '1', '');" &
+                    "INSERT INTO DATA_ORDER_UNREGIST (TERM_ID, PRODUCT_CD, SERIAL_NO, ORDER_NO, PATIENT_ID, MEAS_USERID, MEAS_DAY, MEAS_TIME, MEAS_SEQ, GLUCOSE, HL_FLG, MARK, MEAS_TZ, CAUSE_FLG, SENSOR_LOTNO, HOST_SEND_FLG, ORDER_DATE) " &
+                    "VALUES ('" & TERM & "', 'GT-1820', 'GT0001', 'O003', 'P001', 'N001', '" & TODAY & "', '1205', '0000000003', 77, '', '0', '', '', 'LOT1', '1', '" & TODAY & "');")
+        Using answers As New Answerer
+            WithListForm(New FormSubUnregistList, Sub(frm)
+                Dim dg As DataGridView = Grid(frm, "dgUnregistList")
+                Click(frm, "btnSearch_Click")
+                Assert.Equal(2, dg.RowCount)
+                dg.Sort(dg.Columns("colMeasTime"), System.ComponentModel.ListSortDirection.Descending)
+                Assert.Equal("O003", dg.Item("colOrderNo", 0).Value)
+                dg.Item("colSelect", 0).Value = True
+                Click(frm, "btnRegist_Click")
+                Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_HINKAI WHERE ORDER_NO = 'O003' AND GLUCOSE = 77 AND MEAS_TIME = '1205'"))
+                Assert.Equal("3", CStr(TestDb.Scalar("SELECT SAVE_TZ FROM DATA_HINKAI WHERE ORDER_NO = 'O003'")))
+                Assert.Equal(0L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_HINKAI WHERE ORDER_NO = 'O002'"))
+                Assert.Equal("O002", TestDb.Scalar("SELECT ORDER_NO FROM DATA_ORDER_UNREGIST"))
+            End Sub)
+        End Using
+    End Sub
+
+    ' Rule: for an order number with no record the detail opens empty, and its history and log buttons do nothing.
+    <Fact>
+    Public Sub Orders_DetailWithoutRecord_HistoryButtonsDoNothing()
+        NewDb()
+        Using answers As New Answerer
+            Dim db As New CALRITIX.Common.DBCommon
+            db.Connect()
+            Try
+                WithForm(New FormSubOrderDetail(db) With {.OrderNo = "O999", .OrderDate = TODAY}, Sub(frm)
+                    Click(frm, "btnDataOrderRireki_Click")
+                    Click(frm, "btnDataHinkaiLog_Click")
+                    Assert.Empty(Application.OpenForms.OfType(Of FormSubDataOrderRireki)())
+                End Sub)
+            Finally
+                db.Disconnect()
+            End Try
+        End Using
+    End Sub
+
+    ' Rule: a patient without a limits row goes to the meters' patient list with the default limits (70, 180).
+    <Fact>
+    Public Sub ListSync_PatientWithoutLimits_TakesTheDefaults()
+        NewDb()
+        SeedOrders()
+        TestDb.Exec("INSERT INTO INF_PATIENT (PATIENT_ID, PATIENT_NM, NAME_KANJI, NAME_KANA, BYOTO_CODE) VALUES ('P002', 'Jiro', 'Jiro', 'JIRO', 'W1');")
+        Using answers As New Answerer
+            Dim frm As MainForm = NewMainForm()
+            Try
+                Assert.True(frm.blUpdateSyncPInfo(""))
+                Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM WORK_POCT_PNAME_SYNC WHERE SYNC_ID = 'P002' AND BYOTO_ID = '-1' AND TARGET_LOWER_LIMIT = 70 AND TARGET_UPPER_LIMIT = 180"))
+            Finally
+                frm.Close()
+                frm.Dispose()
+            End Try
+        End Using
+    End Sub
+
+    ' Rule: a conversion switched on without a digit count is switched off, so the ID stays as it is; the
+    ' directions with a digit count still convert.
+    <Fact>
+    Public Sub IdConversion_WithoutDigitCount_LeavesTheId()
+        Using answers As New Answerer
+            Dim conv As New IDConvertr
+            conv.setprm("1", "", "1", "4", "0", "", "0", "")
+            Assert.Equal("1234", conv.ConvertWritePatientId("1234"))
+            Assert.Equal("0012", conv.ConvertReadPatientId("12"))
+        End Using
+    End Sub
+
+    ' Rule: a setting asked for while a meter is read waits for that read only: no new read is granted
+    ' meanwhile, and once the setting ends reads are granted again.
+    <Fact>
+    Public Sub MainMode_SettingAskedDuringRead_HoldsOffNewReads()
+        Dim mode As New MainModeControl
+        Assert.True(CBool(CallPrivate(mode, "blReqDataRecv")))
+        Assert.False(CBool(CallPrivate(mode, "blReqSetting")))
+        Assert.False(CBool(CallPrivate(mode, "blReqDataRecv")))
+        CallPrivate(mode, "EndDataRecv")
+        Assert.True(CBool(CallPrivate(mode, "blReqSetting")))
+        CallPrivate(mode, "EndSetting")
+        Assert.True(CBool(CallPrivate(mode, "blReqDataRecv")))
+    End Sub
+
+    ' Rule: text is wrapped to the width; a character wider than the width takes a line of its own.
+    <Fact>
+    Public Sub ImageText_CharacterWiderThanWidth_TakesALine()
+        Using bmp As New Drawing.Bitmap(10, 10), g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp), f As New Drawing.Font(Drawing.FontFamily.GenericSansSerif, 20)
+            Dim text As String = MyCommon.AdjustImageString("WW", g, f, 1)
+            Assert.Equal("W" & vbCrLf & "W", text.TrimEnd())
+        End Using
+    End Sub
+
 End Class
