@@ -248,35 +248,34 @@ Public Class MSSubFormAllDeleteMeterData
                 ' Each DAO clears its own table in this fixed order. The counts are added as Long
                 ' so the total covers all six tables.
                 iDeleteCount = mclsDataPOCTDeviceDao.DeleteData()
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
                 iDeleteCount = mclsDataQCDataDao.DeleteData()
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
                 iDeleteCount = mclsDataInfPoctMeterLocationDao.DeleteData()
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
                 iDeleteCount = mclsDataPoctIdRenewalInfDaoDao.DeleteData()
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
                 iDeleteCount = mclsDataMeterPoctPnameDao.DeleteData()
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
                 iDeleteCount = mclsDataMeterPoctUnameDao.DeleteData()
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
             Else
                 iDeleteCount = mclsDataPOCTDeviceDao.DeleteDatabySerial(strSerial)
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
                 iDeleteCount = mclsDataQCDataDao.DeleteDatabySerial(strSerial)
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
                 iDeleteCount = mclsDataInfPoctMeterLocationDao.DeleteDatabySerial(strSerial)
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
                 iDeleteCount = mclsDataPoctIdRenewalInfDaoDao.DeleteDatabySerial(strSerial)
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
                 iDeleteCount = mclsDataMeterPoctPnameDao.DeleteDatabySerial(strSerial)
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
                 iDeleteCount = mclsDataMeterPoctUnameDao.DeleteDatabySerial(strSerial)
-                sumDeleteCount += iDeleteCount
+                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
             End If
 
-            ' The failure message appears only when the six counts add up to exactly -1. For
-            ' example, counts 0,0,0,0,0,-1 give -1, but 3,0,0,0,0,-1 give 2 and are reported as
-            ' deleted.
+            ' A -1 from any of the six deletes keeps the total at -1, so any failure gives the
+            ' failure message. For example, counts 3,0,0,0,0,-1 give -1.
             If sumDeleteCount = -1 Then
                 MsgBox("Unable to process delete.")
                 Return
