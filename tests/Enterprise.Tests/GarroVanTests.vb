@@ -173,6 +173,21 @@ Public Class GarroVanTests
         block.SetRecvData(reply.ToArray())
         Assert.True(block.ResponseFlg)
         Assert.Equal(New Byte() {1, 0, 0, 0}, block.ReadData)
+
+        ' The password frame's data checksum fits the password it carries.
+        Dim password As Byte() = New GarroVan.CommandPresentPassword2().SendByteDt()
+        Assert.Equal(0, password.Skip(5).Take(password(3) + 1).Sum(Function(b) CInt(b)) And &HFF)
+
+        ' A reply of three bytes (4D and the two statuses, no card answer) is a return-code error, one byte a link error.
+        For Each err As Byte() In {New Byte() {&H4D, 1, 0}, New Byte() {&H7F}}
+            reply = New List(Of Byte) From {0, 0, &HFF, 0, &HFF, 0, 0, 0, &HFF, CByte(err.Length), CByte((256 - err.Length) And &HFF)}
+            reply.AddRange(err)
+            reply.AddRange({CByte((256 - err.Sum(Function(b) CInt(b))) And &HFF), CByte(0)})
+            Dim write As New GarroVan.RecvWriteSingleBlock2
+            write.SetRecvData(reply.ToArray())
+            Assert.False(write.ResponseFlg)
+            Assert.Equal(If(err.Length = 3, GarroVan.RecvDataBlock2.em_ErrType.RETURN_CODE_TYPE, GarroVan.RecvDataBlock2.em_ErrType.CONNECT_ERR_TYPE), write.ErrType)
+        Next
     End Sub
 
     <Fact>
@@ -256,12 +271,21 @@ Public Class GarroVanTests
             Assert.Equal(-1, CInt(CallPrivate(frm, "GetDBReadIndex", "GV1")))
             TestDb.Exec("INSERT INTO INF_POCT_DEVICE (SERIAL_NO, LAST_MEAS_SEQ) VALUES ('GV1', '498')")
             Assert.Equal(498, CInt(CallPrivate(frm, "GetDBReadIndex", "GV1")))
+            ' An empty stored number is no history, in all three reader loops.
+            Dim readers As Form() = {frm, New GarroVan.frmMainGL2, New GarroVan.frmMainTakaya}
+            TestDb.Exec("UPDATE INF_POCT_DEVICE SET LAST_MEAS_SEQ = ''")
+            Assert.All(readers, Sub(r) Assert.Equal(-1, CInt(CallPrivate(r, "GetDBReadIndex", "GV1"))))
             WithPgRfid("<add Key=""PGMode"" Value=""1"" />",
                 Sub()
                     Assert.Equal(-1, CInt(CallPrivate(frm, "GetDBReadIndex", "GV1")))
+                    TestDb.Exec("INSERT INTO PGRFIDDIFFMAS (SERIALNO, LASTMEASSEQ) VALUES ('GV1', '')")
+                    Assert.All(readers, Sub(r) Assert.Equal(-1, CInt(CallPrivate(r, "GetDBReadIndex", "GV1"))))
+                    TestDb.Exec("DELETE FROM PGRFIDDIFFMAS")
                     TestDb.Exec("INSERT INTO PGRFIDDIFFMAS (SERIALNO, LASTMEASSEQ) VALUES ('GV1', '65530')")
                     Assert.Equal(65530, CInt(CallPrivate(frm, "GetDBReadIndex", "GV1")))
                 End Sub)
+            readers(1).Dispose()
+            readers(2).Dispose()
         Finally
             frm.Dispose()
         End Try
@@ -363,6 +387,28 @@ Public Class GarroVanTests
                 End Using
                 Assert.Equal(1, GarroVan.ComFunc.getIniBuzzarOnErrDisconnected())
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Buzzer_WithoutAVolumeSettingTheSystemVolumeStaysAsItWas()
+        Dim endpoint As New GarroVan.MMDeviceApi.CAEndpointVolume
+        WithPgRfid("<add Key=""PGMode"" Value=""0"" />",
+            Sub()
+                For Each frm As Form In New Form() {New GarroVan.frmMainGL, New GarroVan.frmMainGL2}
+                    endpoint.MasterVolume = 0.6F
+                    endpoint.Mute = True
+                    Try
+                        CallPrivate(frm, "SetBuzzarVol")
+                        CallPrivate(frm, "SetDefaultVol")
+                    Finally
+                        frm.Dispose()
+                    End Try
+                    Assert.Equal(0.6F, endpoint.MasterVolume)
+                    Assert.True(endpoint.Mute)
+                Next
+            End Sub)
+        endpoint.MasterVolume = 1.0F
+        endpoint.Mute = False
     End Sub
 
     <Fact>
