@@ -412,6 +412,31 @@ Public Class GarroVanTests
     End Sub
 
     <Fact>
+    Public Sub Settings_AValueThatIsNotSavedIsReportedAndTheDialogStaysOpen()
+        ' A settings file without the BuzzarVol key: the volume cannot be saved.
+        WithPgRfid("<add Key=""BuzzarOnConnected"" Value=""0"" /><add Key=""BuzzarOnDisconnected"" Value=""0"" /><add Key=""BuzzarOnErrDisconnected"" Value=""0"" />",
+            Sub()
+                Using dlg As New GarroVan.frmGLSetting
+                    dlg.Show()
+                    Dim boxes As Integer = 0
+                    Dim closer As New Timer With {.Interval = 200}
+                    AddHandler closer.Tick,
+                        Sub()
+                            For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().FullName.Contains("MessageBox")).ToList()
+                                boxes += 1
+                                box.Close()
+                            Next
+                        End Sub
+                    closer.Start()
+                    Find(Of Button)(dlg, "btnUpdate").PerformClick()
+                    closer.Stop()
+                    Assert.Equal(1, boxes)
+                    Assert.False(dlg.IsDisposed)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MessageAndConnectionLog_PopupClosesOnRequestAndLogLinesGoToTheConnLog()
         Dim msg As New GarroVan.frmMessage
         msg.gMessage = "Measurement data is obtained."
