@@ -136,36 +136,36 @@ Partial Public Class OrderDataView
             ' unchanged.
             Select Case wParam.ToInt32
 
-                ' Height follows the current width at 9:16. For example, width 800 gives bottom =
+                ' Height follows the dragged width at 9:16. For example, width 800 gives bottom =
                 ' top + 450.
                 Case 1, 2
                     ''0x0001がWMSZ_LEFT 、0x0002がWMSZ_RIGHT
                     ''xを固定して幅をリサイズしている最中
                     ''bottomをtopに追加する
-                    Rect.bottom = Rect.top + CInt(9 * Me.Width / 16)
+                    Rect.bottom = Rect.top + CInt(9 * (Rect.right - Rect.left) / 16)
 
-                ' Width follows the current height at 16:9. For example, height 450 gives right =
+                ' Width follows the dragged height at 16:9. For example, height 450 gives right =
                 ' left + 800.
                 Case 3, 6
                     ''0x0003がWMSZ_TOP、0x0006がWMSZ_TOPRIGHT
                     ''yを固定して高さをリサイズしている最中
                     ''rightをleftに16/9を掛けた値を追加する
-                    Rect.right = Rect.left + CInt(16 * Me.Height / 9)
+                    Rect.right = Rect.left + CInt(16 * (Rect.bottom - Rect.top) / 9)
 
                 Case 8
                     ''0x0008がWMSZ_BOTTOM
                     ''yを固定して高さをリサイズしている最中
                     ''bottomをtopに16/9を掛けた値を追加する
-                    Rect.bottom = Rect.top + CInt(9 * Me.Width / 16)
+                    Rect.bottom = Rect.top + CInt(9 * (Rect.right - Rect.left) / 16)
 
 
                 ' The right edge stays put and the left edge moves, so the width becomes 16/9 of
-                ' the current height.
+                ' the dragged height.
                 Case 4
                     ''0x0004がWMSZ_BOTTOMLEFT、0x0005がWMSZ_BOTTOMRIGHT
                     ''xを固定して幅をリサイズしている最中
                     ''leftをbottomに16/9をかけた値を追加する
-                    Rect.left = Rect.right - CInt(16 * Me.Height / 9)
+                    Rect.left = Rect.right - CInt(16 * (Rect.bottom - Rect.top) / 9)
 
 
             End Select

@@ -904,7 +904,8 @@ Public Class OrderReserveCalcData
             editData.ShowDialog()
 
             ' On update, EditBtnType is copied first. Its setter resets IsSend and IsSendEnabled
-            ' before the identity fields change. Mark, CauseId, the date and time, glucose and lot
+            ' before the identity fields change. IsExistsOrderNo comes back with the order number,
+            ' so the row is saved under the order chosen in the dialog. Mark, CauseId, the date and time, glucose and lot
             ' values are not copied back.
             If editData.IsUpdate Then
                 '更新ありの時は、初期化して新規登録
@@ -913,6 +914,7 @@ Public Class OrderReserveCalcData
                 PatientName = editData.PatientName         '患者名
                 CalcId = editData.CalcId                   '測定者ID
                 CalcName = editData.CalcName               '測定者名
+                IsExistsOrderNo = editData.IsExistsOrderNo
                 OrderNo = editData.OrderNo                 'オーダー番号
                 OrderUnreadFlg = editData.OrderUnreadFlg   'オーダー受信フラグ
                 OrderDate = editData.OrderDate             'オーダー日時

@@ -159,22 +159,22 @@ Public Class OrderReserveDataView
             Select Case wParam.ToInt32
                 'WMSZ_LEFT, WMSZ_RIGHT
                 Case 1, 2
-                    ' Side drags set the height from the window's current width. At width 1600,
+                    ' Side drags set the height from the dragged rectangle's width. At width 1600,
                     ' bottom becomes top + 900.
-                    position.bottom = position.top + CInt(HEIGHT_RATIO * Me.Width / WIDTH_RATIO)
+                    position.bottom = position.top + CInt(HEIGHT_RATIO * (position.right - position.left) / WIDTH_RATIO)
                     'WMSZ_TOP, WMSZ_BOTTOM
                 Case 3, 6
-                    ' Top or bottom drags set the width from the current height, keeping the left
+                    ' Top or bottom drags set the width from the dragged height, keeping the left
                     ' edge fixed.
-                    position.right = position.left + CInt(WIDTH_RATIO * Me.Height / HEIGHT_RATIO)
+                    position.right = position.left + CInt(WIDTH_RATIO * (position.bottom - position.top) / HEIGHT_RATIO)
                     'WMSZ_BOTTOMRIGHT
                 Case 8
-                    position.bottom = position.top + CInt(HEIGHT_RATIO * Me.Width / WIDTH_RATIO)
+                    position.bottom = position.top + CInt(HEIGHT_RATIO * (position.right - position.left) / WIDTH_RATIO)
                     'WMSZ_TOPLEFT
                 Case 4
                     ' A top-left drag keeps the right edge fixed and moves the left edge to
                     ' restore 16:9.
-                    position.left = position.right - CInt(WIDTH_RATIO * Me.Height / HEIGHT_RATIO)
+                    position.left = position.right - CInt(WIDTH_RATIO * (position.bottom - position.top) / HEIGHT_RATIO)
             End Select
             ' The rectangle read above is a copy, so it must be written back for Windows to use
             ' the adjusted bounds.

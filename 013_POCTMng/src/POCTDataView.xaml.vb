@@ -150,25 +150,25 @@ Partial Public Class POCTDataView
 
                 ''RECTをManaged用の「Common.Form.vb」に用意した構造体に置き換え
                 Dim rc As Common.Form.RECT = CType(Marshal.PtrToStructure(lParam, GetType(Common.Form.RECT)), Common.Form.RECT)
-                ' The other dimension is derived from the window's current Width or Height,
-                ' not from the rectangle being dragged. For example, width 1280 gives height
+                ' The other dimension is derived from the rectangle being dragged (in pixels),
+                ' not from the window's current Width or Height. For example, width 1280 gives height
                 ' 720. The top-right (5) and bottom-left (7) corners are not adjusted here and
                 ' are left to the SizeChanged check.
                 Select Case wParam.ToInt32()
 
                     ''//Top,Bottom Wndow size Fix
                     Case 1, 2 'WMSZ_LEFT, WMSZ_RIGHT
-                        rc.bottom = rc.top + CInt(HEIGHT_RATIO * Me.Width / WIDTH_RATIO)
+                        rc.bottom = rc.top + CInt(HEIGHT_RATIO * (rc.right - rc.left) / WIDTH_RATIO)
 
                         ''//Left,Right Window size Fix
                     Case 3, 6 'WMSZ_TOP, WMSZ_BOTTOM
-                        rc.right = rc.left + CInt(WIDTH_RATIO * Me.Height / HEIGHT_RATIO)
+                        rc.right = rc.left + CInt(WIDTH_RATIO * (rc.bottom - rc.top) / HEIGHT_RATIO)
 
                     Case 8 'WMSZ_BOTTOMRIGHT
-                        rc.bottom = rc.top + CInt(HEIGHT_RATIO * Me.Width / WIDTH_RATIO)
+                        rc.bottom = rc.top + CInt(HEIGHT_RATIO * (rc.right - rc.left) / WIDTH_RATIO)
 
                     Case 4 'WMSZ_TOPLEFT
-                        rc.left = rc.right - CInt(WIDTH_RATIO * Me.Height / HEIGHT_RATIO)
+                        rc.left = rc.right - CInt(WIDTH_RATIO * (rc.bottom - rc.top) / HEIGHT_RATIO)
 
                     Case Else
                 End Select

@@ -99,13 +99,13 @@ Partial Public Class QCDataView
                 dragrc = CType(Marshal.PtrToStructure(lParam, GetType(Common.Form.RECT)), Common.Form.RECT)
                 Dim iDragDirect As Integer = wParam.ToInt32()         'マウスの動かす方向と場所を取得
                 If iDragDirect = 1 OrElse iDragDirect = 2 Then        'マウスの移動方向がウィンドウ左辺、右辺の場合
-                    dragrc.bottom = dragrc.top + CInt(9 * Me.Width / WIDTH_RATIO)
+                    dragrc.bottom = dragrc.top + CInt(9 * (dragrc.right - dragrc.left) / WIDTH_RATIO)
                 ElseIf iDragDirect = 3 OrElse iDragDirect = 6 Then    'マウスの移動方向がウィンドウ上辺、下辺の場合
-                    dragrc.right = dragrc.left + CInt(WIDTH_RATIO * Me.Height / HEIGHT_RATIO)
+                    dragrc.right = dragrc.left + CInt(WIDTH_RATIO * (dragrc.bottom - dragrc.top) / HEIGHT_RATIO)
                 ElseIf iDragDirect = 8 Then                           'マウスの移動方向がウィンドウ右下の場合
-                    dragrc.bottom = dragrc.top + CInt(9 * Me.Width / WIDTH_RATIO)
+                    dragrc.bottom = dragrc.top + CInt(9 * (dragrc.right - dragrc.left) / WIDTH_RATIO)
                 ElseIf iDragDirect = 4 Then                           'マウスの移動方向がウィンドウ左上の場合
-                    dragrc.left = dragrc.right - CInt(WIDTH_RATIO * Me.Height / HEIGHT_RATIO)
+                    dragrc.left = dragrc.right - CInt(WIDTH_RATIO * (dragrc.bottom - dragrc.top) / HEIGHT_RATIO)
                 End If
                 ' Writing the rectangle back into lParam is what makes Windows use the adjusted
                 ' size. The handled flag stays False and zero is returned, so normal processing

@@ -318,10 +318,10 @@ Partial Public Class SetEditData
             End If
 
             '余分な文字を取って、桁数を調整
-            Me.CalcId = POCTCom.getConvMeasIdDigit(txtMeasUserId.Text)
+            Me.CalcId = POCTCom.getConvMeasIdDigit(Trim(txtMeasUserId.Text))
             ' Both IDs are normalized first, and the names below are looked up with these
             ' normalized IDs, not with the raw box text.
-            Me.PatientId = POCTCom.getConvPatientIdDigit(txtPatientId.Text)
+            Me.PatientId = POCTCom.getConvPatientIdDigit(Trim(txtPatientId.Text))
 
             Me.CalcName = POCTCom.GetUserNameStatusUpd(Me.CalcId, MeasUserAuthType, True)
             Me.PatientName = POCTCom.GetPatientNameStatusUpd(Me.PatientId, PatientAuthType, True)
@@ -435,6 +435,7 @@ Partial Public Class SetEditData
         Try
             If Keyboard.Modifiers = ModifierKeys.None And e.Key = Key.Enter Then
                 Dim IsEnterKeyDown As UIElement = TryCast(sender, UIElement)
+                RemoveHandler IsEnterKeyDown.PreviewLostKeyboardFocus, AddressOf txtMeasUserId_PreviewLostKeyboardFocus
                 AddHandler IsEnterKeyDown.PreviewLostKeyboardFocus, AddressOf txtMeasUserId_PreviewLostKeyboardFocus
             End If
         Catch ex As Exception
@@ -482,6 +483,7 @@ Partial Public Class SetEditData
         Try
             If Keyboard.Modifiers = ModifierKeys.None And e.Key = Key.Enter Then
                 Dim IsEnterKeyDown As UIElement = TryCast(sender, UIElement)
+                RemoveHandler IsEnterKeyDown.PreviewLostKeyboardFocus, AddressOf txtPatientId_PreviewLostKeyboardFocus
                 AddHandler IsEnterKeyDown.PreviewLostKeyboardFocus, AddressOf txtPatientId_PreviewLostKeyboardFocus
             End If
         Catch ex As Exception
