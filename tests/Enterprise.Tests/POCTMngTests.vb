@@ -363,4 +363,30 @@ Public Class POCTMngTests
         Assert.Equal("K01,Karte Taro,Taro", Rows("SELECT PATIENT_ID, PATIENT_NM, NAME_KANA FROM INF_PATIENT WHERE PATIENT_ID = 'K01'"))
     End Sub
 
+    <Fact>
+    Public Sub Job9_KarteAccessConnection_KeepsTheDatabasePassword()
+        ' An Access hospital-records file is password-protected: the connection must carry the password part.
+        Dim karte As New POCTMng.Common.DBCommonKarte
+        karte.Connect(New POCTMng.Common.DataInfKarteOptionDao.InfkarteOption With {.KnjDbtype = "0", .KnjDbPath = TestDb.KartePath})
+        Try
+            Dim con As Object = GetType(POCTMng.Common.DBCommonKarte).GetField("_con", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(karte)
+            Dim connection As String = CStr(con.GetType().GetProperty("ConnectionString").GetValue(con))
+            Assert.Contains("Data Source=" & TestDb.KartePath, connection)
+            Assert.Contains("Jet OLEDB:Database Password=", connection)
+        Finally
+            karte.Disconnect()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Job7_EmptyPoctMaster_NameCheckAndUnregistSettingsDefaultToZero()
+        TestDb.Exec("DELETE FROM INF_POCT_MASTER")
+        Using dao As New POCTMng.Common.DataInfPOCTMasterDao
+            dao.load()
+            With dao.GetRecord(0)
+                Assert.Equal({"0", "0", "0", "0"}, {.MeasNameCheckKbn, .PatientNameCheckKbn, .NameCheckUseKbn, .UsePoctUnregist})
+            End With
+        End Using
+    End Sub
+
 End Class
