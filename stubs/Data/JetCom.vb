@@ -11,15 +11,16 @@ Namespace Global.ADOX
     Public NotInheritable Class Catalog
         Private _tables As New List(Of Table)
 
-        ''' <summary>Setting a connection string reads the catalogue of the database it names.</summary>
+        ''' <summary>Setting a connection string reads the catalogue of the database it names; reading it gives
+        ''' back the connection on that string, which the caller closes.</summary>
         Public Property ActiveConnection As Object
             Get
                 Return _connection
             End Get
             Set(value As Object)
-                _connection = CStr(value)
+                _connection = New ADODB.Connection With {.ConnectionString = CStr(value)}
                 _tables = New List(Of Table)
-                Using con As SqliteConnection = SqliteDialect.Open(_connection, 15)
+                Using con As SqliteConnection = SqliteDialect.Open(CStr(value), 15)
                     Dim keys As DataTable = SqliteDialect.SchemaTable(con, OleDbSchemaGuid.Primary_Keys, Nothing)
                     For Each row As DataRow In SqliteDialect.SchemaTable(con, OleDbSchemaGuid.Tables, Nothing).Rows
                         Dim t As New Table With {.Name = CStr(row("TABLE_NAME")), .Type = CStr(row("TABLE_TYPE"))}
@@ -31,7 +32,7 @@ Namespace Global.ADOX
                 End Using
             End Set
         End Property
-        Private _connection As String
+        Private _connection As ADODB.Connection
 
         Public ReadOnly Property Tables As List(Of Table)
             Get
