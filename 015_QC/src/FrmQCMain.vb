@@ -1097,9 +1097,8 @@ Public Class FrmQCMain
                 Return ret
             End If
 
-            ' The StreamWriter appends, so saving over an existing file adds another header and
-            ' rows after its current content.
-            Dim swCsv As New StreamWriter(FileName, True, Common.Csv.GetEncoding())
+            ' Saving over an existing file replaces its content.
+            Dim swCsv As New StreamWriter(FileName, False, Common.Csv.GetEncoding())
             Dim strBuf As String = String.Empty
 
             'ヘッダー出力
