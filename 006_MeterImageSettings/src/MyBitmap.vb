@@ -289,9 +289,8 @@ Public Class MyBitmap
     Private Sub GetPaletteMinMaxColor(ByVal bmp As Bitmap, ByVal nColors As Integer, ByRef nMinRGB() As Integer, ByRef nMaxRGB() As Integer, ByRef nAvgRGB() As Integer, ByRef nPaletteKbn As Integer)
         Dim nTemp As Integer
         Dim nTempFirst As Integer
-        ' Opaque pixels have negative ARGB values, so a start of 0 finds the smallest among them.
-        ' If no pixel is negative, the minimum stays -1.
-        Dim nNegative As Long = 0
+        ' The start is above any Integer, so the first pixel always sets the minimum.
+        Dim nNegative As Long = 9999999999999
         Dim nPositive As Long = -9999999999999
 
         Dim nCh As Integer
