@@ -289,9 +289,9 @@ Namespace Common
 
       Dim result As Boolean = False
 
-      ' Exact, case-sensitive match on "SQLServer", unlike the ToUpper checks in Connect. Any
-      ' other spelling falls through to the file check.
-      If XML.GetValueBySettingConfig("dataSources", "DBKind") = "SQLServer" = True Then
+      ' "SQLServer" matches in any letter case, like the ToUpper checks in Connect. Any other
+      ' value falls through to the file check.
+      If String.Equals(XML.GetValueBySettingConfig("dataSources", "DBKind"), "SQLServer", StringComparison.OrdinalIgnoreCase) Then
         Return True
       End If
 
