@@ -145,9 +145,9 @@ Public Class DBCommon
         Dim bl As Boolean = False
 
         Dim DBKind As String = XML.GetValueBySettingConfig("dataSources", "DBKind")
-        ' SQL Server has no file to look for, so it always counts as present. The match is exact,
-        ' unlike the ToUpper check in Connect.
-        If DBKind = "SQLServer" Then
+        ' SQL Server has no file to look for, so it always counts as present. The match ignores
+        ' case, like the ToUpper check in Connect.
+        If String.Equals(DBKind, "SQLServer", StringComparison.OrdinalIgnoreCase) Then
             Return True
         End If
 
