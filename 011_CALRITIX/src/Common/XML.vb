@@ -172,12 +172,11 @@ Public Class XML
         xNode = xDoc.Item("configuration").Item(section)
 
         For i As Integer = 0 To xNode.ChildNodes.Count - 1
-            ' Every child of the section is expected to be an element; any other node type fails
-            ' this cast.
-            Dim x As XmlElement = xNode.ChildNodes(i)
+            ' Children that are not elements, such as comments, are skipped.
+            Dim x As XmlElement = TryCast(xNode.ChildNodes(i), XmlElement)
             ' GetAttribute returns "" when the attribute is absent. The "Key" attribute name is
             ' matched case-sensitively.
-            If x.GetAttribute("Key") = key Then
+            If x IsNot Nothing AndAlso x.GetAttribute("Key") = key Then
                 xNode.RemoveChild(x)
                 ' Only the first matching entry is removed. Leaving the loop also stops indexing
                 ' into a child list that has just shrunk.
