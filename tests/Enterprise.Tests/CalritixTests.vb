@@ -964,4 +964,13 @@ Public Class CalritixTests
         End Using
     End Sub
 
+    ' Rule: an order lookup that cannot reach the database is not read as "no order", so the
+    ' other-date alert and the registered state are not silently lost.
+    <Fact>
+    Public Sub OrderLookups_UnreachableDatabase_AreNotReadAsNoOrder()
+        Dim unreachable As New CALRITIX.Common.DataOrderDao(New CALRITIX.Common.DBCommon)
+        Assert.ThrowsAny(Of Exception)(Function() unreachable.IsExistsAlertOtherMeasDate("O009", "20261202"))
+        Assert.ThrowsAny(Of Exception)(Function() unreachable.IsExistsKey("O009", "20261202"))
+    End Sub
+
 End Class
