@@ -269,7 +269,9 @@ Partial Public Class R004Report
 
                 '1行作成
                 PrintRowCanvas = GetRowCanvas(RowCount, ReportData(i), i)
-                PrintCanvas.Children.Add(PrintRowCanvas)
+                If PrintRowCanvas IsNot Nothing Then
+                    PrintCanvas.Children.Add(PrintRowCanvas)
+                End If
 
                 '1ページの行数がMAXならページを作成
                 If RowCount = PAGE_MAXROW Then
