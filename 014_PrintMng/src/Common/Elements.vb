@@ -12,7 +12,8 @@ Public Class Elements
     Public Shared Function GetRectOnScreen(ByVal prmControl As UIElement) As Rect
 
         Dim screenPoint As Point = prmControl.PointToScreen(New Point(0, 0))
-        Return New Rect(screenPoint.X, screenPoint.Y, prmControl.RenderSize.Width, prmControl.RenderSize.Height)
+        Dim screenEndPoint As Point = prmControl.PointToScreen(New Point(prmControl.RenderSize.Width, prmControl.RenderSize.Height))
+        Return New Rect(screenPoint, screenEndPoint)
 
     End Function
 
