@@ -39,8 +39,8 @@ Public Class DataPoctListUpdateDao
 
 
     ''' <summary>
-    ''' Reads the whole table. When the table has no rows, _List keeps its earlier contents instead
-    ''' of being cleared.
+    ''' Reads the whole table. When the table has no rows, _List is cleared, so GetRecordcount
+    ''' reports zero.
     ''' </summary>
     Public Sub Load()
 
@@ -51,6 +51,8 @@ Public Class DataPoctListUpdateDao
 
         If dt.Rows.Count > 0 Then
             _List = ConvertDataTable(dt)
+        Else
+            _List = New List(Of Record)
         End If
 
     End Sub
