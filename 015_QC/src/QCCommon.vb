@@ -395,8 +395,11 @@ Public Class QCCommon
                     ' Fields are comma separated: time to the millisecond, level, FileName,
                     ' MethodName, Message. A comma inside Message adds further fields to the
                     ' line.
-                    FileWrite.WriteLine(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss fff") & "," & levelString & "," & FileName & "," & MethodName & "," & Message)
-                    FileWrite.Close()
+                    Try
+                        FileWrite.WriteLine(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss fff") & "," & levelString & "," & FileName & "," & MethodName & "," & Message)
+                    Finally
+                        FileWrite.Close()
+                    End Try
                 Catch ex As Exception
                 End Try
             End If
