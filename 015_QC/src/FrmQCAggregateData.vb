@@ -1276,7 +1276,7 @@ Public Class FrmQCAggregateData
         OutputCsv = False
 
         'ファイルをオープン
-        Dim SW As New StreamWriter(FileName, True, Common.Csv.GetEncoding)
+        Dim SW As New StreamWriter(FileName, False, Common.Csv.GetEncoding)
 
         'カラム心出力
         Dim strCsvData As String = String.Empty
