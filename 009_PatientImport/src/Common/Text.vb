@@ -101,8 +101,8 @@ Namespace Common
         Public Shared Function GetTimeInterval(startTime As String, endTime As String) As Integer
             ' Both times are placed on the same day. An end earlier than the start counts as
             ' crossing midnight, so "2330" to "0015" gives 45. Equal times give 0.
-            Dim oStartTime As DateTime = getConvertDateTime(startTime)
-            Dim oEndTime As DateTime = getConvertDateTime(endTime)
+            Dim oStartTime As DateTime = If(startTime = "2400", getConvertDateTime("0000").AddDays(1), getConvertDateTime(startTime))
+            Dim oEndTime As DateTime = If(endTime = "2400", getConvertDateTime("0000").AddDays(1), getConvertDateTime(endTime))
             If DateTime.Compare(oEndTime, oStartTime) < 0 Then
                 oEndTime = oEndTime.AddDays(1)
             End If
