@@ -38,7 +38,7 @@ Public Class TextBoxBehaviors
     Dim tb = TryCast(sender, TextBox)
     ' In the WPF Key enum, 34–43 are D0–D9 and 74–83 are NumPad0–NumPad9. Any other key gets
     ' Handled = True and never reaches the box, except Delete, Back and Tab.
-    If (34 <= e.Key And e.Key <= 43) Or (74 <= e.Key And e.Key <= 83) Or Key.Delete = e.Key Or Key.Back = e.Key Or Key.Tab = e.Key Then
+    If (34 <= e.Key And e.Key <= 43 And (Keyboard.Modifiers And ModifierKeys.Shift) = 0) Or (74 <= e.Key And e.Key <= 83) Or Key.Delete = e.Key Or Key.Back = e.Key Or Key.Tab = e.Key Then
       e.Handled = False
     Else
       e.Handled = True
