@@ -322,4 +322,22 @@ Public Class QCTests
                      {CStr(row("GROUP_SEQ")), CStr(row("SET_BYOTO_ID")), CStr(row("SET_METER")), CStr(row("BYOTO_ID")), CStr(row("START_DATE")), CStr(row("END_DATE"))})
     End Sub
 
+    ' The summary CSV written over an existing file (the save dialog has asked to replace it) replaces it:
+    ' one header and the three meters.
+    <Fact>
+    Public Sub Summary_CsvReplacesExistingFile()
+        Dim main As QC.FrmQCMain = ShowMain()
+        Dim summary As New QC.FrmQCAggregateData
+        summary.SetGraphData("-2", "All", "", "", "", "0", "1")
+        summary.Show(main)
+        Application.DoEvents()
+
+        Dim file As String = Path.Combine(Path.GetDirectoryName(TestDb.DbPath), "QC_TOTAL_again.csv")
+        Assert.True(CBool(CallPrivate(summary, "OutputCsv", file)))
+        Assert.True(CBool(CallPrivate(summary, "OutputCsv", file)))
+        Dim lines As String() = IO.File.ReadAllLines(file, Encoding.GetEncoding("shift_jis"))
+        Assert.Equal(4, lines.Length)
+        Assert.StartsWith("""Serial number"",", lines(0))
+    End Sub
+
 End Class
