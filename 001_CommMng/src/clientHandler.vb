@@ -2,7 +2,6 @@ Imports System.IO
 Imports System.Net.Sockets
 Imports System.Text
 Imports System.Threading
-Imports System.Windows.Forms
 
 ''' <summary>
 ''' One instance per accepted socket. It reads commands from the socket, passes each one to the

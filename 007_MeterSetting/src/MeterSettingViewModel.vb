@@ -126,8 +126,7 @@ Public Class MeterSettingViewModel
     ''' </summary>
     Private Sub EditCheckAlert(upDateAlarmSetVM As AlarmSetViewModel, originAlarmSetVM As AlarmSetViewModel)
 
-        If upDateAlarmSetVM.AlarmSetModel.AlarmOn <> originAlarmSetVM.AlarmSetModel.AlarmOn Then IsEdit = True : Exit Sub
-        If upDateAlarmSetVM.AlarmSetModel.AlarmTime <> originAlarmSetVM.AlarmSetModel.AlarmTime Then IsEdit = True : Exit Sub
+        If AlarmDiffers(upDateAlarmSetVM, originAlarmSetVM) Then IsEdit = True : Exit Sub
         EditCheckSettingPage1()
 
     End Sub

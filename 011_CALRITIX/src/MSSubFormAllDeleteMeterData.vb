@@ -248,30 +248,30 @@ Public Class MSSubFormAllDeleteMeterData
                 ' Each DAO clears its own table in this fixed order. The counts are added as Long
                 ' so the total covers all six tables.
                 iDeleteCount = mclsDataPOCTDeviceDao.DeleteData()
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
                 iDeleteCount = mclsDataQCDataDao.DeleteData()
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
                 iDeleteCount = mclsDataInfPoctMeterLocationDao.DeleteData()
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
                 iDeleteCount = mclsDataPoctIdRenewalInfDaoDao.DeleteData()
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
                 iDeleteCount = mclsDataMeterPoctPnameDao.DeleteData()
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
                 iDeleteCount = mclsDataMeterPoctUnameDao.DeleteData()
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
             Else
                 iDeleteCount = mclsDataPOCTDeviceDao.DeleteDatabySerial(strSerial)
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
                 iDeleteCount = mclsDataQCDataDao.DeleteDatabySerial(strSerial)
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
                 iDeleteCount = mclsDataInfPoctMeterLocationDao.DeleteDatabySerial(strSerial)
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
                 iDeleteCount = mclsDataPoctIdRenewalInfDaoDao.DeleteDatabySerial(strSerial)
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
                 iDeleteCount = mclsDataMeterPoctPnameDao.DeleteDatabySerial(strSerial)
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
                 iDeleteCount = mclsDataMeterPoctUnameDao.DeleteDatabySerial(strSerial)
-                If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then sumDeleteCount = -1 Else sumDeleteCount += iDeleteCount
+                sumDeleteCount = AddDeleteCount(sumDeleteCount, iDeleteCount)
             End If
 
             ' A -1 from any of the six deletes keeps the total at -1, so any failure gives the
@@ -296,6 +296,15 @@ Public Class MSSubFormAllDeleteMeterData
             MsgBox("DeleteAllMeasData Error:" & ex.Message, MsgBoxStyle.SystemModal)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Adds one table's delete count to the total. A -1 (a failed delete) in either keeps the
+    ''' total at -1.
+    ''' </summary>
+    Private Shared Function AddDeleteCount(ByVal sumDeleteCount As Long, ByVal iDeleteCount As Long) As Long
+        If iDeleteCount = -1 OrElse sumDeleteCount = -1 Then Return -1
+        Return sumDeleteCount + iDeleteCount
+    End Function
 
 #End Region
 
