@@ -304,7 +304,7 @@ Public Class R012Report
                 Canvas.SetTop(r, 140)
                 Canvas.SetLeft(r, RowLeft)
 
-                im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.Relative))
+                im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.RelativeOrAbsolute))
 
                 Dim b As New Border()
                 With b
@@ -340,7 +340,7 @@ Public Class R012Report
 
             If prmDataCount Mod Cols = 0 Then
                 Dim im As New Image
-                im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.Relative))
+                im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.RelativeOrAbsolute))
                 Dim b As New Border()
                 With b
                     .BorderThickness = New Windows.Thickness(1)
@@ -360,7 +360,7 @@ Public Class R012Report
                 Canvas.SetLeft(r, RowLeft)
                 If prmDataCount Mod Cols = 1 Then
                     Dim im As New Image
-                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.Relative))
+                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.RelativeOrAbsolute))
                     Dim b As New Border()
                     With b
                         .BorderThickness = New Windows.Thickness(1)
@@ -398,7 +398,7 @@ Public Class R012Report
             ' 0, so Cols and PAGE_MAXROW must stay equal.
             If prmDataCount Mod Cols = 0 Then
                 Dim im As New Image
-                im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.Relative))
+                im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.RelativeOrAbsolute))
                 Dim b As New Border()
                 With b
                     .BorderThickness = New Windows.Thickness(1)
@@ -419,7 +419,7 @@ Public Class R012Report
                 Canvas.SetLeft(r, RowLeft)
                 If prmDataCount Mod Cols = 1 Then
                     Dim im As New Image
-                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.Relative))
+                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.RelativeOrAbsolute))
                     Dim b As New Border()
                     With b
                         .BorderThickness = New Windows.Thickness(1)
@@ -434,7 +434,7 @@ Public Class R012Report
                 End If
                 If prmDataCount Mod Cols = 2 Then
                     Dim im As New Image
-                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.Relative))
+                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.RelativeOrAbsolute))
                     Dim b As New Border()
                     With b
                         .BorderThickness = New Windows.Thickness(1)
@@ -449,7 +449,7 @@ Public Class R012Report
                 End If
                 If prmDataCount Mod Cols = 3 Then
                     Dim im As New Image
-                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.Relative))
+                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.RelativeOrAbsolute))
                     Dim b As New Border()
                     With b
                         .BorderThickness = New Windows.Thickness(1)
@@ -464,7 +464,7 @@ Public Class R012Report
                 End If
                 If prmDataCount Mod Cols = 4 Then
                     Dim im As New Image
-                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.Relative))
+                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.RelativeOrAbsolute))
                     Dim b As New Border()
                     With b
                         .BorderThickness = New Windows.Thickness(1)
@@ -479,7 +479,7 @@ Public Class R012Report
                 End If
                 If prmDataCount Mod Cols = 5 Then
                     Dim im As New Image
-                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.Relative))
+                    im.Source = New Windows.Media.Imaging.BitmapImage(New Uri(prmData, UriKind.RelativeOrAbsolute))
                     Dim b As New Border()
                     With b
                         .BorderThickness = New Windows.Thickness(1)
