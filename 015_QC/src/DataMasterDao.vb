@@ -37,7 +37,7 @@ Public Class DataMasterDao
 		dt = _db.GetDataTable(sql)
 		If dt IsNot Nothing Then
 			If dt.Rows.Count > 0 Then
-				Lret = ConvertStr(CStr(dt.Rows(0)("UNIT_FLG")))
+				Lret = ConvertStr(dt.Rows(0)("UNIT_FLG"))
 			End If
 		End If
 
