@@ -13,6 +13,37 @@ Partial Public Class FrmQCGraph
     ''' </summary>
     Private Sub UpdateGraph()
 
+        Dim g As Graphics = Nothing
+        Dim bm As Bitmap = Nothing
+
+        'Drawing font
+        Dim QCVFont As Font = Nothing
+        Dim QCVFontUnit As Font = Nothing
+        Dim MeasDayFont As Font = Nothing
+        Dim LegendFont As Font = Nothing
+        Dim SerialNoFont As Font = Nothing
+
+        'Drawing Color
+        Dim PenFillLow As Pen = Nothing
+        Dim PenFillNormal As Pen = Nothing
+        Dim PenFillHigh As Pen = Nothing
+        Dim PenFillQC As Pen = Nothing
+
+        Dim PenGraph As Pen = Nothing
+        Dim PenGraphScale As Pen = Nothing
+        Dim PenMeasDay As Pen = Nothing
+        Dim PenGraphGuide As Pen = Nothing
+
+        Dim LowColor As SolidBrush = Nothing
+        Dim NormalColor As SolidBrush = Nothing
+        Dim HighColor As SolidBrush = Nothing
+        Dim ErrorColor As SolidBrush = Nothing
+        Dim SundayColor As SolidBrush = Nothing
+        Dim SaturdayColor As SolidBrush = Nothing
+
+        Dim bmWidthPanel As Bitmap = Nothing
+        Dim gWidthPanel As Graphics = Nothing
+
         Try
             'Dataset
             Dim m_db As DataSet = New DataSet
@@ -137,32 +168,6 @@ Partial Public Class FrmQCGraph
             '最大値
             Dim dMaxValue As Double
 
-            Dim g As Graphics
-            Dim bm As Bitmap
-
-            'Drawing font
-            Dim QCVFont As Font
-            Dim QCVFontUnit As Font
-            Dim MeasDayFont As Font
-            Dim LegendFont As Font
-            Dim SerialNoFont As Font
-
-            'Drawing Color
-            Dim PenFillLow As Pen
-            Dim PenFillNormal As Pen
-            Dim PenFillHigh As Pen
-            Dim PenFillQC As Pen
-
-            Dim PenGraph As Pen
-            Dim PenGraphScale As Pen
-            Dim PenMeasDay As Pen
-            Dim PenGraphGuide As Pen
-
-            Dim LowColor As SolidBrush
-            Dim NormalColor As SolidBrush
-            Dim HighColor As SolidBrush
-            Dim ErrorColor As SolidBrush
-
             Dim i As Integer
             Dim iDayIdx As Integer
             Dim ix As Integer
@@ -233,9 +238,9 @@ Partial Public Class FrmQCGraph
             End If
 
             If iMaxSerialNo > 2 Then
-                ' With three cells per row, 3 to 5 analyzers give 2 rows and 6 to 8 give 3 rows.
-                ' An exact multiple of three still adds one more row.
-                iImageRow = Math.Floor(iMaxSerialNo / iImageCnt) + 1
+                ' With three cells per row, 3 analyzers give 1 row, 4 to 6 give 2 rows and 7 to 9
+                ' give 3 rows.
+                iImageRow = Math.Ceiling(iMaxSerialNo / iImageCnt)
             End If
 
             '3行の場合はスクロール可能
@@ -366,6 +371,8 @@ Partial Public Class FrmQCGraph
             NormalColor = New SolidBrush(Color.MediumPurple)
             HighColor = New SolidBrush(Color.CornflowerBlue)
             ErrorColor = New SolidBrush(Color.Red)
+            SundayColor = New SolidBrush(ColorTranslator.FromHtml("#FF3300"))
+            SaturdayColor = New SolidBrush(ColorTranslator.FromHtml("#0066FF"))
 
             'Y軸の目盛の数字のフォント
             QCVFont = New Font(iMonthName, iRgntNameH)
@@ -441,8 +448,6 @@ Partial Public Class FrmQCGraph
                 g.SmoothingMode = Drawing2D.SmoothingMode.Default
 
                 '機器毎の画像
-                Dim bmWidthPanel As Bitmap
-                Dim gWidthPanel As Graphics
                 ' Sized to one plot plus its margins.
                 bmWidthPanel = New Bitmap(CInt(dUnitWidth + intStartSy + intEndSx), CInt(dGraphHeight + intStartSx + intEndSy), System.Drawing.Imaging.PixelFormat.Format32bppPArgb)
                 gWidthPanel = Graphics.FromImage(bmWidthPanel)
@@ -568,13 +573,13 @@ Partial Public Class FrmQCGraph
                     If iColumnNum <= 2 Then
                         If iStartDay = 1 Then
                             '日
-                            g.DrawString(stYMD.ToString("M/d"), MeasDayFont, New SolidBrush(ColorTranslator.FromHtml("#FF3300")), dWidthW + stSxLine * iDayIdx + MeasDayPos, dGraphH + iSpaceV)
-                            gWidthPanel.DrawString(stYMD.ToString("M/d"), MeasDayFont, New SolidBrush(ColorTranslator.FromHtml("#FF3300")), dW + stSxUnitLine * iDayIdx + MeasDayPos2, dGD + iSpaceV)
+                            g.DrawString(stYMD.ToString("M/d"), MeasDayFont, SundayColor, dWidthW + stSxLine * iDayIdx + MeasDayPos, dGraphH + iSpaceV)
+                            gWidthPanel.DrawString(stYMD.ToString("M/d"), MeasDayFont, SundayColor, dW + stSxUnitLine * iDayIdx + MeasDayPos2, dGD + iSpaceV)
 
                         ElseIf iStartDay = 7 Then
                             '土
-                            g.DrawString(stYMD.ToString("M/d"), MeasDayFont, New SolidBrush(ColorTranslator.FromHtml("#0066FF")), dWidthW + stSxLine * iDayIdx + MeasDayPos, dGraphH + iSpaceV)
-                            gWidthPanel.DrawString(stYMD.ToString("M/d"), MeasDayFont, New SolidBrush(ColorTranslator.FromHtml("#0066FF")), dW + stSxUnitLine * iDayIdx + MeasDayPos2, dGD + iSpaceV)
+                            g.DrawString(stYMD.ToString("M/d"), MeasDayFont, SaturdayColor, dWidthW + stSxLine * iDayIdx + MeasDayPos, dGraphH + iSpaceV)
+                            gWidthPanel.DrawString(stYMD.ToString("M/d"), MeasDayFont, SaturdayColor, dW + stSxUnitLine * iDayIdx + MeasDayPos2, dGD + iSpaceV)
 
                         Else
                             g.DrawString(stYMD.ToString("M/d"), MeasDayFont, Brushes.Black, dWidthW + stSxLine * iDayIdx + MeasDayPos, dGraphH + iSpaceV)
@@ -598,13 +603,13 @@ Partial Public Class FrmQCGraph
 
                         If iStartDay = 1 Then
                             '日
-                            g.DrawString(stYMD.ToString("M/d"), MeasDayFont, New SolidBrush(ColorTranslator.FromHtml("#FF3300")), dWidthW + stSxLine * iDayIdx + MeasDayPos, dGraphH + iSpaceV)
-                            gWidthPanel.DrawString(stYMD.ToString("M/d"), MeasDayFont, New SolidBrush(ColorTranslator.FromHtml("#FF3300")), dW + stSxUnitLine * iDayIdx + MeasDayPos2, dGD + iSpaceV)
+                            g.DrawString(stYMD.ToString("M/d"), MeasDayFont, SundayColor, dWidthW + stSxLine * iDayIdx + MeasDayPos, dGraphH + iSpaceV)
+                            gWidthPanel.DrawString(stYMD.ToString("M/d"), MeasDayFont, SundayColor, dW + stSxUnitLine * iDayIdx + MeasDayPos2, dGD + iSpaceV)
 
                         ElseIf iStartDay = 7 Then
                             '土
-                            g.DrawString(stYMD.ToString("M/d"), MeasDayFont, New SolidBrush(ColorTranslator.FromHtml("#0066FF")), dWidthW + stSxLine * iDayIdx + MeasDayPos, dGraphH + iSpaceV)
-                            gWidthPanel.DrawString(stYMD.ToString("M/d"), MeasDayFont, New SolidBrush(ColorTranslator.FromHtml("#0066FF")), dW + stSxUnitLine * iDayIdx + MeasDayPos2, dGD + iSpaceV)
+                            g.DrawString(stYMD.ToString("M/d"), MeasDayFont, SaturdayColor, dWidthW + stSxLine * iDayIdx + MeasDayPos, dGraphH + iSpaceV)
+                            gWidthPanel.DrawString(stYMD.ToString("M/d"), MeasDayFont, SaturdayColor, dW + stSxUnitLine * iDayIdx + MeasDayPos2, dGD + iSpaceV)
 
                         Else
                             g.DrawString(stYMD.ToString("M/d"), MeasDayFont, Brushes.Black, dWidthW + stSxLine * iDayIdx + MeasDayPos, dGraphH + iSpaceV)
@@ -808,7 +813,7 @@ Partial Public Class FrmQCGraph
                             ImageY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / maxPrice)
 
                             ' The segment is drawn before the marker so the marker covers its end.
-                            If (iY > 0) Then
+                            If (DO_cnt > 0) Then
                                 g.DrawLine(PenFillLow, ImagePrevX, ImagePrevY, ImageX, ImageY)
                                 gWidthPanel.DrawLine(PenFillLow, ImagePrevX2, ImagePrevY2, ImageX2, ImageY2)
                             End If
@@ -865,7 +870,7 @@ Partial Public Class FrmQCGraph
                             ' Redraws the previous point's marker and limit ticks over the segment
                             ' just drawn, so each connecting line passes under both of its end
                             ' markers rather than across the earlier one.
-                            If (iY > 0) Then
+                            If (DO_cnt > 0) Then
                                 '前のデータを上に再描画
                                 If iPrevQCPass = 0 Then
                                     g.FillEllipse(LowColor, CSng(ImagePrevX - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
@@ -972,7 +977,7 @@ Partial Public Class FrmQCGraph
                             ImageY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / maxPrice)
                             ImageY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / maxPrice)
 
-                            If (iY > 0) Then
+                            If (DC_cnt > 0) Then
                                 g.DrawLine(PenFillNormal, ImagePrevX, ImagePrevY, ImageX, ImageY)
                                 gWidthPanel.DrawLine(PenFillNormal, ImagePrevX2, ImagePrevY2, ImageX2, ImageY2)
                             End If
@@ -1019,7 +1024,7 @@ Partial Public Class FrmQCGraph
 
                             g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                             gWidthPanel.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-                            If (iY > 0) Then
+                            If (DC_cnt > 0) Then
                                 '前のデータを上に再描画
                                 If iPrevQCPass = 0 Then
                                     g.FillEllipse(NormalColor, CSng(ImagePrevX - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
@@ -1123,7 +1128,7 @@ Partial Public Class FrmQCGraph
                             ImageY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / maxPrice)
                             ImageY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / maxPrice)
 
-                            If (iY > 0) Then
+                            If (UP_cnt > 0) Then
                                 g.DrawLine(PenFillHigh, ImagePrevX, ImagePrevY, ImageX, ImageY)
                                 gWidthPanel.DrawLine(PenFillHigh, ImagePrevX2, ImagePrevY2, ImageX2, ImageY2)
                             End If
@@ -1170,7 +1175,7 @@ Partial Public Class FrmQCGraph
 
                             g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                             gWidthPanel.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-                            If (iY > 0) Then
+                            If (UP_cnt > 0) Then
                                 '前のデータを上に再描画
                                 If iPrevQCPass = 0 Then
                                     g.FillEllipse(HighColor, CSng(ImagePrevX - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
@@ -1360,7 +1365,11 @@ Partial Public Class FrmQCGraph
 
             'Dispose
             g.Dispose()
+            Dim oldImage As Image = PicGraph.Image
             PicGraph.Image = bm
+            If oldImage IsNot Nothing Then
+                oldImage.Dispose()
+            End If
 
         Catch ex As Exception
             WriteActionLog(OccuerdPointID.Exception, CLASS_NAME, EventLogEntryType.Error, ex.Message)
@@ -1368,7 +1377,22 @@ Partial Public Class FrmQCGraph
             MSGB.ShowErrorMSGBox("Graph drawing process error" + ex.Message, Nothing)
 
             Me.Close()
+        Finally
+            DisposeAll(PenGraphGuide, PenGraphScale, PenMeasDay, PenGraph, PenFillLow, PenFillNormal, PenFillHigh, PenFillQC, _
+                       LowColor, NormalColor, HighColor, ErrorColor, SundayColor, SaturdayColor, _
+                       QCVFont, QCVFontUnit, MeasDayFont, LegendFont, SerialNoFont, gWidthPanel, bmWidthPanel, g)
+            If bm IsNot Nothing AndAlso bm IsNot PicGraph.Image Then
+                bm.Dispose()
+            End If
         End Try
 
+    End Sub
+
+    Private Shared Sub DisposeAll(ByVal ParamArray items() As IDisposable)
+        For Each item As IDisposable In items
+            If item IsNot Nothing Then
+                item.Dispose()
+            End If
+        Next
     End Sub
 End Class
