@@ -120,8 +120,6 @@ Partial Public Class FrmQCGraph
         If _graphNum = 1 Then Exit Sub
 
 
-        Me.lblBtnPrint.Visible = False       'ボタン(印刷)を非表示
-
         Dim iOnGraphNo As Integer       ' ダブルクリックされた範囲
         Dim bFound As Boolean = False   ' ダブルクリックされたグラフが見つかったか
         Try
@@ -150,6 +148,8 @@ Partial Public Class FrmQCGraph
 
         ' A double-click outside every graph rectangle does not enlarge anything.
         If Not bFound Then Exit Sub
+
+        Me.lblBtnPrint.Visible = False       'ボタン(印刷)を非表示
 
         ' The check box decides which drawing routine enlarges the graph.
         If ChkGraphExp.Checked = False Then ' //従来グラフの場合
