@@ -17,6 +17,8 @@ Partial Public Class FrmQCGraph
 
         ' Any exception while drawing is logged and shown, and PicGraphDisp keeps whatever image
         ' it had before.
+        Dim oBitmap As System.Drawing.Bitmap = Nothing
+        Dim oGraph As Graphics = Nothing
         Try
 
             Dim dsGraph As New DataSet
@@ -193,6 +195,8 @@ Partial Public Class FrmQCGraph
             Dim brushNORMALData As New SolidBrush(Color.MediumPurple)
             Dim brushHighData As New SolidBrush(Color.CornflowerBlue)
             Dim brushNG As New SolidBrush(Color.Red)
+            Dim brushSunday As New SolidBrush(ColorTranslator.FromHtml("#FF3300"))
+            Dim brushSaturday As New SolidBrush(ColorTranslator.FromHtml("#0066FF"))
 
             'Numerical labels (Y-axis)
             Dim fntYaxisLabel As New Font(sGraphFont, nGraphAxisTextSize)
@@ -210,8 +214,7 @@ Partial Public Class FrmQCGraph
             Dim fntFacility As New Font(sGraphFont, nGraphAxisTextSize)
 
             'Setup GDI
-            Dim oBitmap As New System.Drawing.Bitmap(PicGraphDisp.Width, PicGraphDisp.Height)
-            Dim oGraph As Graphics
+            oBitmap = New System.Drawing.Bitmap(PicGraphDisp.Width, PicGraphDisp.Height)
             oGraph = Graphics.FromImage(oBitmap)
             oGraph.Clear(Color.White)
             oGraph.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
@@ -254,6 +257,7 @@ Partial Public Class FrmQCGraph
                 Call MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." & _
                 QCDB.Message(), Nothing)
                 ' The form closes here, and nothing more is drawn or assigned to PicGraphDisp.
+                DisposeAll(oGraph, oBitmap)
                 Close()
                 Exit Sub
             End If
@@ -339,14 +343,14 @@ Partial Public Class FrmQCGraph
                         'Sunday
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
                         , fntYLabel1_2 _
-                        , New SolidBrush(ColorTranslator.FromHtml("#FF3300")) _
+                        , brushSunday _
                         , pvX1 + perPlotW * plotCount + sngOffsetX _
                         , pvY2 + nYaxisLabel)
                     ElseIf nDW = 7 Then
                         'Saturday
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
                         , fntYLabel1_2 _
-                        , New SolidBrush(ColorTranslator.FromHtml("#0066FF")) _
+                        , brushSaturday _
                         , pvX1 + perPlotW * plotCount + sngOffsetX _
                         , pvY2 + nYaxisLabel)
                     Else
@@ -385,14 +389,14 @@ Partial Public Class FrmQCGraph
                         'Sunday
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
                         , fntYLabel1_2 _
-                        , New SolidBrush(ColorTranslator.FromHtml("#FF3300")) _
+                        , brushSunday _
                         , pvX1 + perPlotW * plotCount + sngOffsetX _
                         , pvY2 + nYaxisLabel)
                     ElseIf nDW = 7 Then
                         'Satureday
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
                         , fntYLabel1_2 _
-                        , New SolidBrush(ColorTranslator.FromHtml("#0066FF")) _
+                        , brushSaturday _
                         , pvX1 + perPlotW * plotCount + sngOffsetX _
                         , pvY2 + nYaxisLabel)
                     Else
@@ -591,7 +595,7 @@ Partial Public Class FrmQCGraph
             '1.0[LOW]
             dvGraph.Table = dsGraph.Tables(0)
             ' REAGENT_TYPE 1, 2 and 3 select LOW, NORMAL and HIGH. The previous-dot variables are
-            ' shared by all three passes, and the i > 0 checks stop the first record of a series
+            ' shared by all three passes, and the plot count checks stop the first drawn record of a series
             ' from joining the last point of the series before.
             dvGraph.RowFilter = "REAGENT_TYPE = " & 1
             ' Sorting by day and then time is what makes each joint line connect consecutive
@@ -612,8 +616,6 @@ Partial Public Class FrmQCGraph
                     oldDotValue = QCDataInfo.QCPass
                     ''Side by Side display
                     strActText = CStr(CDbl(strActText) + nOffsetY_L)
-                    sLowerLimit = CStr(CDbl(sLowerLimit) + nOffsetY_L)
-                    sUpperLimit = CStr(CDbl(sUpperLimit) + nOffsetY_L)
 
                     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                     'Find out coordinates on current element and previous element
@@ -636,7 +638,7 @@ Partial Public Class FrmQCGraph
                         dPlotY = pvY1 + dPaintAreaH - CType((dPaintAreaH _
                          * CDbl(strActText) / nRangeMax_L), Single)
                         'Draw the joint line
-                        If i > 0 Then
+                        If nPlot_L > 0 Then
                             'Draw the joint line of the previous dot
                             oGraph.DrawLine(penLow, oldPlotX, oldPlotY, dPlotX, dPlotY)
                         End If
@@ -662,6 +664,7 @@ Partial Public Class FrmQCGraph
                             ' the Y of the limit, using the same scale and offset as the value.
                             DotX = dPlotX - SizeofDot / 2
                             ' Lower limit draw the line to the left by way width + cross
+                            sLowerLimit = CStr(CDbl(sLowerLimit) + nOffsetY_L)
                             DotY = pvY1 + dPaintAreaH - CType((dPaintAreaH _
                              * CDbl(sLowerLimit) / nRangeMax_L), Single)
                             oGraph.DrawLine(penGridCenter, DotX, DotY, DotX + SizeofDot, DotY)
@@ -675,6 +678,7 @@ Partial Public Class FrmQCGraph
                         Try
                             DotX2 = dPlotX - SizeofDot / 2
                             ' Upper limit draw the line to the left by way width + cross
+                            sUpperLimit = CStr(CDbl(sUpperLimit) + nOffsetY_L)
                             DotY2 = pvY1 + dPaintAreaH - CType((dPaintAreaH _
                              * CDbl(sUpperLimit) / nRangeMax_L), Single)
                             oGraph.DrawLine(penGridCenter, DotX2, DotY2, DotX2 + SizeofDot, DotY2)
@@ -689,7 +693,7 @@ Partial Public Class FrmQCGraph
                         oGraph.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
                         '2 times or more
-                        If i > 0 Then
+                        If nPlot_L > 0 Then
                             ' The previous dot is filled again after the joint line to the current
                             ' dot has been drawn over it, and then its limit ticks are drawn again
                             ' on top. This order keeps every dot above both lines that meet it.
@@ -763,8 +767,6 @@ Partial Public Class FrmQCGraph
 
                     ''Side by Side display
                     strActText = CStr(CDbl(strActText) + nOffsetY_N)
-                    sLowerLimit = CStr(CDbl(sLowerLimit) + nOffsetY_N)
-                    sUpperLimit = CStr(CDbl(sUpperLimit) + nOffsetY_N)
 
                     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                     'Find out coordinates on current element and previous element
@@ -779,7 +781,7 @@ Partial Public Class FrmQCGraph
                         dPlotY = pvY1 + dPaintAreaH - CType((dPaintAreaH _
                          * CDbl(strActText) / nRangeMax_N), Single)
                         'Draw the joint line
-                        If i > 0 Then
+                        If nPlot_N > 0 Then
                             'Draw the joint line of the previous dot
                             oGraph.DrawLine(penNORMAL, oldPlotX, oldPlotY, dPlotX, dPlotY)
                         End If
@@ -801,6 +803,7 @@ Partial Public Class FrmQCGraph
                         Try
                             DotX = dPlotX - SizeofDot / 2
                             ' Lower limit draw the line to the left by way width + cross
+                            sLowerLimit = CStr(CDbl(sLowerLimit) + nOffsetY_N)
                             DotY = pvY1 + dPaintAreaH _
                              - CType((dPaintAreaH * CDbl(sLowerLimit) / nRangeMax_N), Single)
                             oGraph.DrawLine(penGridCenter, DotX, DotY, DotX + SizeofDot, DotY)
@@ -812,6 +815,7 @@ Partial Public Class FrmQCGraph
                         Try
                             DotX2 = dPlotX - SizeofDot / 2
                             ' Upper limit draw the line to the left by way width + cross
+                            sUpperLimit = CStr(CDbl(sUpperLimit) + nOffsetY_N)
                             DotY2 = pvY1 + dPaintAreaH _
                              - CType((dPaintAreaH * CDbl(sUpperLimit) / nRangeMax_N), Single)
                             oGraph.DrawLine(penGridCenter, DotX2, DotY2, DotX2 + SizeofDot, DotY2)
@@ -823,7 +827,7 @@ Partial Public Class FrmQCGraph
                         oGraph.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
                         '2 times or more
-                        If i > 0 Then
+                        If nPlot_N > 0 Then
                             If oldDotVal1 = 0 Then
                                 oGraph.FillEllipse(brushNORMALData, CSng(oldPlotX - Math.Ceiling(CDbl(SizeofDot / 2))) _
                                  , CSng(oldPlotY - Math.Ceiling(CDbl(SizeofDot / 2))), SizeofDot, SizeofDot)
@@ -894,8 +898,6 @@ Partial Public Class FrmQCGraph
 
                     ''Side by Side display
                     strActText = CStr(CDbl(strActText) + nOffsetY_H)
-                    sLowerLimit = CStr(CDbl(sLowerLimit) + nOffsetY_H)
-                    sUpperLimit = CStr(CDbl(sUpperLimit) + nOffsetY_H)
 
                     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                     'Find out coordinates on current element and previous element
@@ -909,7 +911,7 @@ Partial Public Class FrmQCGraph
                         'Y- subtraction : start for upside, and take off maxY by using rerative y position
                         dPlotY = pvY1 + dPaintAreaH - CType((dPaintAreaH _
                          * CDbl(strActText) / nRangeMax_H), Single)
-                        If i > 0 Then
+                        If nPlot_H > 0 Then
                             'Draw the joint line of the previous dot
                             oGraph.DrawLine(penHigh, oldPlotX, oldPlotY, dPlotX, dPlotY)
                         End If
@@ -931,6 +933,7 @@ Partial Public Class FrmQCGraph
                         Try
                             DotX = dPlotX - SizeofDot / 2
                             ' Lower limit draw the line to the left by way width + cross
+                            sLowerLimit = CStr(CDbl(sLowerLimit) + nOffsetY_H)
                             DotY = pvY1 + dPaintAreaH - CType((dPaintAreaH _
                              * CDbl(sLowerLimit) / nRangeMax_H), Single)
                             oGraph.DrawLine(penGridCenter, DotX, DotY, DotX + SizeofDot, DotY)
@@ -942,6 +945,7 @@ Partial Public Class FrmQCGraph
                         Try
                             DotX2 = dPlotX - SizeofDot / 2
                             ' Upper limit draw the line to the left by way width + cross
+                            sUpperLimit = CStr(CDbl(sUpperLimit) + nOffsetY_H)
                             DotY2 = pvY1 + dPaintAreaH _
                              - CType((dPaintAreaH * CDbl(sUpperLimit) / nRangeMax_H), Single)
                             oGraph.DrawLine(penGridCenter, DotX2, DotY2, DotX2 + SizeofDot, DotY2)
@@ -953,7 +957,7 @@ Partial Public Class FrmQCGraph
                         oGraph.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
                         '2 times or more
-                        If i > 0 Then
+                        If nPlot_H > 0 Then
                             If oldDotVal1 = 0 Then
                                 oGraph.FillEllipse(brushHighData, CSng(oldPlotX - Math.Ceiling(CDbl(SizeofDot / 2))) _
                                  , CSng(oldPlotY - Math.Ceiling(CDbl(SizeofDot / 2))), SizeofDot, SizeofDot)
@@ -1122,10 +1126,16 @@ Partial Public Class FrmQCGraph
              )
             ' The Graphics is released before the bitmap is handed to the picture box, which keeps
             ' using the bitmap as its image.
+            DisposeAll(penBorder, penGridFine, penDaylne, penAxis, penGridCenter, penLow, penNORMAL, penHigh, penJoinLine20th, _
+             brushLowData, brushNORMALData, brushHighData, brushNG, brushSunday, brushSaturday, _
+             fntYaxisLabel, fntYaxis, fntYLabel1_2, fntLegend, fntFacility)
             oGraph.Dispose()
+            Dim oldImage As Image = PicGraphDisp.Image
             PicGraphDisp.Image = oBitmap
+            DisposeAll(oldImage)
 
         Catch ex As Exception
+            DisposeAll(oGraph, oBitmap)
             LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.QUANTITATION, CLASS_NAME, EventLogEntryType.Error, ex.Message)
             OutputLog(CLASS_NAME, "ShowGraphExpFull", 1 _
              , "Enhanced graph drawing process error" & ex.Message)
