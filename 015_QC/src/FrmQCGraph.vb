@@ -127,9 +127,9 @@ Partial Public Class FrmQCGraph
 
             'When machine number is over 2
             If nMachineNum > 2 Then
-                ' Row count is floor(machines / 3) + 1. Example: 3 or 5 machines give 2 rows, and
-                ' 6 machines give 3 rows.
-                nPrintNumI = CInt(Math.Floor(nMachineNum / nPrintNumJ) + 1)
+                ' Row count is ceil(machines / 3). Example: 3 machines give 1 row, 4 to 6 give 2
+                ' rows, and 7 machines give 3 rows.
+                nPrintNumI = CInt(Math.Ceiling(nMachineNum / nPrintNumJ))
             End If
 
             ' From 3 rows on, the picture height (half the panel per row) is taller than the
@@ -303,6 +303,8 @@ Partial Public Class FrmQCGraph
             Dim sbBrushGGT As New SolidBrush(Color.MediumPurple)
             Dim sbBrushMean As New SolidBrush(Color.CornflowerBlue)
             Dim sbBrushAlarm As New SolidBrush(Color.Red)
+            Dim sbBrushSunday As New SolidBrush(ColorTranslator.FromHtml("#FF3300"))
+            Dim sbBrushSaturday As New SolidBrush(ColorTranslator.FromHtml("#0066FF"))
 
             'Font
             Dim fontTotalScale As New Font(sUnitDisp, CSng(nPrecAvg))
@@ -491,7 +493,7 @@ Partial Public Class FrmQCGraph
                     ' Offset that centres the date text inside its day column. It is used only in
                     ' the bands up to 19 days.
                     nPXTemp = (nTextSpaceHoldX - sizeVal.Width) / 2
-                    nPYTemp = (nTextSpaceHoldX - sizeVal.Width) / 2
+                    nPYTemp = (nTextSpaceHoldY - sizeVal.Width) / 2
                     'Day of a week
                     Dim nWeekday As Integer = Weekday(dDate, vbSunday)
                     ' Create youbi string 
@@ -504,13 +506,13 @@ Partial Public Class FrmQCGraph
                     If nDays <= 2 Then
                         ' Up to 19 days, Sunday dates are drawn red and Saturday dates blue.
                         If nWeekday = vbSunday Then 'Sunday
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, New SolidBrush(ColorTranslator.FromHtml("#FF3300")), fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
                             'Pic
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, New SolidBrush(ColorTranslator.FromHtml("#FF3300")), fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
                         ElseIf nWeekday = vbSaturday Then 'Saturday
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, New SolidBrush(ColorTranslator.FromHtml("#0066FF")), fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
                             'Pic
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, New SolidBrush(ColorTranslator.FromHtml("#0066FF")), fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
                         Else
                             pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
                             'Pic
@@ -535,13 +537,13 @@ Partial Public Class FrmQCGraph
                     ElseIf nDays > 2 AndAlso nDays <= 19 Then
 
                         If nWeekday = vbSunday Then 'Sunday
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, New SolidBrush(ColorTranslator.FromHtml("#FF3300")), fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
                             'Pic
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, New SolidBrush(ColorTranslator.FromHtml("#FF3300")), fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
                         ElseIf nWeekday = vbSaturday Then 'Saturday
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, New SolidBrush(ColorTranslator.FromHtml("#0066FF")), fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
                             'Pic
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, New SolidBrush(ColorTranslator.FromHtml("#0066FF")), fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
                         Else
                             pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
                             'Pic
@@ -778,13 +780,14 @@ Partial Public Class FrmQCGraph
                         sDate = dataTotal.MeasDay
                         sTime = dataTotal.MeasTime
                         nQCPass = dataTotal.QCPass
-                        ' These conversions sit outside the per-row Try, so a value or limit that
-                        ' CDbl cannot parse ends the whole drawing through the outer handler
-                        ' instead of skipping the row. The offset is added in mg/dL, before any
+                        ' These conversions sit outside the per-row Try, so a value that CDbl
+                        ' cannot parse ends the whole drawing through the outer handler instead
+                        ' of skipping the row. A limit that cannot be parsed is left as it is, and
+                        ' its tick is skipped below. The offset is added in mg/dL, before any
                         ' mmol conversion.
                         sValue = CStr(CDbl(sValue) + nTotalMeanYOffset)
-                        sLower = CStr(CDbl(sLower) + nTotalMeanYOffset)
-                        sUpper = CStr(CDbl(sUpper) + nTotalMeanYOffset)
+                        If IsNumeric(sLower) Then sLower = CStr(CDbl(sLower) + nTotalMeanYOffset)
+                        If IsNumeric(sUpper) Then sUpper = CStr(CDbl(sUpper) + nTotalMeanYOffset)
 
                         Try
                             If Not _UnitFlg = "1" Then
@@ -808,7 +811,7 @@ Partial Public Class FrmQCGraph
                             fPlotYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nHorizontalTotalMax)
 
                             'Data line
-                            If i > 0 Then
+                            If nLowAlarmNum > 0 Then
                                 ' The connecting line is drawn before this point's symbol so the
                                 ' symbol sits on top. The previous symbol is redrawn further down
                                 ' because this new segment covers half of it.
@@ -872,7 +875,7 @@ Partial Public Class FrmQCGraph
                             picGraphics.SmoothingMode = Drawing.Drawing2D.SmoothingMode.AntiAlias
                             ' Redrawing the previous symbol and its limit ticks puts them back on
                             ' top of the segment just drawn from that point.
-                            If i > 0 Then
+                            If nLowAlarmNum > 0 Then
                                 'Draw the previous symbol again over the line
                                 If nOldQCPass = 0 Then
                                     ' This data is OK(Quality Control passed)
@@ -973,10 +976,11 @@ Partial Public Class FrmQCGraph
                         sTime = dataStatic.MeasTime
                         nQCPass = dataStatic.QCPass
                         ' Conversions outside the per-row Try: a non-numeric value here ends the
-                        ' whole drawing through the outer handler.
+                        ' whole drawing through the outer handler; a limit that cannot be parsed
+                        ' only loses its tick.
                         sValue = CStr(CDbl(sValue) + nALPMeanYOffset)
-                        sLower = CStr(CDbl(sLower) + nALPMeanYOffset)
-                        sUpper = CStr(CDbl(sUpper) + nALPMeanYOffset)
+                        If IsNumeric(sLower) Then sLower = CStr(CDbl(sLower) + nALPMeanYOffset)
+                        If IsNumeric(sUpper) Then sUpper = CStr(CDbl(sUpper) + nALPMeanYOffset)
 
                         Try
                             If Not _UnitFlg = "1" Then
@@ -999,7 +1003,7 @@ Partial Public Class FrmQCGraph
                             fPlotYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nHorizontalALPMax)
 
                             'Data line
-                            If i > 0 Then
+                            If nNormalAlarmNum > 0 Then
                                 pictureGraphics.DrawLine(penGGT, fPrevX, fPrevY, fPlotX, fPlotY)
                                 'Pic 
                                 picGraphics.DrawLine(penGGT, fPrevXPic, fPrevYPic, fPlotXPic, fPlotYPic)
@@ -1048,7 +1052,7 @@ Partial Public Class FrmQCGraph
                             pictureGraphics.SmoothingMode = Drawing.Drawing2D.SmoothingMode.AntiAlias
                             picGraphics.SmoothingMode = Drawing.Drawing2D.SmoothingMode.AntiAlias
 
-                            If i > 0 Then
+                            If nNormalAlarmNum > 0 Then
                                 'Draw the previous symbol again over the line
                                 If nOldQCPass = 0 Then
                                     ' This data is OK(Quality Control passed)
@@ -1150,8 +1154,8 @@ Partial Public Class FrmQCGraph
                         nQCPass = dataControl.QCPass
                         ' The GGT offset is added in mg/dL, before any mmol conversion.
                         sValue = CStr(CDbl(sValue) + nGGTMeanYOffset)
-                        sLower = CStr(CDbl(sLower) + nGGTMeanYOffset)
-                        sUpper = CStr(CDbl(sUpper) + nGGTMeanYOffset)
+                        If IsNumeric(sLower) Then sLower = CStr(CDbl(sLower) + nGGTMeanYOffset)
+                        If IsNumeric(sUpper) Then sUpper = CStr(CDbl(sUpper) + nGGTMeanYOffset)
 
                         Try
                             If Not _UnitFlg = "1" Then
@@ -1174,7 +1178,7 @@ Partial Public Class FrmQCGraph
                             fPlotYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nHorizontalGGTMax)
 
                             'Data line
-                            If i > 0 Then
+                            If nHighAlarmNum > 0 Then
                                 pictureGraphics.DrawLine(penMean, fPrevX, fPrevY, fPlotX, fPlotY)
                                 'Pic 
                                 picGraphics.DrawLine(penMean, fPrevXPic, fPrevYPic, fPlotXPic, fPlotYPic)
@@ -1227,7 +1231,7 @@ Partial Public Class FrmQCGraph
                             pictureGraphics.SmoothingMode = Drawing.Drawing2D.SmoothingMode.AntiAlias
                             picGraphics.SmoothingMode = Drawing.Drawing2D.SmoothingMode.AntiAlias
 
-                            If i > 0 Then
+                            If nHighAlarmNum > 0 Then
                                 'Draw the previous symbol again over the line
                                 If nOldQCPass = 0 Then
                                     ' This data is OK(Quality Control passed)
@@ -1452,9 +1456,31 @@ Partial Public Class FrmQCGraph
             '////////Drawing process of each machine(loop) (end)
 
             pictureGraphics.Dispose()
+            penBlack.Dispose()
+            penBaseLineProduct.Dispose()
+            penBaseLineDate.Dispose()
+            penHorizontalLine.Dispose()
+            penTotal.Dispose()
+            penALP.Dispose()
+            penGGT.Dispose()
+            penMean.Dispose()
+            penSeparate.Dispose()
+            sbBrushALP.Dispose()
+            sbBrushGGT.Dispose()
+            sbBrushMean.Dispose()
+            sbBrushAlarm.Dispose()
+            sbBrushSunday.Dispose()
+            sbBrushSaturday.Dispose()
+            fontTotalScale.Dispose()
+            fontLimitScale.Dispose()
+            fontUnit.Dispose()
+            fontKikiNo.Dispose()
+            fontMaxMin.Dispose()
             ' The shared bitmap is shown only after every machine has been drawn. An error before
             ' this point leaves the old image, and the form closes.
+            Dim oldImage As Image = PicGraph.Image
             PicGraph.Image = picBoxBitmap
+            DisposeAll(oldImage)
 
         Catch ex As Exception
             'Output log of an error
