@@ -357,9 +357,10 @@ Public Class FrmQCInfo
                 End If
             End If
         Catch ex As Exception
-            ' Errors here are written to the logs only; no message box is shown.
+            ' Errors here are written to the logs and also shown to the user.
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Ten1, CLASS_NAME, EventLogEntryType.Error, ex.Message)
             Call QCCommon.OutputLog(CLASS_NAME, "PicBtnDelete_MouseUp", 1, ex.Message)
+            QC.Common.MSGB.ShowErrorMSGBox("Error occurred when deleting data." & ex.Message, Nothing)
         End Try
     End Sub
 
