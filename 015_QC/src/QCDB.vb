@@ -353,9 +353,11 @@ Public Class QCDB
             strEndDate = Now().ToString("yyyyMMdd")
 
             ' QCデータ一覧を取得
-            Call GetQCDataList(strSerialNo, strStrDate, strEndDate, userDS)
-            ' The inner call's result code is not checked; only the row count of userDS decides
-            ' what is returned.
+            If GetQCDataList(strSerialNo, strStrDate, strEndDate, userDS) = DB_RET_ERR Then
+                Return DB_RET_ERR
+            End If
+            ' Apart from a failed inner call, only the row count of userDS decides what is
+            ' returned.
             If userDS.Tables(0).Rows.Count = 0 Then
                 Return DB_RET_NO_REC
             Else
