@@ -20,10 +20,11 @@ Partial Public Class TimezonePatternListView
     Private Sub dgTimezonePatternList_PreviewMouseDoubleClick(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles dgTimezonePatternList.PreviewMouseDoubleClick
 
         Try
-            If sender IsNot Nothing Then
+            If sender IsNot Nothing AndAlso TypeOf e.OriginalSource Is System.Windows.DependencyObject AndAlso
+                TypeOf System.Windows.Controls.ItemsControl.ContainerFromElement(dgTimezonePatternList, DirectCast(e.OriginalSource, System.Windows.DependencyObject)) Is System.Windows.Controls.DataGridRow Then
                 ' sender is late-bound, so SelectedItem and SelectedItems are resolved at run
-                ' time. Double-clicking a header or an empty area leaves SelectedItem Nothing, and
-                ' then nothing happens.
+                ' time. A double-click outside a row (header, scrollbar or empty area) is ignored,
+                ' and then nothing happens.
                 If sender.selecteditem IsNot Nothing Then
                     If sender.selecteditems(0) IsNot Nothing Then
                         Dim obj As Object = sender.selecteditems(0)
