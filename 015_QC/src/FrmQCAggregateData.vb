@@ -353,13 +353,19 @@ Public Class FrmQCAggregateData
                     r.Height = CInt(r.Height / 2 - 1)
                     ' CellPainting leaves the top half of each header cell empty, and this fills
                     ' that strip for the whole group before drawing the caption into it.
-                    e.Graphics.FillRectangle(New SolidBrush(Color.Snow), r)
+                    Using snowBrush As New SolidBrush(Color.Snow)
+                        e.Graphics.FillRectangle(snowBrush, r)
+                    End Using
 
+                    drowFormat.Dispose()
                     drowFormat = New System.Drawing.StringFormat()
                     drowFormat.Alignment = System.Drawing.StringAlignment.Center
                     drowFormat.LineAlignment = System.Drawing.StringAlignment.Center
-                    e.Graphics.DrawString(reagentList(i / REAGENT_TYPE_COUNT - 1), .ColumnHeadersDefaultCellStyle.Font, New SolidBrush(.ColumnHeadersDefaultCellStyle.ForeColor), r, drowFormat)
+                    Using textBrush As New SolidBrush(.ColumnHeadersDefaultCellStyle.ForeColor)
+                        e.Graphics.DrawString(reagentList(i / REAGENT_TYPE_COUNT - 1), .ColumnHeadersDefaultCellStyle.Font, textBrush, r, drowFormat)
+                    End Using
                 Next
+                drowFormat.Dispose()
 
                 '-----------------------------------------
                 '  試薬タイプ名より下の罫線を書く
@@ -369,9 +375,11 @@ Public Class FrmQCAggregateData
                     CellRect = .GetCellDisplayRectangle(i, -1, True)
                     CellRect.X += 1
                     CellRect.Y = CellRect.Y + ((CellRect.Height / 2) - 2)
-                    CellRect.Width = (r.Width * REAGENT_TYPE_COUNT) - 3
+                    CellRect.Width = (CellRect.Width * REAGENT_TYPE_COUNT) - 3
                     CellRect.Height = 1
-                    e.Graphics.FillRectangle(New SolidBrush(Color.LightGray), CellRect)
+                    Using lineBrush As New SolidBrush(Color.LightGray)
+                        e.Graphics.FillRectangle(lineBrush, CellRect)
+                    End Using
                 Next
 
             End With
@@ -846,7 +854,8 @@ Public Class FrmQCAggregateData
                 If IsFrmQCAggregateData_Load = False Then
                     ' 画面から抜け上がった時にデータを更新するかのフラグ
                     _dataUpdateFlg = False
-                    With New FrmQCDateSelect
+                    Using dateSelect As New FrmQCDateSelect
+                    With dateSelect
                         ' 表示中の期間を渡す
                         .SetDate(_startDate, _endDate)
                         .ShowDialog()
@@ -859,6 +868,7 @@ Public Class FrmQCAggregateData
                             Exit Sub
                         End If
                     End With
+                    End Using
                 End If
 
             Else
