@@ -908,7 +908,7 @@ Public Class FrmQCMain
 
                     bean = New DataQcRpt001Dao.DataQcRpt001
 
-                    row = Me.GridQCData.Rows.Item(i)
+                    If i < Me.GridQCData.Rows.Count Then row = Me.GridQCData.Rows.Item(i)
 
                     ' Each print row is keyed by this machine's name, the group sequence and a
                     ' 0-based running DataSeq, so the print tool can pick out this run's rows.
@@ -1077,8 +1077,8 @@ Public Class FrmQCMain
                 lblBtnGraph.Enabled = True
             Else
                 strSerialNo = ""
-                Me.BtnQCGraph.Enabled = False
-                lblBtnGraph.Enabled = False
+                Me.BtnQCGraph.Enabled = (Me.CmbSerialNo.Items.Count > 1)
+                lblBtnGraph.Enabled = (Me.CmbSerialNo.Items.Count > 1)
             End If
 
             strByotoId = GetByotoID()
