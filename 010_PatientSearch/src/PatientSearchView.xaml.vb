@@ -35,8 +35,8 @@ Partial Public Class PatientSearchView
     ''' DataGridダブルクリック：その行で決定
     ''' </summary>
     Private Sub dgPatientList_MouseDoubleClick(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles dgPatientList.MouseDoubleClick
-        ' 見出しや空白部分のダブルクリックでは選択行がなく、何もしない
-        If vm.SelectedPatient IsNot Nothing Then
+        ' 見出しや空白部分など、行の外のダブルクリックでは何もしない
+        If vm.SelectedPatient IsNot Nothing AndAlso TypeOf System.Windows.Controls.ItemsControl.ContainerFromElement(dgPatientList, e.OriginalSource) Is System.Windows.Controls.DataGridRow Then
             BtnRegist_Click(sender, e)
         End If
     End Sub
