@@ -215,6 +215,7 @@ Public Class QCTests
         Dim main As QC.FrmQCMain = ShowMain()
         Dim file As String = Path.Combine(Path.GetDirectoryName(TestDb.DbPath), "QCDATA_test.csv")
         Assert.True(CBool(CallPrivate(main, "OutputCsv", file)))
+        Assert.True(Find(Of Label)(main, "lblBtnGraph").Enabled)            ' "Show all" with meters: the graph still opens
         Dim lines As String() = IO.File.ReadAllLines(file, Encoding.GetEncoding("shift_jis"))
         Assert.Equal(9, lines.Length)
         Assert.StartsWith("""Ward name"",""Serial number"",""Meter ID"",""Measurement date""", lines(0))
@@ -255,10 +256,20 @@ Public Class QCTests
         _answer = Sub(f As Form) If TypeOf f Is QC.FrmSubQCPrintSort Then ClickLabel(f, "lblBtnCancel")
         CallPrivate(main, "Printout")
         Assert.Equal(8L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_QC_RPT_001"))
+
+        ' A reading that came in after the grid loaded is printed too, with the rest.
+        AddQC("S1002", Day(0), "0700", 60, 0, 1)
+        _answered.Clear()
+        _answer = Sub(f As Form) If TypeOf f Is QC.FrmSubQCPrintSort Then ClickLabel(f, "lblBtnOk")
+        CallPrivate(main, "Printout")
+        Assert.True(PumpUntil(Function() main.Visible))
+        Assert.Equal(9L, TestDb.Scalar("SELECT COUNT(*) FROM DATA_QC_RPT_001 WHERE GROUP_SEQ = 2"))
     End Sub
 
     <Fact>
     Public Sub Graph_ChartPerMeter_PngFiles_Enlarge_ExpandedView_PrintStagesRpt002AndDeletesImages()
+        ' A reading without a lower limit loses only its tick.
+        TestDb.Exec("UPDATE DATA_QC SET LOWER_LIMIT = '' WHERE SERIAL_NO = 'S1002' AND MEAS_TIME = '1400'")
         Dim main As QC.FrmQCMain = ShowMain()
         Dim images As String = AppDomain.CurrentDomain.BaseDirectory & "QCChartImage"
         Dim graph As New QC.FrmQCGraph
@@ -287,6 +298,9 @@ Public Class QCTests
         Find(Of CheckBox)(graph, "ChkGraphExp").Checked = True
         Assert.NotSame(classic, pic.Image)
         Assert.Equal(3, Directory.GetFiles(images).Length)
+        Dim enlarged As Drawing.Image = full.Image
+        CallPrivate(graph, "PicGraph_DoubleClick", pic, EventArgs.Empty)
+        Assert.NotSame(enlarged, full.Image)
 
         ' Print: one staging row for R012; when PrintMng ends the images go.
         CallPrivate(graph, "Printout")
