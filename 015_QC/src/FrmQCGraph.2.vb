@@ -1365,11 +1365,7 @@ Partial Public Class FrmQCGraph
 
             'Dispose
             g.Dispose()
-            Dim oldImage As Image = PicGraph.Image
-            PicGraph.Image = bm
-            If oldImage IsNot Nothing Then
-                oldImage.Dispose()
-            End If
+            ReplaceImage(PicGraph, bm)
 
         Catch ex As Exception
             WriteActionLog(OccuerdPointID.Exception, CLASS_NAME, EventLogEntryType.Error, ex.Message)
@@ -1394,5 +1390,12 @@ Partial Public Class FrmQCGraph
                 item.Dispose()
             End If
         Next
+    End Sub
+
+    ''' <summary>Shows a new image in the box and releases the one it replaces.</summary>
+    Private Shared Sub ReplaceImage(ByVal box As PictureBox, ByVal newImage As Image)
+        Dim oldImage As Image = box.Image
+        box.Image = newImage
+        DisposeAll(oldImage)
     End Sub
 End Class

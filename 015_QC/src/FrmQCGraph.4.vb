@@ -1130,9 +1130,7 @@ Partial Public Class FrmQCGraph
              brushLowData, brushNORMALData, brushHighData, brushNG, brushSunday, brushSaturday, _
              fntYaxisLabel, fntYaxis, fntYLabel1_2, fntLegend, fntFacility)
             oGraph.Dispose()
-            Dim oldImage As Image = PicGraphDisp.Image
-            PicGraphDisp.Image = oBitmap
-            DisposeAll(oldImage)
+            ReplaceImage(PicGraphDisp, oBitmap)
 
         Catch ex As Exception
             DisposeAll(oGraph, oBitmap)

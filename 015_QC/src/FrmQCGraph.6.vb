@@ -151,9 +151,7 @@ Partial Public Class FrmQCGraph
                 g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
                 g.DrawImage(PicGraph.Image, New RectangleF(0, 0, bm.Width, bm.Height), rectGraph, GraphicsUnit.Pixel)
             End Using
-            Dim oldImage As Image = PicGraphDisp.Image
-            PicGraphDisp.Image = bm
-            DisposeAll(oldImage)
+            ReplaceImage(PicGraphDisp, bm)
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.QUANTITATION, CLASS_NAME, EventLogEntryType.Error, ex.Message)

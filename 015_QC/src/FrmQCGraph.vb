@@ -1456,31 +1456,12 @@ Partial Public Class FrmQCGraph
             '////////Drawing process of each machine(loop) (end)
 
             pictureGraphics.Dispose()
-            penBlack.Dispose()
-            penBaseLineProduct.Dispose()
-            penBaseLineDate.Dispose()
-            penHorizontalLine.Dispose()
-            penTotal.Dispose()
-            penALP.Dispose()
-            penGGT.Dispose()
-            penMean.Dispose()
-            penSeparate.Dispose()
-            sbBrushALP.Dispose()
-            sbBrushGGT.Dispose()
-            sbBrushMean.Dispose()
-            sbBrushAlarm.Dispose()
-            sbBrushSunday.Dispose()
-            sbBrushSaturday.Dispose()
-            fontTotalScale.Dispose()
-            fontLimitScale.Dispose()
-            fontUnit.Dispose()
-            fontKikiNo.Dispose()
-            fontMaxMin.Dispose()
+            DisposeAll(penBlack, penBaseLineProduct, penBaseLineDate, penHorizontalLine, penTotal, penALP, penGGT, penMean, penSeparate, _
+                       sbBrushALP, sbBrushGGT, sbBrushMean, sbBrushAlarm, sbBrushSunday, sbBrushSaturday, _
+                       fontTotalScale, fontLimitScale, fontUnit, fontKikiNo, fontMaxMin)
             ' The shared bitmap is shown only after every machine has been drawn. An error before
             ' this point leaves the old image, and the form closes.
-            Dim oldImage As Image = PicGraph.Image
-            PicGraph.Image = picBoxBitmap
-            DisposeAll(oldImage)
+            ReplaceImage(PicGraph, picBoxBitmap)
 
         Catch ex As Exception
             'Output log of an error
