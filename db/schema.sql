@@ -31,7 +31,7 @@ CREATE TABLE IF NOT EXISTS INF_MASTER (
   -- 003_DorveTec
   RECEIVE_MODE TEXT(1),
   SEND_SETTING_KBN TEXT(1),
-  -- issue 4 (shared DAOs): the other columns DataMasterDao (011) reads
+  -- the other columns DataMasterDao (011) reads
   CLINIC_NAME TEXT, PASSWORD TEXT, MAIL_ADDR TEXT, KEIKOKU_KIKAN TEXT, KAISEKI_KIKAN TEXT,
   RETURN_PRINT TEXT, MAIL_SEND TEXT, MAIL_METHOD TEXT, MAIL_SMTP_S TEXT, MAIL_ATTACH TEXT,
   START_LOCK TEXT, PRINT_PREVIEW TEXT, SMBG_GRID_MODE TEXT, AUTO_SAVE TEXT, HL7_SAVE_PATH TEXT,
@@ -80,7 +80,7 @@ CREATE TABLE IF NOT EXISTS INF_POCT_MASTER (
   BYOTO_USE_KBN VARCHAR(1),
   MEAS_USER_AUTH_KBN VARCHAR(1),
   MEAS_USER_ALL_AUTH_KBN VARCHAR(1),
-  -- issue 4 (shared DAOs): the other columns DataInfPOCTMasterDao (013) reads
+  -- the other columns DataInfPOCTMasterDao (013) reads
   INIT_USER_ID VARCHAR(15),
   FUTURE_MINUTE VARCHAR(4),
   MEAS_NAME_CHECK_KBN VARCHAR(2), PATIENT_NAME_CHECK_KBN VARCHAR(2), NAME_CHECK_USE_KBN VARCHAR(2),
@@ -167,7 +167,7 @@ CREATE TABLE IF NOT EXISTS INF_PATIENT (
   CARD_SERIAL VARCHAR(20),
   LAST_METER_DATE TEXT(8),
   LAST_METER_TIME TEXT(4),
-  -- issue 4 (shared DAOs): the other columns DataPatientDao (014) reads and writes
+  -- the other columns DataPatientDao (014) reads and writes
   MAIL_ADDR TEXT, FAX_NO TEXT, REPORT_FLG TEXT, REGIST_DATE TEXT, NAME_KANA TEXT, NAME_KANJI TEXT,
   SEIBETU TEXT, BIRTHDAY TEXT, POST_NO TEXT, ADDRESS TEXT, TEL_NO TEXT, RENRAKU_NAME TEXT,
   RENRAKU_TEL TEXT, RENRAKU_KANKEI TEXT, DM_TYPE TEXT, START_TZ TEXT, RANGE_TZ TEXT,
@@ -200,7 +200,7 @@ CREATE TABLE IF NOT EXISTS WORK_METER_IMAGE (
   REGIST_DATE VARCHAR(14)
 );
 
--- issue 4 (shared DAOs): per-patient settings and time zones (DataConfigDao 013, DataTimeZoneDao 011).
+-- Per-patient settings and time zones (DataConfigDao 013, DataTimeZoneDao 011).
 CREATE TABLE IF NOT EXISTS INF_CONFIG (
   PATIENT_ID VARCHAR(15) NOT NULL,
   DISP_YOUBI_GR1 TEXT(7), DISP_YOUBI_GR2 TEXT(7),
@@ -219,7 +219,7 @@ CREATE TABLE IF NOT EXISTS INF_TIMEZONE (
   CONSTRAINT PK_INF_TIMEZONE PRIMARY KEY (PATIENT_ID)
 );
 
--- issue 4: readings (DataHinkaiDao 014). The column order is DATA_HINKAI_LOG's (013 POCTDBVersionUp 25 and 26),
+-- Readings (DataHinkaiDao 014). The column order is DATA_HINKAI_LOG's (013 POCTDBVersionUp 25 and 26),
 -- since DataHinkaiLogDao copies rows across with INSERT ... SELECT *.
 CREATE TABLE IF NOT EXISTS DATA_HINKAI (
   PATIENT_ID TEXT(15) NOT NULL, MEAS_DAY TEXT(8) NOT NULL, MEAS_TIME TEXT(4) NOT NULL, SEQ TEXT(3), GLUCOSE INT,
@@ -231,27 +231,27 @@ CREATE TABLE IF NOT EXISTS DATA_HINKAI (
   CONSTRAINT PK_DATA_HINKAI PRIMARY KEY (PATIENT_ID, MEAS_DAY, MEAS_TIME)
 );
 
--- issue 4: cause names by meter ("0000": every meter), high/low division and cause (DataInfCauseDao 014).
+-- Cause names by meter ("0000": every meter), high/low division and cause (DataInfCauseDao 014).
 CREATE TABLE IF NOT EXISTS INF_CAUSE (
   SERIAL_NO TEXT(20) NOT NULL, HL_DIV TEXT(1) NOT NULL, CAUSE_ID TEXT(15) NOT NULL, CAUSE_NAME TEXT(50),
   CONSTRAINT PK_INF_CAUSE PRIMARY KEY (SERIAL_NO, HL_DIV, CAUSE_ID)
 );
 
--- issue 4: staff (DataMeasUserDao 014, DataInfMeasUserDao 008/011; layout of 002 DBVersionUp.7 MakeInfMeasUser).
+-- Staff (DataMeasUserDao 014, DataInfMeasUserDao 008/011; layout of 002 DBVersionUp.7 MakeInfMeasUser).
 CREATE TABLE IF NOT EXISTS INF_MEAS_USER (
   USER_ID TEXT(15) NOT NULL, USER_KANANAME TEXT(100), USER_NAME TEXT(100), USER_TYPE TEXT(1),
   LAST_ACCESS_DATETIME TEXT(14), USE_START_DATE TEXT(8), USE_END_DATE TEXT(8), UPDATE_DATE TEXT(8),
   CONSTRAINT PrimaryKey PRIMARY KEY (USER_ID)
 );
 
--- issue 4: the display mode per terminal (DataInfDisplayModeDao 013; 002 DataInfDisplayModeDao.CreateTable + DBVersionUp.3/6).
+-- The display mode per terminal (DataInfDisplayModeDao 013; 002 DataInfDisplayModeDao.CreateTable + DBVersionUp.3/6).
 CREATE TABLE IF NOT EXISTS INF_DISPLAY_MODE (
   TERM_ID TEXT(30) NOT NULL, TABLET_EDITION TEXT(1), EVERY_MAXIMIZED TEXT(1), TITLE_BAR TEXT(1),
   POSITION_SAVE_FLG TEXT(1), SIZE_VARIABLE_FLG TEXT(1), MINIMIZE_START_FLG TEXT(1), FOREGROUND_FLG TEXT(1),
   CONSTRAINT PrimaryKey PRIMARY KEY (TERM_ID)
 );
 
--- issue 4: orders, readings held for an order, order history (DataOrderDao, DataOrderUnRegistDao, DataOrderRirekiDao;
+-- Orders, readings held for an order, order history (DataOrderDao, DataOrderUnRegistDao, DataOrderRirekiDao;
 -- 013 POCTDBVersionUp 17, 19, 25 and the keys of 26).
 CREATE TABLE IF NOT EXISTS DATA_ORDER (
   ORDER_NO TEXT(15) NOT NULL, ORDER_DATE TEXT(8) NOT NULL, PATIENT_ID TEXT(15), ORDER_STATUS TEXT(1), ORDER_TZ TEXT(1),
@@ -274,7 +274,7 @@ CREATE TABLE IF NOT EXISTS DATA_ORDER_RIREKI (
   CONSTRAINT PK_DATA_ORDER_RIREKI PRIMARY KEY (ORDER_NO, ORDER_DATE, INDEX_NO)
 );
 
--- issue 4: wards and the ward codes they take (DataHinkaiDao.LoadByKey's ward filter; 013 POCTDBVersionUp).
+-- Wards and the ward codes they take (DataHinkaiDao.LoadByKey's ward filter; 013 POCTDBVersionUp).
 CREATE TABLE IF NOT EXISTS INF_POCT_BYOTO (
   BYOTO_ID VARCHAR(3) NOT NULL, BYOTO_NAME VARCHAR(30), KEY_WORD1 VARCHAR(30), KEY_WORD2 VARCHAR(30), KEY_WORD3 VARCHAR(30),
   CONSTRAINT PK_INF_POCT_BYOTO PRIMARY KEY (BYOTO_ID)

@@ -1,7 +1,7 @@
 Imports Xunit
 Imports Enterprise.Tests.Common
 
-''' <summary>The shared DAOs (issue 4) on the schema's database, through DBCommon and the data stand-in.</summary>
+''' <summary>The shared DAOs on the schema's database, through DBCommon and the data stand-in.</summary>
 Public Class CommonDaoTests
 
     Private Function Connected() As DBCommon
