@@ -752,8 +752,7 @@ Partial Public Class MainForm
 
             '遷移元がHID通信中
             Me.Enabled = False
-            ' This is a literal state number, unlike the named constant used in TaskProc0206.
-            intMainStat = 6
+            intMainStat = MStatWaitErrL
 
         End If
 
