@@ -355,7 +355,7 @@ Partial Public Class MainForm
         intMainStat = MStatIdle
 
         ' This resets the countdown used by the periodic device scan and sync start.
-        intTimer = 100
+        intTimer = TimeOutCnt
         MainForm.TaskStateLogging.Reset()
 
 
@@ -604,7 +604,7 @@ Partial Public Class MainForm
 
         ' The countdown restarts even when the scan threw, because the exception is caught
         ' above.
-        intTimer = 100
+        intTimer = TimeOutCnt
 
         SyncLock objLock
 
