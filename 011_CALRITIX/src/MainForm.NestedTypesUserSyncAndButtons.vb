@@ -155,8 +155,8 @@ Partial Public Class MainForm
             Else
                 intRecCnt = dtbData.Rows.Count
                 '１００件を超える場合件数を１００件とする
-                If intRecCnt > 100 Then
-                    intRecCnt = 100
+                If intRecCnt > MAX_SYNC_INFO Then
+                    intRecCnt = MAX_SYNC_INFO
                 End If
 
                 'WORK格納SQL文の雛形作成

@@ -366,7 +366,7 @@ Partial Public Class MainForm
 
             'Obtain information of synchronized targets - all data
             strSQL = "" & _
-                     "SELECT TOP " & 100 & " " & _
+                     "SELECT TOP " & MAX_SYNC_INFO & " " & _
                      "X.PATIENT_ID AS PATIENT_ID, " & _
                      "X.NAME_KANA as NAME_KANA, " & _
                      "Z.NORMAL_MIN1 as NORMAL_MIN, " & _
@@ -401,8 +401,8 @@ Partial Public Class MainForm
             'If number of patients exceeded 100, process up to 100 patients
             intCurrectCnt = dtInfPat.Rows.Count
             ' This cap matches the TOP 100 in the select, and both must change together.
-            If intCurrectCnt > 100 Then
-                intCurrectCnt = 100
+            If intCurrectCnt > MAX_SYNC_INFO Then
+                intCurrectCnt = MAX_SYNC_INFO
             End If
 
             'Insert record

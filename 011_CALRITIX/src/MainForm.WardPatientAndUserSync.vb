@@ -60,7 +60,7 @@ Partial Public Class MainForm
 
                 ' TOP 100 together with ORDER BY LAST_ACCESS_DATETIME DESC keeps the 100 patients
                 ' accessed most recently in the ward.
-                strSQLSelect = "SELECT TOP " & 100
+                strSQLSelect = "SELECT TOP " & MAX_SYNC_INFO
                 strSQLSelect = strSQLSelect & " X.PATIENT_ID AS PATIENT_ID, "                    ' Patient ID
                 strSQLSelect = strSQLSelect & " X.NAME_KANA as NAME_KANA, "                    ' Kana Name
                 strSQLSelect = strSQLSelect & " Z.NORMAL_MIN1 as NORMAL_MIN, "                    ' Normal Limits 1 lower limit
@@ -122,8 +122,8 @@ Partial Public Class MainForm
                     intRecordCount = tblINF_PATIENT.Rows.Count
                     ' The query already returns at most 100 rows. This cap keeps the insert loop
                     ' at 100 even if the TOP clause changes.
-                    If intRecordCount > 100 Then
-                        intRecordCount = 100
+                    If intRecordCount > MAX_SYNC_INFO Then
+                        intRecordCount = MAX_SYNC_INFO
                     End If
 
 
@@ -545,8 +545,8 @@ Partial Public Class MainForm
                 intRecordCount = tblINF_MEAS_USER1.Rows.Count
                 ' At most 100 users are written. Any rows beyond the first 100 of the merged table
                 ' are dropped.
-                If intRecordCount > 100 Then
-                    intRecordCount = 100
+                If intRecordCount > MAX_SYNC_INFO Then
+                    intRecordCount = MAX_SYNC_INFO
                 End If
 
                 ' Preparation of SQL Insert 1 First SQL string (to quote)
