@@ -471,7 +471,7 @@ Partial Public Class MainForm
                     'Limit values
                     intVal = CInt(Val(dtInfPat.Rows(intRecNo - 1).Item("NORMAL_MIN").ToString))
                     'Replace (if out of range) with initial value
-                    If intVal < 10 Or MAX_LOW_VALUE < intVal Then
+                    If intVal < MIN_LOW_VALUE Or MAX_LOW_VALUE < intVal Then
                         intVal = Def_LOW_VALUE
                     End If
                     ' The limits are written unquoted as numbers, while every other value is

@@ -175,7 +175,7 @@ Partial Public Class MainForm
                             ' mg" gives 95.5, and CInt rounds it to 96. Text with no leading
                             ' number gives 0, which is below 10, so the default 70 is used.
                             lngWork = CInt(Val(Convert.ToString(tblINF_PATIENT.Rows(i - 1).Item("NORMAL_MIN"), Globalization.CultureInfo.InvariantCulture)))
-                            If (lngWork < 10 Or MAX_LOW_VALUE < lngWork) Then
+                            If (lngWork < MIN_LOW_VALUE Or MAX_LOW_VALUE < lngWork) Then
                                 lngWork = Def_LOW_VALUE
                             End If
                             ' The limits are inserted as bare numbers with no quotes, unlike the
