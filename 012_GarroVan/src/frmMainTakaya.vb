@@ -1177,10 +1177,10 @@ Public Class frmMainTakaya
 
             ' Byte 2 is the status character. 48 ('0') is the OK reply and 49 ('1') the NG reply,
             ' as the 0/1 notes below say. A complete NG frame ends in CR (13).
-            If mReceiveData(2) = 49 Then
+            If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK Then
                 '0:OK
                 '1:NG
-                If mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                If mReceiveData(mReceiveDataIndex - 1) = CR Then
                     ' Consecutive NG frames are counted across steps, and any reply whose byte 2
                     ' is not '1' resets the count. The third NG frame in a row ends the exchange
                     ' through ERROR_STEP.
@@ -1205,7 +1205,7 @@ Public Class frmMainTakaya
                         '////////////////////////////////////////////////////////////////////////////////////
                         '判断(OK)
                         '////////////////////////////////////////////////////////////////////////////////////
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             ' A 17-byte reply counts as complete for the inventory poll, whether
                             ' it is OK or NAK. Shorter replies keep accumulating.
                             If mReceiveDataIndex >= 17 Then
@@ -1229,7 +1229,7 @@ Public Class frmMainTakaya
                         '////////////////////////////////////////////////////////////////////////////////////
                         '判断(OK)
                         '////////////////////////////////////////////////////////////////////////////////////
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             If mReceiveDataIndex >= 8 Then
                                 ' An OK LED reply pops the next queued mode. The queues built at
                                 ' CONTINUOUS_INVENTRY_RET and READMACHI chain the LED changes
@@ -1246,7 +1246,7 @@ Public Class frmMainTakaya
                             '////////////////////////////////////////////////////////////////////////////////////
                             '判断(NAK)
                             '////////////////////////////////////////////////////////////////////////////////////
-                        ElseIf mReceiveData(2) = 49 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK Then
                             If mReceiveDataIndex >= 17 Then
                                 ' An NG reply resends the same LED command.
                                 NextSendCommandMode = mReceiveMode
@@ -1330,7 +1330,7 @@ Public Class frmMainTakaya
                     '1:NACK
                     '==================================================================================
                     If mReceiveDataIndex > 0 Then
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             If mReceiveDataIndex >= 7 Then
                                 ' Buzzer kind 0 is sent when command mode is confirmed, if the ini
                                 ' setting enables it. It goes out before the RESET_TO_READY
@@ -1343,7 +1343,7 @@ Public Class frmMainTakaya
                                 ' pass-code step. It is zeroed here and on each OK reply.
                                 mLoopBuffer = 0
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             ' An NG frame ending in CR resends command mode. Only the shared
                             ' counter of three consecutive NG frames stops this loop.
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.COMMAND_MODE
@@ -1353,7 +1353,7 @@ Public Class frmMainTakaya
                 Case ComFunc.SERIAL_RECEIVE_MODE.RESET_TO_READY
                     If mReceiveDataIndex > 0 Then
                         If mReceiveDataIndex >= 8 Then
-                            If mReceiveData(2) = 48 Then
+                            If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.PRESENT_SECTOR_PASSWORD
                                 mLoopBuffer = 0
                             Else
@@ -1372,8 +1372,8 @@ Public Class frmMainTakaya
                 Case ComFunc.SERIAL_RECEIVE_MODE.PRESENT_SECTOR_PASSWORD
                     If mReceiveDataIndex > 0 Then
                         ' An OK pass-code reply is complete at 11 bytes.
-                        If mReceiveDataIndex >= 11 AndAlso mReceiveData(2) = 48 Then
-                            If mReceiveData(2) = 48 Then
+                        If mReceiveDataIndex >= 11 AndAlso mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
+                            If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                                 'パスワード認証完了
                                 '0で確定
 
@@ -1393,7 +1393,7 @@ Public Class frmMainTakaya
                         ' An NG reply is acted on from 8 bytes, without waiting for 11. Each
                         ' attempt is logged against the limit of 3.
                         If mReceiveDataIndex >= 8 Then
-                            If mReceiveData(2) <> 48 Then
+                            If mReceiveData(RECV_DATA_ACK_NAK_INDEX) <> RETURN_ACK Then
                                 mLoopBuffer += 1
                                 Me.Invoke(mSetTxtLogDelegate, "****************************************")
                                 Me.Invoke(mSetTxtLogDelegate, "* Unable to authorize pass code.(" & mLoopBuffer & "/3)")
@@ -1415,7 +1415,7 @@ Public Class frmMainTakaya
                         '0:EXT
                         '1:NACK
                         '==================================================================================
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             ' The header read asks for 20 blocks of 4 bytes, so 80 data bytes are
                             ' copied from reply offset 6. The threshold of 91 is those 80 bytes
                             ' plus 11 bytes of framing.
@@ -1430,7 +1430,7 @@ Public Class frmMainTakaya
                                 ' call.
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.HEADER_CALC
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             ' An NG frame ending in CR repeats the read. As in the other read
                             ' steps, only the shared NG counter stops the repetition.
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.HEADER_READ
@@ -1446,7 +1446,7 @@ Public Class frmMainTakaya
                         '0:EXT
                         '1:NACK
                         '==================================================================================
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             ' A 32-block read carries 32 x 4 = 128 data bytes. The threshold of
                             ' 139 is 128 plus the same 11 framing bytes as the header reply.
                             If mReceiveDataIndex >= 139 Then
@@ -1476,7 +1476,7 @@ Public Class frmMainTakaya
                                     End If
                                 End If
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.GET_NEW_DATA
                         End If
                     End If
@@ -1489,7 +1489,7 @@ Public Class frmMainTakaya
                         '0:EXT
                         '1:NACK
                         '==================================================================================
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             If mReceiveDataIndex >= 139 Then
                                 mDeviceMemory.SetRecvData(mReceiveData, 6, 128, mDeviceMemory.NowMemoryMapIndex * 128)
                                 mDeviceMemory.ReadMemoryMapFlg(mDeviceMemory.NowMemoryMapIndex) = 0
@@ -1600,7 +1600,7 @@ Public Class frmMainTakaya
                                     NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.GET_MEAS_DATA
                                 End If
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.GET_MEAS_DATA
                         End If
                     End If
@@ -1612,7 +1612,7 @@ Public Class frmMainTakaya
                         '1:NACK
                         '==================================================================================
 
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             If mReceiveDataIndex >= 15 Then
                                 ' TimeSetInfo values 2 and 1 are handled before the clock check.
                                 ' Only other values go on to compare the latest record time with
@@ -1711,7 +1711,7 @@ Public Class frmMainTakaya
                                     End Using
                                 End If
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.MEAS_DATA_CALC
                         End If
                     End If
@@ -1723,7 +1723,7 @@ Public Class frmMainTakaya
                         '0:EXT
                         '1:NACK
                         '==================================================================================
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             If mReceiveDataIndex >= 11 Then
 
                                 Me.Invoke(mUpdateChkStatusDelegate, ComFunc.STATUS_KOUMOKU.RF_HOST_ONLY, True)
@@ -1732,7 +1732,7 @@ Public Class frmMainTakaya
                                 ' update.
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_CHECK_SUM_GMN_HYOJI_SHIJI
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_RF_CONTROL_HOSTSIDE_ONLY_GMN_HYOJI_SHIJI
                         End If
                     End If
@@ -1744,7 +1744,7 @@ Public Class frmMainTakaya
                         '0:EXT
                         '1:NACK
                         '==================================================================================
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             If mReceiveDataIndex >= 11 Then
 
                                 Me.Invoke(mUpdateChkStatusDelegate, ComFunc.STATUS_KOUMOKU.RF_HOST_ONLY, True)
@@ -1753,7 +1753,7 @@ Public Class frmMainTakaya
                                 ' host-side update.
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_CHECK_SUM_START_SHIJI
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_RF_CONTROL_HOSTSIDE_ONLY_START_SHIJI
                         End If
                     End If
@@ -1765,12 +1765,12 @@ Public Class frmMainTakaya
                         '0:EXT
                         '1:NACK
                         '==================================================================================
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             If mReceiveDataIndex >= 11 Then
                                 Me.Invoke(mUpdateChkStatusDelegate, ComFunc.STATUS_KOUMOKU.CHECK_SUM01, True)
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_TIME_SET_INFO
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_CHECK_SUM_GMN_HYOJI_SHIJI
                         End If
                     End If
@@ -1782,12 +1782,12 @@ Public Class frmMainTakaya
                         '0:EXT
                         '1:NACK
                         '==================================================================================
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             If mReceiveDataIndex >= 11 Then
                                 Me.Invoke(mUpdateChkStatusDelegate, ComFunc.STATUS_KOUMOKU.CHECK_SUM02, True)
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_DATETIME01
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_CHECK_SUM_START_SHIJI
                         End If
                     End If
@@ -1805,12 +1805,12 @@ Public Class frmMainTakaya
                         '0:EXT
                         '1:NACK
                         '==================================================================================
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             If mReceiveDataIndex >= 11 Then
 
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_DATETIME02
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_DATETIME01
                         End If
                     End If
@@ -1821,12 +1821,12 @@ Public Class frmMainTakaya
                         '0:EXT
                         '1:NACK
                         '==================================================================================
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             If mReceiveDataIndex >= 11 Then
                                 Me.Invoke(mUpdateChkStatusDelegate, ComFunc.STATUS_KOUMOKU.TIME_SET02, True)
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_DATETIME03
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_DATETIME02
                         End If
                     End If
@@ -1837,12 +1837,12 @@ Public Class frmMainTakaya
                         '0:EXT
                         '1:NACK
                         '==================================================================================
-                        If mReceiveData(2) = 48 Then
+                        If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             If mReceiveDataIndex >= 11 Then
                                 Me.Invoke(mUpdateChkStatusDelegate, ComFunc.STATUS_KOUMOKU.TIME_SET_INFO02, True)
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_RF_CONTROL_HOSTSIDE_EEPROM
                             End If
-                        ElseIf mReceiveData(2) = 49 AndAlso mReceiveData(mReceiveDataIndex - 1) = 13 Then
+                        ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK AndAlso mReceiveData(mReceiveDataIndex - 1) = CR Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.UPDATE_DATETIME03
                         End If
                     End If
