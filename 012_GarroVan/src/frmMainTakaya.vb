@@ -1208,7 +1208,7 @@ Public Class frmMainTakaya
                         If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                             ' A 17-byte reply counts as complete for the inventory poll, whether
                             ' it is OK or NAK. Shorter replies keep accumulating.
-                            If mReceiveDataIndex >= 17 Then
+                            If mReceiveDataIndex >= RESET_WAIT_SEND_RETURN_DTLENGTH Then
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.WAIT_RESET_RECV_ACK
                                 mReceiveDataIndex = 0
                             End If
@@ -1216,7 +1216,7 @@ Public Class frmMainTakaya
                             '判断(NAK)
                             '////////////////////////////////////////////////////////////////////////////////////
                         Else
-                            If mReceiveDataIndex >= 17 Then
+                            If mReceiveDataIndex >= RESET_WAIT_SEND_RETURN_DTLENGTH Then
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.WAIT_RESET_RECV_NAK
                                 mReceiveDataIndex = 0
                             End If
@@ -1230,7 +1230,7 @@ Public Class frmMainTakaya
                         '判断(OK)
                         '////////////////////////////////////////////////////////////////////////////////////
                         If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
-                            If mReceiveDataIndex >= 8 Then
+                            If mReceiveDataIndex >= LED_RETURN_DTLENGTH_ACK Then
                                 ' An OK LED reply pops the next queued mode. The queues built at
                                 ' CONTINUOUS_INVENTRY_RET and READMACHI chain the LED changes
                                 ' ahead of the following step. If the queue is empty or unset, the
@@ -1247,7 +1247,7 @@ Public Class frmMainTakaya
                             '判断(NAK)
                             '////////////////////////////////////////////////////////////////////////////////////
                         ElseIf mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_NAK Then
-                            If mReceiveDataIndex >= 17 Then
+                            If mReceiveDataIndex >= LED_RETURN_DTLENGTH_NAK Then
                                 ' An NG reply resends the same LED command.
                                 NextSendCommandMode = mReceiveMode
                                 mReceiveDataIndex = 0
@@ -1259,7 +1259,7 @@ Public Class frmMainTakaya
                 ' checking for OK or NG.
                 Case ComFunc.SERIAL_RECEIVE_MODE.READER_PORT_INIT1
                     If mReceiveDataIndex > 0 Then
-                        If mReceiveDataIndex >= 8 Then
+                        If mReceiveDataIndex >= READER_PORT_INIT_RETURN_DTLENGTH Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.READER_PORT_INIT2
                             mReceiveDataIndex = 0
                         End If
@@ -1268,7 +1268,7 @@ Public Class frmMainTakaya
                     Exit Sub
                 Case ComFunc.SERIAL_RECEIVE_MODE.READER_PORT_INIT2
                     If mReceiveDataIndex > 0 Then
-                        If mReceiveDataIndex >= 8 Then
+                        If mReceiveDataIndex >= READER_PORT_INIT_RETURN_DTLENGTH Then
                             NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.READER_PORT_INIT3
                             mReceiveDataIndex = 0
                         End If
@@ -1277,7 +1277,7 @@ Public Class frmMainTakaya
                     Exit Sub
                 Case ComFunc.SERIAL_RECEIVE_MODE.READER_PORT_INIT3
                     If mReceiveDataIndex > 0 Then
-                        If mReceiveDataIndex >= 8 Then
+                        If mReceiveDataIndex >= READER_PORT_INIT_RETURN_DTLENGTH Then
                             'タカヤリーダー書き込み領域を書き換えても、タカヤリーダーは再起動しないため、タカヤ用紙の再起動向けメソッドを挟む。
                             Me.SetBaseCmd_Restart()
                             '後処理をコントロールすることでLED機能を実現する
@@ -1290,7 +1290,7 @@ Public Class frmMainTakaya
                 Case ComFunc.SERIAL_RECEIVE_MODE.CONTINUOUS_INVENTRY_RET
                     If mReceiveDataIndex > 0 Then
                         ' A reply of 7 bytes completes this step.
-                        If mReceiveDataIndex >= 7 Then
+                        If mReceiveDataIndex >= CONTINUOUS_INVENTRY_COMMAND_RETURN_DTLENGTH Then
                             ' After the continuous-inventory reply the chain runs in this order:
                             ' red LED off, blue LED on, then READMACHI. READMACHI sends nothing
                             ' and waits for the device.
@@ -1307,7 +1307,7 @@ Public Class frmMainTakaya
                     If mReceiveDataIndex > 0 Then
                         ' READMACHI has no command and its timeout is off. The first 15 bytes
                         ' received are taken as the device's arrival.
-                        If mReceiveDataIndex >= 15 Then
+                        If mReceiveDataIndex >= CONTINUOUS_INVENTRY_TAGDTLENGTH Then
                             '↑ははたして常に15文字のテキストが返るであろうか？？？？
                             '当該状態におけるBuzzorのSTOPも併せて
                             'READMACHIは継続吸い上げに切り替える必要がある。
@@ -1331,7 +1331,7 @@ Public Class frmMainTakaya
                     '==================================================================================
                     If mReceiveDataIndex > 0 Then
                         If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
-                            If mReceiveDataIndex >= 7 Then
+                            If mReceiveDataIndex >= COMMAND_MODE_RETURN_DTLENGTH Then
                                 ' Buzzer kind 0 is sent when command mode is confirmed, if the ini
                                 ' setting enables it. It goes out before the RESET_TO_READY
                                 ' command.
@@ -1352,7 +1352,7 @@ Public Class frmMainTakaya
                     Exit Sub
                 Case ComFunc.SERIAL_RECEIVE_MODE.RESET_TO_READY
                     If mReceiveDataIndex > 0 Then
-                        If mReceiveDataIndex >= 8 Then
+                        If mReceiveDataIndex >= RESET_TO_READY_RETURN_DTLENGTH Then
                             If mReceiveData(RECV_DATA_ACK_NAK_INDEX) = RETURN_ACK Then
                                 NextSendCommandMode = ComFunc.SERIAL_RECEIVE_MODE.PRESENT_SECTOR_PASSWORD
                                 mLoopBuffer = 0
@@ -1392,7 +1392,7 @@ Public Class frmMainTakaya
                         End If
                         ' An NG reply is acted on from 8 bytes, without waiting for 11. Each
                         ' attempt is logged against the limit of 3.
-                        If mReceiveDataIndex >= 8 Then
+                        If mReceiveDataIndex >= CMD_PRESENT_SECTOR_PASSWORD_NAK_LENGTH Then
                             If mReceiveData(RECV_DATA_ACK_NAK_INDEX) <> RETURN_ACK Then
                                 mLoopBuffer += 1
                                 Me.Invoke(mSetTxtLogDelegate, "****************************************")
