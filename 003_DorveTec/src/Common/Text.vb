@@ -178,8 +178,8 @@ Namespace Common
     ''' <remarks>TimeSpan型というデータ型もあるので使ってもよい</remarks>
     Public Shared Function GetTimeInterval(ByVal startTime As String, ByVal endTime As String) As Integer
 
-      Dim st As DateTime = If(startTime = "2400", getConvertDateTime(CObj("0000")).AddDays(1), getConvertDateTime(CObj(startTime)))
-      Dim en As DateTime = If(endTime = "2400", getConvertDateTime(CObj("0000")).AddDays(1), getConvertDateTime(CObj(endTime)))
+      Dim st As DateTime = If(startTime = "2400", getConvertDateTime("0000").AddDays(1), getConvertDateTime(startTime))
+      Dim en As DateTime = If(endTime = "2400", getConvertDateTime("0000").AddDays(1), getConvertDateTime(endTime))
 
       'スタート時刻より前の時刻の場合は１日追加する
       If en < st Then
