@@ -117,7 +117,7 @@ Public Class FormSubDataHinkaiLog
                 If SetList(i).HostSendFlg = "" Then
                     ' ホストへ未送信（スラッシュ）
                     dgv(colHostSendFlg.Name, i).Value = GetHostSendFlgShortName(Structures.KarteSendDiv.UnTarget)
-                    dgv(colHostSendFlgValue.Name, i).Value = CObj(Structures.KarteSendDiv.UnTarget)
+                    dgv(colHostSendFlgValue.Name, i).Value = Structures.KarteSendDiv.UnTarget
                 Else
                     ' A non-empty flag that is not numeric fails this conversion. The Catch below
                     ' then stops the loop, and the remaining pre-sized rows stay blank.
