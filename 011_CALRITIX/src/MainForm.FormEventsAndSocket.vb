@@ -115,7 +115,7 @@ Partial Public Class MainForm
             'Initializes the socket to accept new process activating request
             InitSocket()
             'Initializes the class which controls the I/F to USB
-            HIDCommCntr = New ClassHIDForBG(MeterVID, MeterPID, 10, Me)
+            HIDCommCntr = New ClassHIDForBG(MeterVID, MeterPID, intMaxGBHID, Me)
             'Register the device notification
             HIDCommCntr.hid_register_notification(Me.Handle)
 
@@ -167,7 +167,7 @@ Partial Public Class MainForm
             HIDCommCntr.ThreadAbortAll()
 
             'Close all HID (Human Interface Device)
-            For i = 1 To 10
+            For i = 1 To intMaxGBHID
                 HIDCommCntr.hid_close(i)
             Next i
             HIDCommCntr = Nothing
@@ -421,7 +421,7 @@ Partial Public Class MainForm
                     USBOnComm(hDevNotify)
 
                     i = i + 1
-                Loop Until i > 10
+                Loop Until i > intMaxGBHID
             Else
                 'device removal
                 If m.WParam.ToInt32() = DBT_DEVICEREMOVECOMPLETE Then
