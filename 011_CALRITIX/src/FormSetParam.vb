@@ -480,7 +480,7 @@ Public Class FormSetParam
         blString2Byte(strSend, 1, Len(strSend), bSendData, 1)
         intWaitCnt = 0
         objMainForm.HIDCommCntr.hid_puts(intJobHIDNo, bSendData, 64)
-        objMainForm.MainMode.ReqHID(intJobHIDNo, 1)
+        objMainForm.MainMode.ReqHID(intJobHIDNo, MainModeControl.iHIDReqSett)
         objMainForm.HIDCommCntr.hid_recv_thread_entry(intJobHIDNo)
     End Sub
 

@@ -51,7 +51,7 @@ Public Class MSSubFormTemplate
         ' Assigned before the receive thread starts so replies reach dlgProc; an earlier reply
         ' goes to the previous callback.
         ReceiveProc = dlgProc
-        MainMode.ReqHID(intHIDNo, 1)
+        MainMode.ReqHID(intHIDNo, MainModeControl.iHIDReqSett)
 
         HIDCommCntr.hid_recv_thread_entry(intHIDNo)
     End Sub

@@ -549,7 +549,7 @@ Partial Public Class MainForm
 
         sMainTask(iTblNo).EventOffComm()
 
-        MainMode.ReqHID(iTblNo, 0)
+        MainMode.ReqHID(iTblNo, MainModeControl.iHIDReqNone)
     End Sub
 
     Private Sub TaskProc0105(ByVal intEventNo As Integer, ByVal iTblNo As Integer) '5
@@ -785,7 +785,7 @@ Partial Public Class MainForm
         ' the channel.
         intRecvHIDState = MainMode.intRecvHID(iTblNo)
 
-        If intRecvHIDState = 1 Then
+        If intRecvHIDState = MainModeControl.iHIDReqSett Then
             sFormSetCtrl.blEventOnShutComm(iTblNo)
         End If
 
@@ -801,7 +801,7 @@ Partial Public Class MainForm
         ' is cleared.
         intRecvHIDState = MainMode.intRecvHID(iTblNo)
 
-        If intRecvHIDState = 1 Then
+        If intRecvHIDState = MainModeControl.iHIDReqSett Then
             sFormSetCtrl.blEventOnRecv(bHIDRecvData(iTblNo), blHIDRecvResult(iTblNo), iTblNo)
         Else
 
@@ -891,7 +891,7 @@ Partial Public Class MainForm
 
         intRecvHIDState = MainMode.intRecvHID(iTblNo)
 
-        If intRecvHIDState = 1 Then
+        If intRecvHIDState = MainModeControl.iHIDReqSett Then
             sFormGetErrLog.blEventOnShutComm(iTblNo)
         End If
 
@@ -904,7 +904,7 @@ Partial Public Class MainForm
 
         intRecvHIDState = MainMode.intRecvHID(iTblNo)
 
-        If intRecvHIDState = 1 Then
+        If intRecvHIDState = MainModeControl.iHIDReqSett Then
 
             sFormGetErrLog.blEventOnRecv(bHIDRecvData(iTblNo), blHIDRecvResult(iTblNo), iTblNo)
 
