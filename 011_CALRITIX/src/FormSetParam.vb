@@ -474,12 +474,12 @@ Public Class FormSetParam
     ''' コマンド送信（65バイト、先頭0、1バイト目から文字列）と受信待ち開始
     ''' </summary>
     Private Sub SendHID(ByVal strSend As String)
-        Dim bSendData(64) As Byte
+        Dim bSendData(ClassHIDForBG.MY_REPORT_LENGTH) As Byte
 
         FillByte(bSendData, 0)
         blString2Byte(strSend, 1, Len(strSend), bSendData, 1)
         intWaitCnt = 0
-        objMainForm.HIDCommCntr.hid_puts(intJobHIDNo, bSendData, 64)
+        objMainForm.HIDCommCntr.hid_puts(intJobHIDNo, bSendData, ClassHIDForBG.MY_REPORT_LENGTH)
         objMainForm.MainMode.ReqHID(intJobHIDNo, MainModeControl.iHIDReqSett)
         objMainForm.HIDCommCntr.hid_recv_thread_entry(intJobHIDNo)
     End Sub

@@ -42,11 +42,11 @@ Public Class MSSubFormTemplate
     Friend Sub SendHID(ByVal strSend As String, ByVal dlgProc As ReceiveHID)
         ' Elements 0 to 64 make 65 bytes; index 0 stays zero and the command text starts at index
         ' 1.
-        Dim bSendData(64) As Byte
+        Dim bSendData(ClassHIDForBG.MY_REPORT_LENGTH) As Byte
 
         FillByte(bSendData, 0)
         blString2Byte(strSend, 1, Len(strSend), bSendData, 1)
-        HIDCommCntr.hid_puts(intHIDNo, bSendData, 64)
+        HIDCommCntr.hid_puts(intHIDNo, bSendData, ClassHIDForBG.MY_REPORT_LENGTH)
 
         ' Assigned before the receive thread starts so replies reach dlgProc; an earlier reply
         ' goes to the previous callback.
