@@ -6,7 +6,7 @@
 -- the code skips the line break right after the START marker). ApplyDBVersionUp runs the block of the
 -- version DBVersion holds, splitting it at each SQL Split comment into statements that run in one
 -- transaction, reads DBVersion again and goes on with the block of the new version until no block matches.
--- Each block is the T-SQL form of the Access branch's step (DBVersionUp.2.vb VersionUp) from that version
+-- Each block is the T-SQL form of the Access branch's step (DBVersionUp.VersionUpSequence.vb VersionUp) from that version
 -- to the next: its statements, then DBVersion set to the next version and the DBVersionUpLog row
 -- VersionUp writes (SetDBVersionUpLog: now, the version, "DBVersionUp is completed.", this machine).
 -- Jet TEXT(n) is nvarchar(n), LONG int, DOUBLE float; ADD COLUMN is ADD; a key named PrimaryKey is named
@@ -15,7 +15,7 @@
 -- column without checking does the same here.
 
 /* Ver.0.0.0 START */
--- 0.0.0 -> 0.0.1: 0.0.0 has no schema step (DBVersionUp.2.vb VersionUp): it only moves on to 0.0.1
+-- 0.0.0 -> 0.0.1: 0.0.0 has no schema step (DBVersionUp.VersionUpSequence.vb VersionUp): it only moves on to 0.0.1
 UPDATE DBVersion SET DBMajorNo = '0', DBMinorNo = '0', DBRevisionNo = '1'
 /*SQL Split*/
 INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
@@ -23,7 +23,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.0 END */
 
 /* Ver.0.0.1 START */
--- 0.0.1 -> 0.0.2: VersionUp0_0_2 (DBVersionUp.3.vb)
+-- 0.0.1 -> 0.0.2: VersionUp0_0_2 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 ALTER TABLE INF_CONDITION ADD SERCH_NYUGAI1 nvarchar(1)
 /*SQL Split*/
 ALTER TABLE INF_PATIENT ADD LAST_MEAS_DATE nvarchar(8)
@@ -35,7 +35,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.1 END */
 
 /* Ver.0.0.2 START */
--- 0.0.2 -> 0.0.3: VersionUp0_0_3 (DBVersionUp.3.vb)
+-- 0.0.2 -> 0.0.3: VersionUp0_0_3 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 ALTER TABLE INF_MASTER ADD DAILY_GRAPH_UPDOWN_COLOR nvarchar(1)
 /*SQL Split*/
 ALTER TABLE INF_MASTER ADD DAILY_GRAPH_UP_DEFF nvarchar(3)
@@ -49,7 +49,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.2 END */
 
 /* Ver.0.0.3 START */
--- 0.0.3 -> 0.0.4: VersionUp0_0_4 (DBVersionUp.3.vb)
+-- 0.0.3 -> 0.0.4: VersionUp0_0_4 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 IF COL_LENGTH('INF_MASTER', 'TZTYPE_DEFAULT') IS NULL
     ALTER TABLE INF_MASTER ADD TZTYPE_DEFAULT nvarchar(1)
 /*SQL Split*/
@@ -60,7 +60,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.3 END */
 
 /* Ver.0.0.4 START */
--- 0.0.4 -> 0.0.5: VersionUp0_0_5 (DBVersionUp.3.vb)
+-- 0.0.4 -> 0.0.5: VersionUp0_0_5 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 ALTER TABLE INF_MASTER ADD DAILYGRAPH_START_TIME_DEFAULT nvarchar(4)
 /*SQL Split*/
 ALTER TABLE INF_CONFIG ADD DAILYGRAPH_START_TIME nvarchar(4)
@@ -72,7 +72,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.4 END */
 
 /* Ver.0.0.5 START */
--- 0.0.5 -> 0.0.6: VersionUp0_0_6 (DBVersionUp.3.vb)
+-- 0.0.5 -> 0.0.6: VersionUp0_0_6 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 ALTER TABLE INF_MASTER ADD DIPS_DATA_ADRR nvarchar(1)
 /*SQL Split*/
 UPDATE DBVersion SET DBMajorNo = '0', DBMinorNo = '0', DBRevisionNo = '6'
@@ -82,7 +82,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.5 END */
 
 /* Ver.0.0.6 START */
--- 0.0.6 -> 0.0.7: VersionUp0_0_7 (DBVersionUp.3.vb)
+-- 0.0.6 -> 0.0.7: VersionUp0_0_7 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 ALTER TABLE INF_ENVIRONMENT ADD AUTO_SOFTKEYBOAD nvarchar(1)
 /*SQL Split*/
 UPDATE DBVersion SET DBMajorNo = '0', DBMinorNo = '0', DBRevisionNo = '7'
@@ -92,7 +92,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.6 END */
 
 /* Ver.0.0.7 START */
--- 0.0.7 -> 0.0.8: VersionUp0_0_8 (DBVersionUp.3.vb; DATA_FREE_INPUT: DataFreeInputDao.CreateTable)
+-- 0.0.7 -> 0.0.8: VersionUp0_0_8 (DBVersionUp.Versions0_0_2To0_0_25.vb; DATA_FREE_INPUT: DataFreeInputDao.CreateTable)
 ALTER TABLE INF_MASTER ADD COMMENT_INPUT nvarchar(1)
 /*SQL Split*/
 ALTER TABLE INF_MASTER ADD MEMO_INPUT nvarchar(1)
@@ -113,7 +113,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.7 END */
 
 /* Ver.0.0.8 START */
--- 0.0.8 -> 0.0.9: VersionUp0_0_9 (DBVersionUp.3.vb)
+-- 0.0.8 -> 0.0.9: VersionUp0_0_9 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 ALTER TABLE INF_MASTER ADD TIMEBLOCK_STRIPE_FILL nvarchar(1)
 /*SQL Split*/
 ALTER TABLE INF_MASTER ADD GRAPH_TARGET_RENGE_FILL nvarchar(1)
@@ -127,8 +127,8 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.8 END */
 
 /* Ver.0.0.9 START */
--- 0.0.9 -> 0.0.10: VersionUp0_0_10 (DBVersionUp.3.vb; AddColumnHinkaiForPOCT and MakePoctDevice in their
--- SQLSERVER forms, DBVersionUp.7.vb; DATA_QC: DataQCDataDao.CreateTbl; DATA_ORDER: DataOrderDao.CreateTable)
+-- 0.0.9 -> 0.0.10: VersionUp0_0_10 (DBVersionUp.Versions0_0_2To0_0_25.vb; AddColumnHinkaiForPOCT and MakePoctDevice in their
+-- SQLSERVER forms, DBVersionUp.PoctTablesAndVersionRecords.vb; DATA_QC: DataQCDataDao.CreateTbl; DATA_ORDER: DataOrderDao.CreateTable)
 IF OBJECT_ID('INF_COMM_SETTING', 'U') IS NULL
 CREATE TABLE INF_COMM_SETTING (
      TERM_ID nvarchar(15)
@@ -220,7 +220,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.9 END */
 
 /* Ver.0.0.10 START */
--- 0.0.10 -> 0.0.11: VersionUp0_0_11 (DBVersionUp.3.vb; INF_GRAPH_JK_TZ: DataInfGraphJkTzDao.CreateTable)
+-- 0.0.10 -> 0.0.11: VersionUp0_0_11 (DBVersionUp.Versions0_0_2To0_0_25.vb; INF_GRAPH_JK_TZ: DataInfGraphJkTzDao.CreateTable)
 IF COL_LENGTH('INF_ENVIRONMENT', 'TREND_GRAPH_HIKAKU_STYLE') IS NULL
     ALTER TABLE INF_ENVIRONMENT ADD TREND_GRAPH_HIKAKU_STYLE nvarchar(1)
 /*SQL Split*/
@@ -245,8 +245,8 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.10 END */
 
 /* Ver.0.0.11 START */
--- 0.0.11 -> 0.0.12: VersionUp0_0_12 (DBVersionUp.3.vb; tables: MakeInfMeasUser, MakeWorkPoct*Sync,
--- MakeInfPoctSetup, MakePoctUname in DBVersionUp.7.vb, MakePoctPname, MakePoctIdRenewalInf in DBVersionUp.6.vb)
+-- 0.0.11 -> 0.0.12: VersionUp0_0_12 (DBVersionUp.Versions0_0_2To0_0_25.vb; tables: MakeInfMeasUser, MakeWorkPoct*Sync,
+-- MakeInfPoctSetup, MakePoctUname in DBVersionUp.PoctTablesAndVersionRecords.vb, MakePoctPname, MakePoctIdRenewalInf in DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF OBJECT_ID('INF_MEAS_USER', 'U') IS NULL
 CREATE TABLE INF_MEAS_USER (
      USER_ID nvarchar(15)
@@ -418,7 +418,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.11 END */
 
 /* Ver.0.0.12 START */
--- 0.0.12 -> 0.0.13: VersionUp0_0_13 (DBVersionUp.3.vb; MakeInfReportFIleName, DBVersionUp.6.vb)
+-- 0.0.12 -> 0.0.13: VersionUp0_0_13 (DBVersionUp.Versions0_0_2To0_0_25.vb; MakeInfReportFIleName, DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF OBJECT_ID('INF_REPORT_FILE_NAME', 'U') IS NULL
 CREATE TABLE INF_REPORT_FILE_NAME (
      FILE_TYPE nvarchar(1)
@@ -446,7 +446,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.12 END */
 
 /* Ver.0.0.13 START */
--- 0.0.13 -> 0.0.14: VersionUp0_0_14 (DBVersionUp.3.vb; MakeMstProtokol, DBVersionUp.6.vb)
+-- 0.0.13 -> 0.0.14: VersionUp0_0_14 (DBVersionUp.Versions0_0_2To0_0_25.vb; MakeMstProtokol, DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF OBJECT_ID('MST_PROTOCOL', 'U') IS NULL
 CREATE TABLE MST_PROTOCOL (
      PROTOCOL_ID nvarchar(15)
@@ -468,7 +468,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.13 END */
 
 /* Ver.0.0.14 START */
--- 0.0.14 -> 0.0.15: VersionUp0_0_15 (DBVersionUp.3.vb)
+-- 0.0.14 -> 0.0.15: VersionUp0_0_15 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 IF COL_LENGTH('INF_MASTER', 'OMRON_SC_SYSTEM') IS NULL
     ALTER TABLE INF_MASTER ADD OMRON_SC_SYSTEM nvarchar(1)
 /*SQL Split*/
@@ -479,7 +479,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.14 END */
 
 /* Ver.0.0.15 START */
--- 0.0.15 -> 0.0.16: VersionUp0_0_16 (DBVersionUp.3.vb; MakeInfCsv, MakePoctListUpdate in DBVersionUp.7.vb)
+-- 0.0.15 -> 0.0.16: VersionUp0_0_16 (DBVersionUp.Versions0_0_2To0_0_25.vb; MakeInfCsv, MakePoctListUpdate in DBVersionUp.PoctTablesAndVersionRecords.vb)
 IF OBJECT_ID('INF_CSV', 'U') IS NULL
 CREATE TABLE INF_CSV (
      CLINIC_NAME nvarchar(100)
@@ -524,7 +524,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.15 END */
 
 /* Ver.0.0.16 START */
--- 0.0.16 -> 0.0.17: VersionUp0_0_17 (DBVersionUp.3.vb)
+-- 0.0.16 -> 0.0.17: VersionUp0_0_17 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 IF COL_LENGTH('INF_MASTER', 'SYUKEI_VALUE_ROUND') IS NULL
     ALTER TABLE INF_MASTER ADD SYUKEI_VALUE_ROUND nvarchar(1)
 /*SQL Split*/
@@ -538,7 +538,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.16 END */
 
 /* Ver.0.0.17 START */
--- 0.0.17 -> 0.0.18: VersionUp0_0_18 (DBVersionUp.3.vb)
+-- 0.0.17 -> 0.0.18: VersionUp0_0_18 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 IF COL_LENGTH('INF_POCT_SETUP', 'IDSensorRetainEnable') IS NULL
     ALTER TABLE INF_POCT_SETUP ADD IDSensorRetainEnable nvarchar(1)
 /*SQL Split*/
@@ -552,7 +552,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.17 END */
 
 /* Ver.0.0.18 START */
--- 0.0.18 -> 0.0.19: VersionUp0_0_19 (DBVersionUp.3.vb)
+-- 0.0.18 -> 0.0.19: VersionUp0_0_19 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 IF COL_LENGTH('INF_MASTER', 'MONTHLY_AVERAGE_GRAPH') IS NULL
     ALTER TABLE INF_MASTER ADD MONTHLY_AVERAGE_GRAPH nvarchar(1)
 /*SQL Split*/
@@ -569,7 +569,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.18 END */
 
 /* Ver.0.0.19 START */
--- 0.0.19 -> 0.0.20: VersionUp0_0_20 (DBVersionUp.3.vb)
+-- 0.0.19 -> 0.0.20: VersionUp0_0_20 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 IF COL_LENGTH('INF_DISPLAY_DETAIL', 'TT_24HOUR_FORMAT') IS NULL
     ALTER TABLE INF_DISPLAY_DETAIL ADD TT_24HOUR_FORMAT nvarchar(1)
 /*SQL Split*/
@@ -586,8 +586,8 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.19 END */
 
 /* Ver.0.0.20 START */
--- 0.0.20 -> 0.0.21: the misspelt LOGBOOK_COMMET_OUTPUT fix that VersionUp (DBVersionUp.2.vb) runs between the
--- 0.0.20 and 0.0.21 steps, then VersionUp0_0_21 (DBVersionUp.3.vb; DataPatientDao)
+-- 0.0.20 -> 0.0.21: the misspelt LOGBOOK_COMMET_OUTPUT fix that VersionUp (DBVersionUp.VersionUpSequence.vb) runs between the
+-- 0.0.20 and 0.0.21 steps, then VersionUp0_0_21 (DBVersionUp.Versions0_0_2To0_0_25.vb; DataPatientDao)
 IF COL_LENGTH('INF_MASTER', 'LOGBOOK_COMMET_OUTPUT') IS NOT NULL
 BEGIN
     ALTER TABLE INF_MASTER DROP COLUMN LOGBOOK_COMMET_OUTPUT
@@ -612,7 +612,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.20 END */
 
 /* Ver.0.0.21 START */
--- 0.0.21 -> 0.0.22: VersionUp0_0_22 (DBVersionUp.3.vb)
+-- 0.0.21 -> 0.0.22: VersionUp0_0_22 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 IF COL_LENGTH('INF_DISPLAY_DETAIL', 'AD_ALL_ITEM_PRINT') IS NULL
     ALTER TABLE INF_DISPLAY_DETAIL ADD AD_ALL_ITEM_PRINT nvarchar(1)
 /*SQL Split*/
@@ -623,7 +623,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.21 END */
 
 /* Ver.0.0.22 START */
--- 0.0.22 -> 0.0.23: VersionUp0_0_23 (DBVersionUp.3.vb)
+-- 0.0.22 -> 0.0.23: VersionUp0_0_23 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 IF COL_LENGTH('INF_DISPLAY_MODE', 'POSITION_SAVE_FLG') IS NULL
     ALTER TABLE INF_DISPLAY_MODE ADD POSITION_SAVE_FLG nvarchar(1)
 /*SQL Split*/
@@ -637,7 +637,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.22 END */
 
 /* Ver.0.0.23 START */
--- 0.0.23 -> 0.0.24: VersionUp0_0_24 (DBVersionUp.3.vb)
+-- 0.0.23 -> 0.0.24: VersionUp0_0_24 (DBVersionUp.Versions0_0_2To0_0_25.vb)
 IF COL_LENGTH('DATA_HINKAI', 'REGIST_DATE') IS NULL
     ALTER TABLE DATA_HINKAI ADD REGIST_DATE nvarchar(14)
 /*SQL Split*/
@@ -648,7 +648,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.23 END */
 
 /* Ver.0.0.24 START */
--- 0.0.24 -> 0.0.25: VersionUp0_0_25 (DBVersionUp.3.vb; MakeDataAutoPrint, DBVersionUp.6.vb)
+-- 0.0.24 -> 0.0.25: VersionUp0_0_25 (DBVersionUp.Versions0_0_2To0_0_25.vb; MakeDataAutoPrint, DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF OBJECT_ID('DATA_AUTO_PRINT', 'U') IS NULL
 CREATE TABLE DATA_AUTO_PRINT (
      TERM_ID nvarchar(15)
@@ -666,7 +666,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.24 END */
 
 /* Ver.0.0.25 START */
--- 0.0.25 -> 0.0.26: VersionUp0_0_26 (DBVersionUp.4.vb)
+-- 0.0.25 -> 0.0.26: VersionUp0_0_26 (DBVersionUp.Versions0_0_26To0_0_38.vb)
 IF OBJECT_ID('T_TEMP', 'U') IS NULL
 CREATE TABLE T_TEMP (
      PATIENT_ID nvarchar(15)
@@ -696,7 +696,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.25 END */
 
 /* Ver.0.0.26 START */
--- 0.0.26 -> 0.0.27: VersionUp0_0_27 (DBVersionUp.4.vb; isColumnTypeDouble: a float column)
+-- 0.0.26 -> 0.0.27: VersionUp0_0_27 (DBVersionUp.Versions0_0_26To0_0_38.vb; isColumnTypeDouble: a float column)
 IF OBJECT_ID('INF_POCT_MASTER', 'U') IS NULL
 CREATE TABLE INF_POCT_MASTER (
      BYOTO_USE_KBN nvarchar(1)
@@ -767,7 +767,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.26 END */
 
 /* Ver.0.0.27 START */
--- 0.0.27 -> 0.0.28: VersionUp0_0_28 (DBVersionUp.4.vb)
+-- 0.0.27 -> 0.0.28: VersionUp0_0_28 (DBVersionUp.Versions0_0_26To0_0_38.vb)
 IF COL_LENGTH('INF_POCT_MASTER', 'MEAS_NAME_CHECK_KBN') IS NULL
     ALTER TABLE INF_POCT_MASTER ADD MEAS_NAME_CHECK_KBN nvarchar(1)
 /*SQL Split*/
@@ -784,7 +784,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.27 END */
 
 /* Ver.0.0.28 START */
--- 0.0.28 -> 0.0.29: VersionUp0_0_29 (DBVersionUp.4.vb; INF_HISTOGRAM_RANGE and its rows:
+-- 0.0.28 -> 0.0.29: VersionUp0_0_29 (DBVersionUp.Versions0_0_26To0_0_38.vb; INF_HISTOGRAM_RANGE and its rows:
 -- DataInfHistogramRangeDao.CreateTable(True))
 IF COL_LENGTH('INF_DISPLAY_DETAIL', 'LB_INPUT_FORMAT') IS NULL
     ALTER TABLE INF_DISPLAY_DETAIL ADD LB_INPUT_FORMAT nvarchar(1)
@@ -841,7 +841,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.28 END */
 
 /* Ver.0.0.29 START */
--- 0.0.29 -> 0.0.30: VersionUp0_0_30 (DBVersionUp.4.vb)
+-- 0.0.29 -> 0.0.30: VersionUp0_0_30 (DBVersionUp.Versions0_0_26To0_0_38.vb)
 IF COL_LENGTH('INF_POCT_MASTER', 'USE_POCT_UNREGIST') IS NULL
     ALTER TABLE INF_POCT_MASTER ADD USE_POCT_UNREGIST nvarchar(1)
 /*SQL Split*/
@@ -876,7 +876,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.29 END */
 
 /* Ver.0.0.30 START */
--- 0.0.30 -> 0.0.31: VersionUp0_0_31 (DBVersionUp.4.vb)
+-- 0.0.30 -> 0.0.31: VersionUp0_0_31 (DBVersionUp.Versions0_0_26To0_0_38.vb)
 IF COL_LENGTH('INF_AUTO_PRINT', 'AUTO_JPEG_TARGET') IS NULL
     ALTER TABLE INF_AUTO_PRINT ADD AUTO_JPEG_TARGET nvarchar(50)
 /*SQL Split*/
@@ -893,7 +893,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.30 END */
 
 /* Ver.0.0.31 START */
--- 0.0.31 -> 0.0.32: VersionUp0_0_32 (DBVersionUp.4.vb)
+-- 0.0.31 -> 0.0.32: VersionUp0_0_32 (DBVersionUp.Versions0_0_26To0_0_38.vb)
 IF OBJECT_ID('DATA_POCT_UNREGIST', 'U') IS NOT NULL
     DROP TABLE DATA_POCT_UNREGIST
 /*SQL Split*/
@@ -925,7 +925,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.31 END */
 
 /* Ver.0.0.32 START */
--- 0.0.32 -> 0.0.33: VersionUp0_0_33 (DBVersionUp.4.vb; AlterColCharLength, DBVersionUp.10.vb: its VARCHAR(n) is
+-- 0.0.32 -> 0.0.33: VersionUp0_0_33 (DBVersionUp.Versions0_0_26To0_0_38.vb; AlterColCharLength, DBVersionUp.SchemaChecks.vb: its VARCHAR(n) is
 -- Jet's TEXT(n), nvarchar(n) here)
 IF OBJECT_ID('T_FOOD', 'U') IS NOT NULL
     ALTER TABLE T_FOOD ALTER COLUMN PATIENT_ID nvarchar(15)
@@ -937,7 +937,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.32 END */
 
 /* Ver.0.0.33 START */
--- 0.0.33 -> 0.0.34: VersionUp0_0_34 (DBVersionUp.4.vb)
+-- 0.0.33 -> 0.0.34: VersionUp0_0_34 (DBVersionUp.Versions0_0_26To0_0_38.vb)
 IF OBJECT_ID('INF_MASTER', 'U') IS NOT NULL AND COL_LENGTH('INF_MASTER', 'DISP_CALC_DAY_ONLY') IS NULL
     ALTER TABLE INF_MASTER ADD DISP_CALC_DAY_ONLY nvarchar(1) DEFAULT '0'
 /*SQL Split*/
@@ -948,7 +948,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.33 END */
 
 /* Ver.0.0.34 START */
--- 0.0.34 -> 0.0.35: VersionUp0_0_35 (DBVersionUp.4.vb)
+-- 0.0.34 -> 0.0.35: VersionUp0_0_35 (DBVersionUp.Versions0_0_26To0_0_38.vb)
 IF OBJECT_ID('INF_DATA_OTHER', 'U') IS NULL
 CREATE TABLE INF_DATA_OTHER (
      PATIENT_ID nvarchar(15)
@@ -1059,7 +1059,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.34 END */
 
 /* Ver.0.0.35 START */
--- 0.0.35 -> 0.0.36: VersionUp0_0_36 (DBVersionUp.4.vb)
+-- 0.0.35 -> 0.0.36: VersionUp0_0_36 (DBVersionUp.Versions0_0_26To0_0_38.vb)
 IF OBJECT_ID('T_WEIGHT', 'U') IS NULL
 CREATE TABLE T_WEIGHT (
      PATIENT_ID nvarchar(15)
@@ -1082,7 +1082,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.35 END */
 
 /* Ver.0.0.36 START */
--- 0.0.36 -> 0.0.37: VersionUp0_0_37 (DBVersionUp.4.vb)
+-- 0.0.36 -> 0.0.37: VersionUp0_0_37 (DBVersionUp.Versions0_0_26To0_0_38.vb)
 IF OBJECT_ID('DATA_HINKAI', 'U') IS NOT NULL AND COL_LENGTH('DATA_HINKAI', 'ORDER_NO') IS NULL
     ALTER TABLE DATA_HINKAI ADD ORDER_NO nvarchar(15)
 /*SQL Split*/
@@ -1093,7 +1093,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.36 END */
 
 /* Ver.0.0.37 START */
--- 0.0.37 -> 0.0.38: VersionUp0_0_38 (DBVersionUp.4.vb)
+-- 0.0.37 -> 0.0.38: VersionUp0_0_38 (DBVersionUp.Versions0_0_26To0_0_38.vb)
 IF OBJECT_ID('INF_TIMEZONE_PATTERN', 'U') IS NULL
 CREATE TABLE INF_TIMEZONE_PATTERN (
      PATTERN_ID int
@@ -1116,7 +1116,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.37 END */
 
 /* Ver.0.0.38 START */
--- 0.0.38 -> 0.0.39: VersionUp0_0_39 (DBVersionUp.5.vb)
+-- 0.0.38 -> 0.0.39: VersionUp0_0_39 (DBVersionUp.Versions0_0_39To0_0_47.vb)
 IF OBJECT_ID('INF_MASTER', 'U') IS NOT NULL AND COL_LENGTH('INF_MASTER', 'TG_GRAPH') IS NULL
     ALTER TABLE INF_MASTER ADD TG_GRAPH nvarchar(1)
 /*SQL Split*/
@@ -1168,7 +1168,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.38 END */
 
 /* Ver.0.0.39 START */
--- 0.0.39 -> 0.0.40: VersionUp0_0_40 (DBVersionUp.5.vb)
+-- 0.0.39 -> 0.0.40: VersionUp0_0_40 (DBVersionUp.Versions0_0_39To0_0_47.vb)
 IF OBJECT_ID('WORK_ESMBG_ACTIVITY', 'U') IS NULL
 CREATE TABLE WORK_ESMBG_ACTIVITY (
      ESMBG_ID nvarchar(15)
@@ -1244,7 +1244,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.39 END */
 
 /* Ver.0.0.40 START */
--- 0.0.40 -> 0.0.41: VersionUp0_0_41 (DBVersionUp.5.vb; ChangeTc48ColumnFloat on T_C48_INFO_WORK). T_TEMP's new
+-- 0.0.40 -> 0.0.41: VersionUp0_0_41 (DBVersionUp.Versions0_0_39To0_0_47.vb; ChangeTc48ColumnFloat on T_C48_INFO_WORK). T_TEMP's new
 -- key: SQL Server alters no column of a key and keys only NOT NULL columns, so the old key (PK_T_TEMP or
 -- PrimaryKey, where there is one) is dropped first and PATIENT_ID is made NOT NULL as well
 IF EXISTS (SELECT * FROM sys.key_constraints WHERE parent_object_id = OBJECT_ID('T_TEMP') AND name = 'PK_T_TEMP')
@@ -1314,7 +1314,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.40 END */
 
 /* Ver.0.0.41 START */
--- 0.0.41 -> 0.0.42: VersionUp0_0_42 (DBVersionUp.5.vb)
+-- 0.0.41 -> 0.0.42: VersionUp0_0_42 (DBVersionUp.Versions0_0_39To0_0_47.vb)
 IF OBJECT_ID('INF_CONDITION', 'U') IS NOT NULL AND COL_LENGTH('INF_CONDITION', 'SERCH_PATIENT_DIV') IS NULL
     ALTER TABLE INF_CONDITION ADD SERCH_PATIENT_DIV nvarchar(1)
 /*SQL Split*/
@@ -1334,7 +1334,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.41 END */
 
 /* Ver.0.0.42 START */
--- 0.0.42 -> 0.0.43: VersionUp0_0_43 (DBVersionUp.5.vb; AlterColCharLength, DBVersionUp.10.vb, as in 0.0.33)
+-- 0.0.42 -> 0.0.43: VersionUp0_0_43 (DBVersionUp.Versions0_0_39To0_0_47.vb; AlterColCharLength, DBVersionUp.SchemaChecks.vb, as in 0.0.33)
 IF OBJECT_ID('T_BASAL', 'U') IS NOT NULL
     ALTER TABLE T_BASAL ALTER COLUMN PATIENT_ID nvarchar(15)
 /*SQL Split*/
@@ -1372,7 +1372,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.42 END */
 
 /* Ver.0.0.43 START */
--- 0.0.43 -> 0.0.44: VersionUp0_0_44 (DBVersionUp.5.vb)
+-- 0.0.43 -> 0.0.44: VersionUp0_0_44 (DBVersionUp.Versions0_0_39To0_0_47.vb)
 IF OBJECT_ID('INF_KARTE_OPTION', 'U') IS NOT NULL AND COL_LENGTH('INF_KARTE_OPTION', 'KNJ_DBTYPE') IS NULL
     ALTER TABLE INF_KARTE_OPTION ADD KNJ_DBTYPE nvarchar(1)
 /*SQL Split*/
@@ -1395,7 +1395,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.43 END */
 
 /* Ver.0.0.44 START */
--- 0.0.44 -> 0.0.45: VersionUp0_0_45 (DBVersionUp.5.vb)
+-- 0.0.44 -> 0.0.45: VersionUp0_0_45 (DBVersionUp.Versions0_0_39To0_0_47.vb)
 IF COL_LENGTH('DATA_HINKAI', 'SYNC_KEY_DATETIME') IS NOT NULL
     ALTER TABLE DATA_HINKAI ALTER COLUMN SYNC_KEY_DATETIME nvarchar(50)
 /*SQL Split*/
@@ -1415,7 +1415,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.44 END */
 
 /* Ver.0.0.45 START */
--- 0.0.45 -> 0.0.46: VersionUp0_0_46 (DBVersionUp.5.vb)
+-- 0.0.45 -> 0.0.46: VersionUp0_0_46 (DBVersionUp.Versions0_0_39To0_0_47.vb)
 IF OBJECT_ID('INF_INIT_VIEW', 'U') IS NULL
 CREATE TABLE INF_INIT_VIEW (
      TERM_ID nvarchar(30)
@@ -1431,7 +1431,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.45 END */
 
 /* Ver.0.0.46 START */
--- 0.0.46 -> 0.0.47: VersionUp0_0_47 (DBVersionUp.5.vb)
+-- 0.0.46 -> 0.0.47: VersionUp0_0_47 (DBVersionUp.Versions0_0_39To0_0_47.vb)
 IF OBJECT_ID('DATA_TARGET', 'U') IS NULL
 CREATE TABLE DATA_TARGET (
      PATIENT_ID nvarchar(15)
@@ -1451,7 +1451,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.46 END */
 
 /* Ver.0.0.47 START */
--- 0.0.47 -> 0.0.48: VersionUp0_0_48 (DBVersionUp.6.vb)
+-- 0.0.47 -> 0.0.48: VersionUp0_0_48 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('INF_CONFIG', 'DISP_LB_CURB_STEPS') IS NULL
     ALTER TABLE INF_CONFIG ADD DISP_LB_CURB_STEPS nvarchar(1)
 /*SQL Split*/
@@ -1471,7 +1471,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.47 END */
 
 /* Ver.0.0.48 START */
--- 0.0.48 -> 0.0.49: VersionUp0_0_49 (DBVersionUp.6.vb)
+-- 0.0.48 -> 0.0.49: VersionUp0_0_49 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('INF_ENVIRONMENT', 'PRINT_GRAY_SCALE') IS NULL
     ALTER TABLE INF_ENVIRONMENT ADD PRINT_GRAY_SCALE nvarchar(1)
 /*SQL Split*/
@@ -1482,7 +1482,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.48 END */
 
 /* Ver.0.0.49 START */
--- 0.0.49 -> 0.0.50: VersionUp0_0_50 (DBVersionUp.6.vb); its INF_KARTE_OPTION row (SetInitData_DBVersionUp0_0_50)
+-- 0.0.49 -> 0.0.50: VersionUp0_0_50 (DBVersionUp.Versions0_0_48To0_0_63.vb); its INF_KARTE_OPTION row (SetInitData_DBVersionUp0_0_50)
 -- is written by VersionUpSqlsever after this script
 IF COL_LENGTH('INF_KARTE_OPTION', 'KARTE_OPTION') IS NULL
     ALTER TABLE INF_KARTE_OPTION ADD KARTE_OPTION nvarchar(1)
@@ -1512,7 +1512,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.49 END */
 
 /* Ver.0.0.50 START */
--- 0.0.50 -> 0.0.51: VersionUp0_0_51 (DBVersionUp.6.vb)
+-- 0.0.50 -> 0.0.51: VersionUp0_0_51 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('INF_AUTO_PRINT', 'PDF_DATE_FOLDER') IS NULL
     ALTER TABLE INF_AUTO_PRINT ADD PDF_DATE_FOLDER nvarchar(1)
 /*SQL Split*/
@@ -1529,7 +1529,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.50 END */
 
 /* Ver.0.0.51 START */
--- 0.0.51 -> 0.0.52: VersionUp0_0_52 (DBVersionUp.6.vb)
+-- 0.0.51 -> 0.0.52: VersionUp0_0_52 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('DATA_TARGET', 'TARGET_VAL') IS NOT NULL
     ALTER TABLE DATA_TARGET ALTER COLUMN TARGET_VAL nvarchar(255)
 /*SQL Split*/
@@ -1540,7 +1540,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.51 END */
 
 /* Ver.0.0.52 START */
--- 0.0.52 -> 0.0.53: VersionUp0_0_53 (DBVersionUp.6.vb)
+-- 0.0.52 -> 0.0.53: VersionUp0_0_53 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('INF_DISPLAY_MODE', 'MINIMIZE_START_FLG') IS NULL
     ALTER TABLE INF_DISPLAY_MODE ADD MINIMIZE_START_FLG nvarchar(1)
 /*SQL Split*/
@@ -1554,7 +1554,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.52 END */
 
 /* Ver.0.0.53 START */
--- 0.0.53 -> 0.0.54: VersionUp0_0_54 (DBVersionUp.6.vb)
+-- 0.0.53 -> 0.0.54: VersionUp0_0_54 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('INF_MASTER', 'USE_CAPTURE') IS NULL
     ALTER TABLE INF_MASTER ADD USE_CAPTURE nvarchar(1)
 /*SQL Split*/
@@ -1565,7 +1565,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.53 END */
 
 /* Ver.0.0.54 START */
--- 0.0.54 -> 0.0.55: VersionUp0_0_55 (DBVersionUp.6.vb)
+-- 0.0.54 -> 0.0.55: VersionUp0_0_55 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('INF_KARTE_OPTION', 'HIDDEN_KNJ_DB_INFO') IS NULL
     ALTER TABLE INF_KARTE_OPTION ADD HIDDEN_KNJ_DB_INFO nvarchar(1)
 /*SQL Split*/
@@ -1576,7 +1576,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.54 END */
 
 /* Ver.0.0.55 START */
--- 0.0.55 -> 0.0.56: VersionUp0_0_56 (DBVersionUp.6.vb)
+-- 0.0.55 -> 0.0.56: VersionUp0_0_56 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('INF_CSV', 'CSV_PID_FOLDER') IS NULL
     ALTER TABLE INF_CSV ADD CSV_PID_FOLDER nvarchar(1)
 /*SQL Split*/
@@ -1590,7 +1590,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.55 END */
 
 /* Ver.0.0.56 START */
--- 0.0.56 -> 0.0.57: VersionUp0_0_57 (DBVersionUp.6.vb; ChangeTc48ColumnFloat on T_C48_INFO)
+-- 0.0.56 -> 0.0.57: VersionUp0_0_57 (DBVersionUp.Versions0_0_48To0_0_63.vb; ChangeTc48ColumnFloat on T_C48_INFO)
 IF OBJECT_ID('T_C48_INFO', 'U') IS NOT NULL
     ALTER TABLE T_C48_INFO ALTER COLUMN CHECK_01_1_TIME float
 /*SQL Split*/
@@ -1640,7 +1640,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.56 END */
 
 /* Ver.0.0.57 START */
--- 0.0.57 -> 0.0.58: VersionUp0_0_58 (DBVersionUp.6.vb)
+-- 0.0.57 -> 0.0.58: VersionUp0_0_58 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('INF_KARTE_OPTION', 'KRT_QUERY_OPTION') IS NULL
     ALTER TABLE INF_KARTE_OPTION ADD KRT_QUERY_OPTION nvarchar(1)
 /*SQL Split*/
@@ -1657,7 +1657,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.57 END */
 
 /* Ver.0.0.58 START */
--- 0.0.58 -> 0.0.59: VersionUp0_0_59 (DBVersionUp.6.vb)
+-- 0.0.58 -> 0.0.59: VersionUp0_0_59 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('DATA_HINKAI', 'GLUCOSE_COMMENT') IS NULL
     ALTER TABLE DATA_HINKAI ADD GLUCOSE_COMMENT nvarchar(255)
 /*SQL Split*/
@@ -1668,7 +1668,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.58 END */
 
 /* Ver.0.0.59 START */
--- 0.0.59 -> 0.0.60: VersionUp0_0_60 (DBVersionUp.6.vb)
+-- 0.0.59 -> 0.0.60: VersionUp0_0_60 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('INF_ENVIRONMENT', 'SHORT_CUT_INF') IS NULL
     ALTER TABLE INF_ENVIRONMENT ADD SHORT_CUT_INF nvarchar(50)
 /*SQL Split*/
@@ -1679,7 +1679,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.59 END */
 
 /* Ver.0.0.60 START */
--- 0.0.60 -> 0.0.61: VersionUp0_0_61 (DBVersionUp.6.vb)
+-- 0.0.60 -> 0.0.61: VersionUp0_0_61 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('INF_COMM_SETTING', 'SMBG_NFC') IS NULL
     ALTER TABLE INF_COMM_SETTING ADD SMBG_NFC nvarchar(1)
 /*SQL Split*/
@@ -1693,7 +1693,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.60 END */
 
 /* Ver.0.0.61 START */
--- 0.0.61 -> 0.0.62: VersionUp0_0_62 (DBVersionUp.6.vb)
+-- 0.0.61 -> 0.0.62: VersionUp0_0_62 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF OBJECT_ID('INF_PATIENT_AUTO_PRINT', 'U') IS NULL
 CREATE TABLE INF_PATIENT_AUTO_PRINT (
      PATIENT_ID nvarchar(15)
@@ -1712,7 +1712,7 @@ INSERT INTO DBVersionUpLog (InsertDateTime, DBVersion, Message, TERM_ID)
 /* Ver.0.0.61 END */
 
 /* Ver.0.0.62 START */
--- 0.0.62 -> 0.0.63: VersionUp0_0_63 (DBVersionUp.6.vb)
+-- 0.0.62 -> 0.0.63: VersionUp0_0_63 (DBVersionUp.Versions0_0_48To0_0_63.vb)
 IF COL_LENGTH('INF_KARTE_OPTION', 'SOCKET_POCT_SEND') IS NULL
     ALTER TABLE INF_KARTE_OPTION ADD SOCKET_POCT_SEND nvarchar(1)
 /*SQL Split*/
