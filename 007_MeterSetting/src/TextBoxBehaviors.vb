@@ -36,9 +36,9 @@ Public Class TextBoxBehaviors
   '入力可能なキーコードを設定
   Public Shared Sub OnKeyDown(sender As Object, e As System.Windows.Input.KeyEventArgs)
     Dim tb = TryCast(sender, TextBox)
-    ' In the WPF Key enum, 34–43 are D0–D9 and 74–83 are NumPad0–NumPad9. Any other key gets
-    ' Handled = True and never reaches the box, except Delete, Back and Tab.
-    If (34 <= e.Key And e.Key <= 43 And (Keyboard.Modifiers And ModifierKeys.Shift) = 0) Or (74 <= e.Key And e.Key <= 83) Or Key.Delete = e.Key Or Key.Back = e.Key Or Key.Tab = e.Key Then
+    ' Only top-row digits (without Shift), numpad digits, Delete, Back and Tab pass. Any other key
+    ' gets Handled = True and never reaches the box.
+    If (Key.D0 <= e.Key And e.Key <= Key.D9 And (Keyboard.Modifiers And ModifierKeys.Shift) = 0) Or (Key.NumPad0 <= e.Key And e.Key <= Key.NumPad9) Or Key.Delete = e.Key Or Key.Back = e.Key Or Key.Tab = e.Key Then
       e.Handled = False
     Else
       e.Handled = True
