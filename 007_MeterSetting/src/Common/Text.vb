@@ -95,8 +95,8 @@ Public Class Text
   Public Shared Function GetTimeInterval(ByVal startTime As String, ByVal endTime As String) As Integer
     Dim interval As TimeSpan
     Dim endDate As DateTime
-    Dim startDate As DateTime = If(startTime = "2400", getConvertDateTime(CObj("0000")).AddDays(1), getConvertDateTime(CObj(startTime)))
-    endDate = If(endTime = "2400", getConvertDateTime(CObj("0000")).AddDays(1), getConvertDateTime(CObj(endTime)))
+    Dim startDate As DateTime = If(startTime = "2400", getConvertDateTime("0000").AddDays(1), getConvertDateTime(startTime))
+    endDate = If(endTime = "2400", getConvertDateTime("0000").AddDays(1), getConvertDateTime(endTime))
     ' An end earlier than the start is taken to cross midnight: "2300" to "0100" gives 120. Equal
     ' times give 0.
     If endDate < startDate Then
