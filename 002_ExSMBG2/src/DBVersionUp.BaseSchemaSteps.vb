@@ -799,17 +799,16 @@ Partial Public Class DBVersionUp
 
         Dim strKey As String = ""
 
-        ' This local DB is a late-bound ADOX.Catalog that hides the DBCommonVer2 field of the same
-        ' name for the rest of this method. The late-bound member calls below compile only with
+        ' catalog is a late-bound ADOX.Catalog. The late-bound member calls below compile only with
         ' Option Strict Off.
-        Dim DB As Object = CreateObject("ADOX.Catalog")
+        Dim catalog As Object = CreateObject("ADOX.Catalog")
 
         ' Assigning a connection string makes ADOX open its own connection on Conn, apart from the
         ' one the DB field holds.
-        DB.ActiveConnection = Conn
+        catalog.ActiveConnection = Conn
 
         Try
-        For Each tbl As Object In DB.Tables
+        For Each tbl As Object In catalog.Tables
 
             ' ADOX reports views and system tables with other Type strings, so only user tables
             ' are matched. The name must match exactly as the catalog spells it.
@@ -829,11 +828,11 @@ Partial Public Class DBVersionUp
 
         Next
         Finally
-            DB.ActiveConnection.Close()
+            catalog.ActiveConnection.Close()
         End Try
 
         ' Releases the catalog reference once all keys have been handled.
-        DB = Nothing
+        catalog = Nothing
 
     End Sub
 
