@@ -316,8 +316,8 @@ Public Class PatientRegistModel
             End If
 
 
-            If Len(_PatientId) > 15 Then
-                Me.Messager.Show("E036", "Patient ID", 15)
+            If Len(_PatientId) > POCTCommon.PATIENT_ID_MAX_LEN Then
+                Me.Messager.Show("E036", "Patient ID", POCTCommon.PATIENT_ID_MAX_LEN)
                 IsFocusedPatientId = True
                 Return False
             End If
@@ -338,8 +338,8 @@ Public Class PatientRegistModel
                 IsFocusedPatientName = True
                 Return False
             End If
-            If Len(_PatientName) > 50 Then
-                Me.Messager.Show("E036", "Patient name", 50)
+            If Len(_PatientName) > POCTCommon.PATIENT_NAME_MAX_LEN Then
+                Me.Messager.Show("E036", "Patient name", POCTCommon.PATIENT_NAME_MAX_LEN)
                 IsFocusedPatientName = True
                 Return False
             End If

@@ -72,7 +72,7 @@ Public Class PatientRegistView
             ' An ID equal to the unread placeholder, at its own length or at 15 characters, is
             ' selected so typing replaces it. Any other prefilled ID moves focus to the name.
             If txtPatientId.Text = POCTCommon.GetRepNoReadIdText(txtPatientId.Text.Length) _
-            OrElse txtPatientId.Text = POCTCommon.GetRepNoReadIdText(15) Then
+            OrElse txtPatientId.Text = POCTCommon.GetRepNoReadIdText(POCTCommon.PATIENT_ID_MAX_LEN) Then
                 txtPatientId.Focus()
                 txtPatientId.SelectAll()
             Else
