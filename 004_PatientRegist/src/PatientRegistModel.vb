@@ -322,10 +322,9 @@ Public Class PatientRegistModel
                 Return False
             End If
 
-            Dim wtrID As String = _PatientId
             ' This is the last ID rule, so the database is queried only for a non-empty
             ' alphanumeric ID of at most 15 characters.
-            If DataPatientDao.IsExsitsPatient(wtrID) Then
+            If DataPatientDao.IsExsitsPatient(_PatientId) Then
                 Me.Messager.Show("E007", "Patient ID")
                 IsFocusedPatientId = True
                 Return False
