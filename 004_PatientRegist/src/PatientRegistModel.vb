@@ -550,7 +550,7 @@ Public Class PatientRegistModel
     End Function
     Private Function GetTimezoneInfo() As List(Of DataTimeZoneDao.TimeZone)
         Try
-            Dim ListPatientData As New List(Of DataTimeZoneDao.TimeZone)
+            Dim ListTimeZoneData As New List(Of DataTimeZoneDao.TimeZone)
             Dim TimeZoneRec As New DataTimeZoneDao.TimeZone()
             Dim MasterDao As New DataMasterDao()
             MasterDao.Load()
@@ -570,8 +570,8 @@ Public Class PatientRegistModel
 
             TimeZoneRec.Zone08 = Master.TzTime1_4
 
-            ListPatientData.Add(TimeZoneRec)
-            Return ListPatientData
+            ListTimeZoneData.Add(TimeZoneRec)
+            Return ListTimeZoneData
 
         Catch ex As Exception
             MainWindow.ErrLog("GetTimezoneInfo Error:" & ex.Message)
