@@ -85,8 +85,8 @@ Public Class server
     ''' <remarks></remarks>
     Private Sub StartListener()
         Try
-            Const LocalHost6 As String = "localhost"
-            Dim ipHostInfo As IPHostEntry = Dns.Resolve(LocalHost6)
+            Const LocalHost As String = "localhost"
+            Dim ipHostInfo As IPHostEntry = Dns.Resolve(LocalHost)
             Dim localAddr As IPAddress = ipHostInfo.AddressList(0)
             ' Port 0 lets the system choose a free port. Loopback keeps the listener reachable
             ' from this machine only.
@@ -98,7 +98,7 @@ Public Class server
             Me._threadListener.Start()
             ' Read after Start, because only then does LocalEndpoint hold the assigned port. If
             ' any step above throws, _port stays 0.
-            Me._port = pfIntGetServerAddress()
+            Me._port = pfIntGetServerPort()
         Catch ex As Exception
             ShowErrMessage("StartLisner Error:" & ex.Message)
         End Try
@@ -109,7 +109,7 @@ Public Class server
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function pfIntGetServerAddress() As Integer
+    Public Function pfIntGetServerPort() As Integer
         Dim localEndPoint As IPEndPoint
         localEndPoint = Me._listener.LocalEndpoint
         Return localEndPoint.Port
