@@ -113,7 +113,7 @@ Public Class KeyMessage
 
                     '置き換えようのパラメータが指定されている場合
                     If Not IsNothing(prm) Then
-                        For Each ent As DictionaryEntry In CType(prm, Hashtable)
+                        For Each ent As DictionaryEntry In prm
                             Info.Message = Info.Message.Replace(ent.Key, ent.Value)
                         Next
                     End If
