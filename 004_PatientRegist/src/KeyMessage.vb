@@ -262,7 +262,6 @@ Public Class KeyMessage
     Public Function GetMessage(ByVal key As String, Optional ByVal prm As Hashtable = Nothing) As Item
 
         Dim rtn As New Item
-        Dim changeMessage As String = ""
 
         Try
             ' メッセージデータをデータセットに格納する
