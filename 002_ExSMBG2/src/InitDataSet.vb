@@ -185,7 +185,6 @@ Public Class InitDataSet
     ''' Makes sure the kartе-option row for this machine exists, keyed by Environment.MachineName.
     ''' </summary>
     Private Sub addInitDataInfKarteOptionDao()
-        Dim config As String = ""
         Dim info As New Common.DataInfKarteOptionDao.InfkarteOption
         Using dbDao As New Common.DataInfKarteOptionDao(DB)
 

@@ -636,8 +636,6 @@ Public Class DBCommonVer2
     ''' <remarks></remarks>
     Public Function IsMatchColumnDigits(ByVal prmTableName As String, ByVal prmColumnName As String, ByVal prmColumnLength As Integer) As Boolean
 
-        Dim COLUMNS_STRING_DEFAULT_LENGTH As Integer = 13
-
         Dim rs = New ADODB.Recordset
         IsMatchColumnDigits = False
 
