@@ -230,7 +230,6 @@ Public Class TimeInputView
     ''' when the first is "2".
     ''' </summary>
     Private Function CheckInputValue(ByVal prmValue As String) As Boolean
-        Dim tRet As Boolean = False
 
         If ForcusCell Is txtHour1 Then
             If CDbl(prmValue) <= 2 And CDbl(prmValue) >= 0 Then
