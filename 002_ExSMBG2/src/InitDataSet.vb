@@ -182,7 +182,7 @@ Public Class InitDataSet
 
 
     ''' <summary>
-    ''' Makes sure the kartе-option row for this machine exists, keyed by Environment.MachineName.
+    ''' Makes sure the karte-option row for this machine exists, keyed by Environment.MachineName.
     ''' </summary>
     Private Sub addInitDataInfKarteOptionDao()
         Dim info As New Common.DataInfKarteOptionDao.InfkarteOption
