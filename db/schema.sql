@@ -2,7 +2,7 @@
 -- Make it beside the programs: sqlite3 bin/SMBG.db < db/schema.sql
 -- Integer columns are INT (read back as Integer), text VARCHAR/TEXT, decimals FLOAT, dates DATETIME.
 
--- 016_TimezonePatternRegist: meal-time patterns (layout of 002 DBVersionUp.4 VersionUp0_0_38); zones are HHmm.
+-- 016_TimezonePatternRegist: meal-time patterns (layout of 002 DBVersionUp.VersionUp0_0_38); zones are HHmm.
 CREATE TABLE IF NOT EXISTS INF_TIMEZONE_PATTERN (
   PATTERN_ID INT,
   PATTERN_NAME VARCHAR(30),
@@ -191,7 +191,7 @@ CREATE TABLE IF NOT EXISTS WORK_METER_SETUP (
   CONSTRAINT PrimaryKey PRIMARY KEY (TERM_ID, SERIAL_NO)
 );
 
--- 006_MeterImageSettings: images registered for the meter (002 DBVersionUp.9, WrkMeterImageDao.CreateTable).
+-- 006_MeterImageSettings: images registered for the meter (002 DBVersionUp.BaseSchemaSteps, WrkMeterImageDao.CreateTable).
 CREATE TABLE IF NOT EXISTS WORK_METER_IMAGE (
   TERM_ID VARCHAR(15),
   CUSTOM_IMAGE_PATH VARCHAR(255),
@@ -237,14 +237,14 @@ CREATE TABLE IF NOT EXISTS INF_CAUSE (
   CONSTRAINT PK_INF_CAUSE PRIMARY KEY (SERIAL_NO, HL_DIV, CAUSE_ID)
 );
 
--- Staff (DataMeasUserDao 014, DataInfMeasUserDao 008/011; layout of 002 DBVersionUp.7 MakeInfMeasUser).
+-- Staff (DataMeasUserDao 014, DataInfMeasUserDao 008/011; layout of 002 DBVersionUp.MakeInfMeasUser).
 CREATE TABLE IF NOT EXISTS INF_MEAS_USER (
   USER_ID TEXT(15) NOT NULL, USER_KANANAME TEXT(100), USER_NAME TEXT(100), USER_TYPE TEXT(1),
   LAST_ACCESS_DATETIME TEXT(14), USE_START_DATE TEXT(8), USE_END_DATE TEXT(8), UPDATE_DATE TEXT(8),
   CONSTRAINT PrimaryKey PRIMARY KEY (USER_ID)
 );
 
--- The display mode per terminal (DataInfDisplayModeDao 013; 002 DataInfDisplayModeDao.CreateTable + DBVersionUp.3/6).
+-- The display mode per terminal (DataInfDisplayModeDao 013; 002 DataInfDisplayModeDao.CreateTable + DBVersionUp.Versions0_0_2To0_0_25 and Versions0_0_48To0_0_63).
 CREATE TABLE IF NOT EXISTS INF_DISPLAY_MODE (
   TERM_ID TEXT(30) NOT NULL, TABLET_EDITION TEXT(1), EVERY_MAXIMIZED TEXT(1), TITLE_BAR TEXT(1),
   POSITION_SAVE_FLG TEXT(1), SIZE_VARIABLE_FLG TEXT(1), MINIMIZE_START_FLG TEXT(1), FOREGROUND_FLG TEXT(1),
@@ -288,7 +288,7 @@ CREATE TABLE IF NOT EXISTS INF_POCT_ENVIRONMENT (
 );
 
 -- 011_CALRITIX: patient/staff list sync between the database and the meters (013 POCTDBVersionUp 1, 3;
--- 002 DBVersionUp.6 MakePoctIdRenewalInf); POCT_LIST_UPDATE keeps its start row (update time 05:00).
+-- 002 DBVersionUp.MakePoctIdRenewalInf); POCT_LIST_UPDATE keeps its start row (update time 05:00).
 CREATE TABLE IF NOT EXISTS POCT_LIST_UPDATE (
   UPDATE_TIME TEXT(6), UPDATE_TERM_ID TEXT(30), UPDATE_TIMESTAMP TEXT(14), UPDATE_TERM_ID_USER TEXT(30),
   UPDATE_TIMESTAMP_USER TEXT(14),
@@ -483,12 +483,12 @@ INSERT INTO DBVersion (DBMajorNo, DBMinorNo, DBRevisionNo) SELECT '0', '0', '12'
 
 -- 002_ExSMBG2: the tables of the 2.0.1.41 upgrades that the later steps and InitDataSet use (DataAutoPrintDao,
 -- DataInfDisplayDetailDao, DataInfDocComment, DataInfCharengeTiming, DataSmtVersionDao, DataMEventDao,
--- DBVersionUp.8 VersionUpESMBGLink), and the steps up to 0.0.12 (DBVersionUp.3 VersionUp0_0_10, .7 MakeInfPoctSetup).
+-- DBVersionUp.VersionUpESMBGLink), and the steps up to 0.0.12 (DBVersionUp.VersionUp0_0_10, MakeInfPoctSetup).
 CREATE TABLE IF NOT EXISTS INF_AUTO_PRINT (
   TERM_ID TEXT(100) CONSTRAINT PrimaryKey PRIMARY KEY, AUTO_PRINT_FLG TEXT(1), AUTO_PRINT_TARGET TEXT(50),
   AUTO_PDF_TARGET TEXT(50), PDF_PATH TEXT(255), AUTO_XPS_TARGET TEXT(50), XPS_PATH TEXT(255),
   PDF_PID_FOLDER TEXT(1), XPS_PID_FOLDER TEXT(1),
-  -- 013_POCTMng (DataAutoPrintDao makes the terminal's row as 002's initInsert; 002 DBVersionUp.4 adds these)
+  -- 013_POCTMng (DataAutoPrintDao makes the terminal's row as 002's initInsert; 002 DBVersionUp.Versions0_0_26To0_0_38 adds these)
   AUTO_JPEG_TARGET TEXT(50), JPEG_PATH TEXT(255), JPEG_PID_FOLDER TEXT(1), PDF_DATE_FOLDER TEXT(1),
   XPS_DATE_FOLDER TEXT(1), JPEG_DATE_FOLDER TEXT(1)
 );
@@ -562,7 +562,7 @@ CREATE TABLE IF NOT EXISTS INF_POCT_SETUP (
   PatientInfoDefTZAB TEXT(4), PatientInfoDefTZBL TEXT(4), PatientInfoDefTZAL TEXT(4), PatientInfoDefTZBD TEXT(4),
   PatientInfoDefTZAD TEXT(4), PatientInfoDefTZBS TEXT(4), PatientInfoDefTZMN TEXT(4), PatientInfoDefThrLow TEXT(3),
   PatientInfoDefThrHigh TEXT(3), OpeChgInfoMeasEnd TEXT(1), OpeChgInfoReqUSBConn TEXT(1),
-  -- 013_POCTMng: the columns 002 DBVersionUp.3 and 013's POCTDBVersionUp add
+  -- 013_POCTMng: the columns 002 DBVersionUp.Versions0_0_2To0_0_25 and 013's POCTDBVersionUp add
   IDSensorRetainEnable TEXT(1), IDSensorRetainTime TEXT(2), DouketaIDUserDigit TEXT(2), DouketaIDPatientDigit TEXT(2),
   DouketaUserChar TEXT(1), DouketaPatientChar TEXT(1), RFIDCommTiming TEXT(1), DateDispSetting TEXT(1),
   CONSTRAINT PrimaryKey PRIMARY KEY (ID)
@@ -589,7 +589,7 @@ CREATE TABLE IF NOT EXISTS M_METER (
   CONSTRAINT PrimaryKey PRIMARY KEY (METER_CODE)
 );
 
--- 007_MeterSetting: saved meter settings (DataMstMeterSetupDao; 002 DataMstMeterSetupDao.CreateTable, DBVersionUp.9).
+-- 007_MeterSetting: saved meter settings (DataMstMeterSetupDao; 002 DataMstMeterSetupDao.CreateTable, DBVersionUp.BaseSchemaSteps).
 CREATE TABLE IF NOT EXISTS MST_METER_SETUP (
   SET_ID TEXT(14), SET_NAME TEXT(100), CUSTOM_IMAGE_PATH TEXT(255), NAME_IMAGE_SEND_FLG TEXT(1), NAME_IMAGE_TYPE TEXT(1),
   NAME_OTHER_CONTENT TEXT(255), NAME_IMAGE_FONT_NAME TEXT(50), NAME_IMAGE_FONT_STYLE TEXT(50), NAME_IMAGE_FONT_SIZE TEXT(3),

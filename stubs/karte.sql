@@ -11,7 +11,7 @@ CREATE TABLE IF NOT EXISTS KARTE_PATIENT (
   CONSTRAINT PK_KARTE_PATIENT PRIMARY KEY (PATIENT_ID)
 );
 
--- 009_PatientImport: the HCP users it clears ("Delete HCP information"; layout of 002 DBVersionUp.7);
+-- 009_PatientImport: the HCP users it clears ("Delete HCP information"; layout of 002 DBVersionUp.PoctTablesAndVersionRecords);
 -- 011_CALRITIX reads them too (MyPUSetting.GetKarteUserInfo / GetKarteUserList*).
 CREATE TABLE IF NOT EXISTS INF_MEAS_USER (
   USER_ID VARCHAR(15),
