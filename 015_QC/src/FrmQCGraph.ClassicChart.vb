@@ -199,7 +199,7 @@ Partial Public Class FrmQCGraph
                 If iRet = 2 Then
                     WriteActionLog(OccuerdPointID.Exception, CLASS_NAME, EventLogEntryType.Error, QCDB.Message())
 
-                    QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", 1, "Error occurred when obtaining serial No list." + QCDB.Message())
+                    QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", ErrorLevel.ErrorLevel1, "Error occurred when obtaining serial No list." + QCDB.Message())
                     MSGB.ShowErrorMSGBox("Error occurred when obtaining serial No list." + QCDB.Message(), Nothing)
 
                     Return
@@ -460,7 +460,7 @@ Partial Public Class FrmQCGraph
                 If iRet = 2 Then
                     WriteActionLog(OccuerdPointID.Exception, CLASS_NAME, EventLogEntryType.Error, QCDB.Message())
 
-                    QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", 1, "Error occurred when obtaining quality control data." + QCDB.Message())
+                    QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control data." + QCDB.Message())
                     MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." + QCDB.Message(), Nothing)
 
                     ' A failed read closes the form before the on-screen bitmap is assigned to
@@ -523,7 +523,7 @@ Partial Public Class FrmQCGraph
                 If iRet = 2 Then
                     WriteActionLog(OccuerdPointID.Exception, CLASS_NAME, EventLogEntryType.Error, QCDB.Message())
 
-                    QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", 1, "Error occurred when obtaining quality control maximum data." + QCDB.Message())
+                    QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control maximum data." + QCDB.Message())
                     MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control maximum data." + QCDB.Message(), Nothing)
 
                     Me.Close()
@@ -1369,7 +1369,7 @@ Partial Public Class FrmQCGraph
 
         Catch ex As Exception
             WriteActionLog(OccuerdPointID.Exception, CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", 1, "Graph drawing process error" + ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", ErrorLevel.ErrorLevel1, "Graph drawing process error" + ex.Message)
             MSGB.ShowErrorMSGBox("Graph drawing process error" + ex.Message, Nothing)
 
             Me.Close()

@@ -252,7 +252,7 @@ Partial Public Class FrmQCGraph
                 LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.QUANTITATION, CLASS_NAME, _
                EventLogEntryType.Error, QCDB.Message())
                 OutputLog(CLASS_NAME, "ShowGraphExpFull", _
-                1, "Error occurred when obtaining quality control data." & _
+                ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control data." & _
                 QCDB.Message())
                 Call MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." & _
                 QCDB.Message(), Nothing)
@@ -1135,7 +1135,7 @@ Partial Public Class FrmQCGraph
         Catch ex As Exception
             DisposeAll(oGraph, oBitmap)
             LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.QUANTITATION, CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            OutputLog(CLASS_NAME, "ShowGraphExpFull", 1 _
+            OutputLog(CLASS_NAME, "ShowGraphExpFull", ErrorLevel.ErrorLevel1 _
              , "Enhanced graph drawing process error" & ex.Message)
             MSGB.ShowErrorMSGBox("Enhanced graph drawing process error" & ex.Message, Nothing)
         End Try

@@ -88,7 +88,7 @@ Partial Public Class FrmQCGraph
                                                     System.Diagnostics.EventLogEntryType.Error, _
                                                     QCDB.Message)
                     'Output the operation log
-                    QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", 1, "Error occurred when obtaining serial No list." & QCDB.Message)
+                    QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", ErrorLevel.ErrorLevel1, "Error occurred when obtaining serial No list." & QCDB.Message)
                     'Error message
                     QC.Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining serial No list." & QCDB.Message, Nothing)
                     Exit Sub
@@ -411,7 +411,7 @@ Partial Public Class FrmQCGraph
                                                     System.Diagnostics.EventLogEntryType.Error, _
                                                     QCDB.Message)
                     'Output the operation log
-                    QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", 1, "Error occurred when obtaining quality control data." & QCDB.Message)
+                    QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control data." & QCDB.Message)
                     'Error message
                     QC.Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." & QCDB.Message, Nothing)
                     ' Close does not stop this method, so Exit Sub is needed. PNGs of machines
@@ -1470,7 +1470,7 @@ Partial Public Class FrmQCGraph
                                             System.Diagnostics.EventLogEntryType.Error, _
                                             ex.Message)
             'Output operation log 
-            QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", 1, "Graph drawing process error" & ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", ErrorLevel.ErrorLevel1, "Graph drawing process error" & ex.Message)
             'Error message
             QC.Common.MSGB.ShowErrorMSGBox("Graph drawing process error" & ex.Message, Nothing)
             ' Any error not handled above ends up here and closes the form.

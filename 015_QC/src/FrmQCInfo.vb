@@ -51,7 +51,7 @@ Public Class FrmQCInfo
             Call SetQCData()
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Ten1, CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            Call QCCommon.OutputLog(CLASS_NAME, "FrmQCInfo_Load", 1, "Quality control advanced screen display error" & ex.Message)
+            Call QCCommon.OutputLog(CLASS_NAME, "FrmQCInfo_Load", ErrorLevel.ErrorLevel1, "Quality control advanced screen display error" & ex.Message)
             QC.Common.MSGB.ShowErrorMSGBox("Quality control advanced screen display error" & ex.Message, Nothing)
         End Try
     End Sub
@@ -174,7 +174,7 @@ Public Class FrmQCInfo
             End If
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Ten1, CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            Call QCCommon.OutputLog(CLASS_NAME, "SetQCData", 1, "Quality control data setting error" & ex.Message)
+            Call QCCommon.OutputLog(CLASS_NAME, "SetQCData", ErrorLevel.ErrorLevel1, "Quality control data setting error" & ex.Message)
             QC.Common.MSGB.ShowErrorMSGBox("Quality control data setting error" & ex.Message, Nothing)
         End Try
     End Sub
@@ -235,7 +235,7 @@ Public Class FrmQCInfo
             End If
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Ten1, CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            Call QCCommon.OutputLog(CLASS_NAME, "BtnDelete_Click", 1, ex.Message)
+            Call QCCommon.OutputLog(CLASS_NAME, "BtnDelete_Click", ErrorLevel.ErrorLevel1, ex.Message)
         End Try
     End Sub
 
@@ -359,7 +359,7 @@ Public Class FrmQCInfo
         Catch ex As Exception
             ' Errors here are written to the logs and also shown to the user.
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Ten1, CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            Call QCCommon.OutputLog(CLASS_NAME, "PicBtnDelete_MouseUp", 1, ex.Message)
+            Call QCCommon.OutputLog(CLASS_NAME, "PicBtnDelete_MouseUp", ErrorLevel.ErrorLevel1, ex.Message)
             QC.Common.MSGB.ShowErrorMSGBox("Error occurred when deleting data." & ex.Message, Nothing)
         End Try
     End Sub

@@ -101,7 +101,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "FrmQCMain_Load", 1, "Quality control screen display error" + ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "FrmQCMain_Load", ErrorLevel.ErrorLevel1, "Quality control screen display error" + ex.Message)
             Common.MSGB.ShowErrorMSGBox("Quality control screen display error" + ex.Message, Nothing)
         End Try
     End Sub
@@ -138,7 +138,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "DisplayInit", 1, "Screen size initialization error" + ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "DisplayInit", ErrorLevel.ErrorLevel1, "Screen size initialization error" + ex.Message)
             Common.MSGB.ShowErrorMSGBox("Screen size initialization error" + ex.Message, Nothing)
         End Try
     End Sub
@@ -163,7 +163,7 @@ Public Class FrmQCMain
             CmbDispKikan.SelectedIndex = 0
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "QCInit", 1, "Quality control screen initialization error" + ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "QCInit", ErrorLevel.ErrorLevel1, "Quality control screen initialization error" + ex.Message)
             Common.MSGB.ShowErrorMSGBox("Quality control screen initialization error" + ex.Message, Nothing)
         End Try
     End Sub
@@ -177,7 +177,7 @@ Public Class FrmQCMain
 
             If ret = 2 Then
                 LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when obtaining ward information." + QCDB.Message())
-                QCCommon.OutputLog(CLASS_NAME, "UpdateByotoList", 1, "Error occurred when obtaining ward information." + QCDB.Message())
+                QCCommon.OutputLog(CLASS_NAME, "UpdateByotoList", ErrorLevel.ErrorLevel1, "Error occurred when obtaining ward information." + QCDB.Message())
                 Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining ward information." + QCDB.Message(), Nothing)
                 Exit Sub
             End If
@@ -226,7 +226,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "UpdateByotoList", 1, ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "UpdateByotoList", ErrorLevel.ErrorLevel1, ex.Message)
         End Try
     End Sub
 
@@ -242,7 +242,7 @@ Public Class FrmQCMain
 
             If ret = 2 Then
                 LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when obtaining serial No list." + QCDB.Message())
-                QCCommon.OutputLog(CLASS_NAME, "UpdateSerialNoList", 1, "Error occurred when obtaining serial No list." + QCDB.Message())
+                QCCommon.OutputLog(CLASS_NAME, "UpdateSerialNoList", ErrorLevel.ErrorLevel1, "Error occurred when obtaining serial No list." + QCDB.Message())
                 Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining serial No list." + QCDB.Message(), Nothing)
                 Exit Sub
             End If
@@ -264,7 +264,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "UpdateSerialNoList", 1, "Serial No list update error" + ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "UpdateSerialNoList", ErrorLevel.ErrorLevel1, "Serial No list update error" + ex.Message)
             Common.MSGB.ShowErrorMSGBox("Serial No list update error" + ex.Message, Nothing)
         End Try
     End Sub
@@ -304,7 +304,7 @@ Public Class FrmQCMain
 
             If i = 2 Then
                 LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when obtaining quality control data." + QCDB.Message())
-                QCCommon.OutputLog(CLASS_NAME, "UpdateGridData", 1, "Error occurred when obtaining quality control data." + QCDB.Message())
+                QCCommon.OutputLog(CLASS_NAME, "UpdateGridData", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control data." + QCDB.Message())
                 Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." + QCDB.Message(), Nothing)
                 Exit Sub
             End If
@@ -388,7 +388,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "UpdateGridData", 1, "Quality control data error" + ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "UpdateGridData", ErrorLevel.ErrorLevel1, "Quality control data error" + ex.Message)
             Common.MSGB.ShowErrorMSGBox("Quality control data error" + ex.Message, Nothing)
         End Try
     End Sub
@@ -434,7 +434,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "CmbDispKikan_SelectedIndexChanged", 1, ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "CmbDispKikan_SelectedIndexChanged", ErrorLevel.ErrorLevel1, ex.Message)
         End Try
     End Sub
 
@@ -474,7 +474,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "BtnQCGraph_Click", 1, ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "BtnQCGraph_Click", ErrorLevel.ErrorLevel1, ex.Message)
         End Try
     End Sub
 
@@ -508,7 +508,7 @@ Public Class FrmQCMain
 
                     If ret = 2 Then
                         LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when deleting data." + QCDB.Message())
-                        QCCommon.OutputLog(CLASS_NAME, "GridQCData_CellContentClick", 1, "Error occurred when deleting data." + QCDB.Message())
+                        QCCommon.OutputLog(CLASS_NAME, "GridQCData_CellContentClick", ErrorLevel.ErrorLevel1, "Error occurred when deleting data." + QCDB.Message())
                         Common.MSGB.ShowErrorMSGBox("Error occurred when deleting data." + QCDB.Message(), Nothing)
                         Exit Sub
                     End If
@@ -538,7 +538,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "GridQCData_CellContentClick", 1, ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "GridQCData_CellContentClick", ErrorLevel.ErrorLevel1, ex.Message)
         End Try
     End Sub
 
@@ -568,7 +568,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "GridQCData_CellDoubleClick", 1, ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "GridQCData_CellDoubleClick", ErrorLevel.ErrorLevel1, ex.Message)
         End Try
     End Sub
 
@@ -728,7 +728,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "PicBtnGraph_MouseUp", 1, ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "PicBtnGraph_MouseUp", ErrorLevel.ErrorLevel1, ex.Message)
         End Try
     End Sub
 
@@ -784,7 +784,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "GetSerialNo", 1, ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "GetSerialNo", ErrorLevel.ErrorLevel1, ex.Message)
             Return ""
         End Try
     End Function
@@ -829,7 +829,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "GetByotoID", 1, ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "GetByotoID", ErrorLevel.ErrorLevel1, ex.Message)
             Return "-9"
         End Try
     End Function
@@ -884,7 +884,7 @@ Public Class FrmQCMain
 
                 If ret = 2 Then
                     LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when obtaining quality control data." + QCDB.Message())
-                    QCCommon.OutputLog(CLASS_NAME, "Printout", 1, "Error occurred when obtaining quality control data." + QCDB.Message())
+                    QCCommon.OutputLog(CLASS_NAME, "Printout", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control data." + QCDB.Message())
                     Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." + QCDB.Message(), Nothing)
                     Exit Sub
                 End If
@@ -968,7 +968,7 @@ Public Class FrmQCMain
                 ' the rows stay inserted but nothing is launched.
                 If File.Exists(System.AppDomain.CurrentDomain.BaseDirectory + strFileName) = False Then
                     ' 印刷アプリケーション無し
-                    QCCommon.OutputLog(CLASS_NAME, "Printout", 1, _
+                    QCCommon.OutputLog(CLASS_NAME, "Printout", ErrorLevel.ErrorLevel1, _
                                        System.AppDomain.CurrentDomain.BaseDirectory + strFileName + _
                                        " does not exist.")
                     Common.MSGB.ShowWarningMSGBox(System.AppDomain.CurrentDomain.BaseDirectory + _
@@ -1001,7 +1001,7 @@ Public Class FrmQCMain
 
             Catch ex As Exception
                 LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-                QCCommon.OutputLog(CLASS_NAME, "Printout", 1, "Print error" + ex.Message)
+                QCCommon.OutputLog(CLASS_NAME, "Printout", ErrorLevel.ErrorLevel1, "Print error" + ex.Message)
                 Common.MSGB.ShowErrorMSGBox("Print error" + ex.Message, Nothing)
 
             End Try
@@ -1019,7 +1019,7 @@ Public Class FrmQCMain
             Me.Visible = True
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "p_Exited", 1, ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "p_Exited", ErrorLevel.ErrorLevel1, ex.Message)
         End Try
     End Sub
     Private Sub OpenOutputCsvDialog()
@@ -1050,7 +1050,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "OpenOutputCsvDialog", 1, "CSV output error" + ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "OpenOutputCsvDialog", ErrorLevel.ErrorLevel1, "CSV output error" + ex.Message)
             Common.MSGB.ShowErrorMSGBox("CSV output error" + ex.Message, Nothing)
         End Try
 
@@ -1087,7 +1087,7 @@ Public Class FrmQCMain
 
             If outputCnt = 2 Then
                 LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when obtaining quality control data." + QCDB.Message())
-                QCCommon.OutputLog(CLASS_NAME, "OutputCsv", 1, "Error occurred when obtaining quality control data." + QCDB.Message())
+                QCCommon.OutputLog(CLASS_NAME, "OutputCsv", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control data." + QCDB.Message())
                 Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." + QCDB.Message(), Nothing)
                 Return ret
             End If
@@ -1191,7 +1191,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "OutputCsv", 1, "CSV output error" + ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "OutputCsv", ErrorLevel.ErrorLevel1, "CSV output error" + ex.Message)
             Common.MSGB.ShowErrorMSGBox("CSV output error" + ex.Message, Nothing)
             Return False
         End Try
@@ -1257,7 +1257,7 @@ Public Class FrmQCMain
 
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "AggregateDataDialog", 1, "Data summary error:" + ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "AggregateDataDialog", ErrorLevel.ErrorLevel1, "Data summary error:" + ex.Message)
             Common.MSGB.ShowErrorMSGBox("Data summary error:" + ex.Message, Nothing)
         End Try
     End Sub

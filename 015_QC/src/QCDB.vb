@@ -890,7 +890,7 @@ Public Class QCDB
         Catch ex As Exception
             ' メッセージは上書きしない
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.QC, CLASS_NAME, EventLogEntryType.Error, ex.Message)
-            QCCommon.OutputLog(CLASS_NAME, "SetQCDataInfo", 1, ex.Message)
+            QCCommon.OutputLog(CLASS_NAME, "SetQCDataInfo", ErrorLevel.ErrorLevel1, ex.Message)
         End Try
 
     End Sub
@@ -915,7 +915,7 @@ Public Class QCDB
 
             ' メッセージは上書きしない
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.QC, CLASS_NAME, EventLogEntryType.Error, objEx.Message)
-            QCCommon.OutputLog(CLASS_NAME, "GetQCPassName", 1, objEx.Message)
+            QCCommon.OutputLog(CLASS_NAME, "GetQCPassName", ErrorLevel.ErrorLevel1, objEx.Message)
 
             ' エラーの場合
             Return "-"
@@ -940,7 +940,7 @@ Public Class QCDB
 
             ' メッセージは上書きしない
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.QC, CLASS_NAME, EventLogEntryType.Error, objEx.Message)
-            QCCommon.OutputLog(CLASS_NAME, "GetContMarkName", 1, objEx.Message)
+            QCCommon.OutputLog(CLASS_NAME, "GetContMarkName", ErrorLevel.ErrorLevel1, objEx.Message)
 
             ' エラーの場合
             Return "-"
@@ -972,7 +972,7 @@ Public Class QCDB
 
             ' メッセージは上書きしない
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.QC, CLASS_NAME, EventLogEntryType.Error, objEx.Message)
-            QCCommon.OutputLog(CLASS_NAME, "GetTempErrMarkName", 1, objEx.Message)
+            QCCommon.OutputLog(CLASS_NAME, "GetTempErrMarkName", ErrorLevel.ErrorLevel1, objEx.Message)
 
             ' エラーの場合
             Return "-"
@@ -1004,7 +1004,7 @@ Public Class QCDB
 
             ' メッセージは上書きしない
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.QC, CLASS_NAME, EventLogEntryType.Error, objEx.Message)
-            QCCommon.OutputLog(CLASS_NAME, "GetHiLoFlgName", 1, objEx.Message)
+            QCCommon.OutputLog(CLASS_NAME, "GetHiLoFlgName", ErrorLevel.ErrorLevel1, objEx.Message)
 
             ' エラーの場合
             Return "-"
@@ -1033,7 +1033,7 @@ Public Class QCDB
 
             ' メッセージは上書きしない
             LogWriter.WriteActionLog(LogWriter.OccuerdPointID.QC, CLASS_NAME, EventLogEntryType.Error, objEx.Message)
-            QCCommon.OutputLog(CLASS_NAME, "GetReagentTypeName", 1, objEx.Message)
+            QCCommon.OutputLog(CLASS_NAME, "GetReagentTypeName", ErrorLevel.ErrorLevel1, objEx.Message)
 
             ' エラーの場合
             Return "-"
