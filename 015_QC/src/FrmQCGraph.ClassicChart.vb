@@ -196,7 +196,7 @@ Partial Public Class FrmQCGraph
                 iRet = db.GetSerialNoList(_byotoID, _aryMachineInfo)
                 ' Return value 2 is the error case. Here the form stays open, while later read
                 ' errors close it.
-                If iRet = 2 Then
+                If iRet = QCDB.DB_RET_ERR Then
                     WriteActionLog(OccuerdPointID.Exception, CLASS_NAME, EventLogEntryType.Error, QCDB.Message())
 
                     QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", ErrorLevel.ErrorLevel1, "Error occurred when obtaining serial No list." + QCDB.Message())
@@ -457,7 +457,7 @@ Partial Public Class FrmQCGraph
 
                 'データ読込
                 iRet = db.GetQCDataList(_arySerialNo(iSerialcnt_display), _startDate, _endDate, m_db)
-                If iRet = 2 Then
+                If iRet = QCDB.DB_RET_ERR Then
                     WriteActionLog(OccuerdPointID.Exception, CLASS_NAME, EventLogEntryType.Error, QCDB.Message())
 
                     QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control data." + QCDB.Message())
@@ -520,7 +520,7 @@ Partial Public Class FrmQCGraph
 
                 '最大値の取得
                 iRet = db.GetMaxValue(_arySerialNo(iSerialcnt_display), _startDate, _endDate, dMaxValue)
-                If iRet = 2 Then
+                If iRet = QCDB.DB_RET_ERR Then
                     WriteActionLog(OccuerdPointID.Exception, CLASS_NAME, EventLogEntryType.Error, QCDB.Message())
 
                     QCCommon.OutputLog(CLASS_NAME, "UpdateGraph", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control maximum data." + QCDB.Message())

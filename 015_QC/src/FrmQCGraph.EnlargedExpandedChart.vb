@@ -248,7 +248,7 @@ Partial Public Class FrmQCGraph
              , dsGraph)
             '''''''''''''''''''''''''''''''決定''''''''''''''''''''''''''''''''''''''''
             'Fatal error print
-            If ngRetGetDayData = 2 Then
+            If ngRetGetDayData = QCDB.DB_RET_ERR Then
                 LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.QUANTITATION, CLASS_NAME, _
                EventLogEntryType.Error, QCDB.Message())
                 OutputLog(CLASS_NAME, "ShowGraphExpFull", _

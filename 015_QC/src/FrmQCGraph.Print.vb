@@ -148,7 +148,7 @@ Partial Public Class FrmQCGraph
             Dim codeList As New ArrayList()
             result = dbUtil.GetSerialNoOnlyList(QCChartByotoId, codeList)
             ' A result of 2 is only logged; the image cleanup and window restore still go ahead.
-            If result = 2 Then
+            If result = QCDB.DB_RET_ERR Then
                 LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.FileIO, CLASS_NAME, EventLogEntryType.Error, QCDB.Message())
                 QCCommon.OutputLog(CLASS_NAME, "Printout", ErrorLevel.ErrorLevel1, "Print error" & QCDB.Message())
             End If

@@ -81,7 +81,7 @@ Partial Public Class FrmQCGraph
 
                 ' A return value of 2 from QCDB means failure. Unlike a data-list failure, this
                 ' path leaves the form open.
-                If k = 2 Then
+                If k = QCDB.DB_RET_ERR Then
                     'Output the log of an error
                     LogLib.LogWriter.WriteActionLog(CommonConst.OP_ERROR_DB, _
                                                     CLASS_NAME, _
@@ -404,7 +404,7 @@ Partial Public Class FrmQCGraph
                                     Me._endDate, _
                                     dsDataList)
                 'when error occurs
-                If k = 2 Then
+                If k = QCDB.DB_RET_ERR Then
                     'Output the log of an error
                     LogLib.LogWriter.WriteActionLog(CommonConst.OP_ERROR_DB, _
                                                     CLASS_NAME, _

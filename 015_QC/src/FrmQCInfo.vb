@@ -110,12 +110,12 @@ Public Class FrmQCInfo
             intRet = clsDB.GetQCData(measDay, byotoCd, qcMeasSerial, recQCData)
             ' Only 2 (error) and 3 (not registered) stop the display; any other return value is
             ' treated as success.
-            If intRet = 2 Then
+            If intRet = QCDB.DB_RET_ERR Then
                 'データ取得時異常終了
                 QC.Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." & QCDB.Message(), Nothing)
                 Me.Close()
                 Exit Sub
-            ElseIf intRet = 3 Then
+            ElseIf intRet = QCDB.DB_RET_NO_REC Then
                 'データが取得できなかった場合はそのまま終了
                 QC.Common.MSGB.ShowErrorMSGBox("Quality control data is not registered." & QCDB.Message(), Nothing)
                 Me.Close()
@@ -225,7 +225,7 @@ Public Class FrmQCInfo
                 qcMeasSerial = _dataKey.Split(","c)(2)
                 clsQCDB = New QCDB
                 intRet = clsQCDB.DeleteQCData(measDay, byotoCd, qcMeasSerial)
-                If intRet = 2 Then
+                If intRet = QCDB.DB_RET_ERR Then
                     QC.Common.MSGB.ShowErrorMSGBox("Error occurred when deleting data." & QCDB.Message(), Nothing)
                     Exit Sub
                 End If
@@ -345,7 +345,7 @@ Public Class FrmQCInfo
                     intRet = clsQCDB.DeleteQCData(measDay, byotoCd, qcMeasSerial)
                     ' Only a return of 2 counts as a failure; every other value is reported as
                     ' deleted.
-                    If intRet = 2 Then
+                    If intRet = QCDB.DB_RET_ERR Then
                         QC.Common.MSGB.ShowErrorMSGBox("Error occurred when deleting data." & QCDB.Message(), Nothing)
                         Exit Sub
                     End If

@@ -175,7 +175,7 @@ Public Class FrmQCMain
             _byotoInfo = New QCDB.ByotoInfo
             Dim ret As Integer = db.GetByotoInfo(_byotoInfo)
 
-            If ret = 2 Then
+            If ret = QCDB.DB_RET_ERR Then
                 LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when obtaining ward information." + QCDB.Message())
                 QCCommon.OutputLog(CLASS_NAME, "UpdateByotoList", ErrorLevel.ErrorLevel1, "Error occurred when obtaining ward information." + QCDB.Message())
                 Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining ward information." + QCDB.Message(), Nothing)
@@ -240,7 +240,7 @@ Public Class FrmQCMain
 
             Dim ret As Integer = db.GetSerialNoList(byotoId, serialNoList)
 
-            If ret = 2 Then
+            If ret = QCDB.DB_RET_ERR Then
                 LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when obtaining serial No list." + QCDB.Message())
                 QCCommon.OutputLog(CLASS_NAME, "UpdateSerialNoList", ErrorLevel.ErrorLevel1, "Error occurred when obtaining serial No list." + QCDB.Message())
                 Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining serial No list." + QCDB.Message(), Nothing)
@@ -302,7 +302,7 @@ Public Class FrmQCMain
 
             Dim i As Integer = db.GetQCDataList(serialNo, byotoId, _startDate, _endDate, dtset, "")
 
-            If i = 2 Then
+            If i = QCDB.DB_RET_ERR Then
                 LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when obtaining quality control data." + QCDB.Message())
                 QCCommon.OutputLog(CLASS_NAME, "UpdateGridData", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control data." + QCDB.Message())
                 Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." + QCDB.Message(), Nothing)
@@ -506,7 +506,7 @@ Public Class FrmQCMain
 
                     ret = db.DeleteQCData(measDay, serialNo, byotoId)
 
-                    If ret = 2 Then
+                    If ret = QCDB.DB_RET_ERR Then
                         LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when deleting data." + QCDB.Message())
                         QCCommon.OutputLog(CLASS_NAME, "GridQCData_CellContentClick", ErrorLevel.ErrorLevel1, "Error occurred when deleting data." + QCDB.Message())
                         Common.MSGB.ShowErrorMSGBox("Error occurred when deleting data." + QCDB.Message(), Nothing)
@@ -882,7 +882,7 @@ Public Class FrmQCMain
                 ' the grid. Ward, meter and period filters are the same as the grid's.
                 ret = db.GetQCDataList(meter, byotoId, Me._startDate, Me._endDate, dtSet, My.Settings.QC_PRINT_SORT_DIV)
 
-                If ret = 2 Then
+                If ret = QCDB.DB_RET_ERR Then
                     LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when obtaining quality control data." + QCDB.Message())
                     QCCommon.OutputLog(CLASS_NAME, "Printout", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control data." + QCDB.Message())
                     Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." + QCDB.Message(), Nothing)
@@ -1085,7 +1085,7 @@ Public Class FrmQCMain
 
             outputCnt = db.GetQCDataList(strSerialNo, strByotoId, _startDate, _endDate, dtset, "")
 
-            If outputCnt = 2 Then
+            If outputCnt = QCDB.DB_RET_ERR Then
                 LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when obtaining quality control data." + QCDB.Message())
                 QCCommon.OutputLog(CLASS_NAME, "OutputCsv", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control data." + QCDB.Message())
                 Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." + QCDB.Message(), Nothing)
