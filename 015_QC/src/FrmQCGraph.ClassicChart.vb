@@ -282,8 +282,8 @@ Partial Public Class FrmQCGraph
             If _UnitFlg <> "1" Then
                 ' When the unit flag is not "1", the axis is built in the converted (mmol/L) unit,
                 ' matching the label chosen below.
-                dBaseMax = Convert.ToDouble(MathCalc.GetTransValuemmol(dBaseMax))
-                dBaseScale = Convert.ToDouble(MathCalc.GetTransValuemmol(dBaseScale))
+                dBaseMax = MathCalc.GetTransValuemmol(dBaseMax)
+                dBaseScale = MathCalc.GetTransValuemmol(dBaseScale)
             End If
             maxPrice = dBaseMax
             minPrice = dBaseMin
@@ -534,7 +534,7 @@ Partial Public Class FrmQCGraph
                 If dMaxValue > 0 Then
                     If _UnitFlg <> "1" Then
                         ' Converted so it compares in the same unit as dBaseMax.
-                        dMaxValue = Convert.ToDouble(MathCalc.GetTransValuemmol(dMaxValue))
+                        dMaxValue = MathCalc.GetTransValuemmol(dMaxValue)
                     End If
 
                     ' 上限がキリのいい数になる様調整

@@ -223,7 +223,7 @@ Partial Public Class FrmQCGraph
             Dim retVal As String = ""
             Dim strByotoName As String = ""
             If _byotoInfo.UseKbn = "1" Then
-                strByotoName = TxtByotoName.Text.ToString() & ""
+                strByotoName = TxtByotoName.Text
                 If (Not strByotoName.Equals("Ward is not set")) And (Not strByotoName.Equals("All")) Then
                     For i As Integer = 0 To _byotoInfo.ByotoList.Count - 1 Step 1
                         If (strByotoName.Equals(DirectCast(_byotoInfo.ByotoList(i), QCDB.ByotoListInfo).ByotoName)) Then
@@ -253,7 +253,7 @@ Partial Public Class FrmQCGraph
     ''' </summary>
     Private Function GetSerialNo() As String
         Try
-            Dim strSerialNoDes As String = TxtSerialNo.Text.ToString
+            Dim strSerialNoDes As String = TxtSerialNo.Text
             Return strSerialNoDes.Substring(0, strSerialNoDes.IndexOf(" "))
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Logic, CLASS_NAME, EventLogEntryType.Error, ex.Message)
