@@ -121,7 +121,7 @@ Public Partial Class R005Row
 
             ' The result is the day before prmStartDate plus 235959, the last second before the
             ' start. A start on the first of a month gives the last day of the previous month.
-            getEndDateDate = CStr(Format(DateAdd(DateInterval.Day, -1, CDate(Common.Text.GetFormatDateTime(prmStartDate ))), "yyyyMMdd") & precTime)
+            getEndDateDate = Format(DateAdd(DateInterval.Day, -1, CDate(Common.Text.GetFormatDateTime(prmStartDate ))), "yyyyMMdd") & precTime
 
         Catch ex As Exception
 
@@ -146,7 +146,7 @@ Public Partial Class R005Row
 
             ' This goes one month back and appends 000000. DateAdd clamps to the month's end, so
             ' an end on the 31st that follows a 30-day month gives the 30th.
-            getStartDate = CStr(Format(DateAdd(DateInterval.Month, -1, CDate(Common.Text.GetFormatDateTime(prmEndDate))), "yyyyMMdd") & precTime)
+            getStartDate = Format(DateAdd(DateInterval.Month, -1, CDate(Common.Text.GetFormatDateTime(prmEndDate))), "yyyyMMdd") & precTime
 
         Catch ex As Exception
 
