@@ -332,8 +332,7 @@ Public Class POCTCommon
     End Function
 
     Public Function IsAllDownLoad2() As Boolean
-        Dim result As Boolean = DataEnvironmentRec.AllDownLoad2 = "1"
-        Return result
+        Return DataEnvironmentRec.AllDownLoad2 = "1"
     End Function
 
 
