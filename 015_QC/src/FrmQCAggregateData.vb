@@ -95,7 +95,7 @@ Public Class FrmQCAggregateData
                 ' for "All".
                 _byotoID = CInt(strByotoID)
             Catch ex As Exception
-                _byotoID = CInt("-2")
+                _byotoID = CInt(QCConstants.BYOTO_ID_ALL)
             End Try
 
             _byotoName = strByotoName
@@ -545,7 +545,7 @@ Public Class FrmQCAggregateData
             Dim serialList As New ArrayList
             Dim db As QCDB = New QCDB
 
-            Dim byotoID As String = "-2"
+            Dim byotoID As String = QCConstants.BYOTO_ID_ALL
 
             byotoID = GetByotoID()
 
@@ -1078,7 +1078,7 @@ Public Class FrmQCAggregateData
             Dim byotoName As String = ""
 
             ' 各変数の初期化
-            _byotoID = CInt("-2")
+            _byotoID = CInt(QCConstants.BYOTO_ID_ALL)
 
             ' 選択モード"1"の場合、設定から取得する
             If _byotoInfo.UseKbn = "1" Then
@@ -1102,16 +1102,16 @@ Public Class FrmQCAggregateData
                     ' 「未設定のもの」すなわちNullが選択された場合
                     If byotoName.Equals("Ward is not set") Then
                         ' 病棟ID："-1"
-                        byotoID = "-1"
+                        byotoID = QCConstants.BYOTO_ID_UNSET
                         ' 「全て」が選択された場合
                     Else
                         ' 病棟ID："-2"
-                        byotoID = "-2"
+                        byotoID = QCConstants.BYOTO_ID_ALL
                     End If
                 End If
             Else
                 ' 選択モード"0"の場合、病棟は「全て」
-                byotoID = "-9"
+                byotoID = QCConstants.BYOTO_ID_OFF
             End If
 
             _byotoID = CInt(byotoID)
@@ -1123,7 +1123,7 @@ Public Class FrmQCAggregateData
             ' ローカルLOG出力
             QCCommon.OutputLog(CLASS_NAME, "GetByotoID", QCSystem.ErrorLevel.ERROR, ex.Message)
             ' 「全て」を返す
-            GetByotoID = "-9"
+            GetByotoID = QCConstants.BYOTO_ID_OFF
         End Try
 
     End Function

@@ -232,18 +232,18 @@ Partial Public Class FrmQCGraph
                         End If
                     Next
                 ElseIf (strByotoName.Equals("Ward is not set")) Then
-                    retVal = "-1"
+                    retVal = QCConstants.BYOTO_ID_UNSET
                 Else
-                    retVal = "-2"
+                    retVal = QCConstants.BYOTO_ID_ALL
                 End If
             Else
-                retVal = "-9"
+                retVal = QCConstants.BYOTO_ID_OFF
             End If
             Return retVal
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.Logic, CLASS_NAME, EventLogEntryType.Error, ex.Message)
             QCCommon.OutputLog(CLASS_NAME, "GetByotoID", ErrorLevel.ErrorLevel1, ex.Message)
-            Return "-9"
+            Return QCConstants.BYOTO_ID_OFF
         End Try
 
     End Function

@@ -816,13 +816,13 @@ Public Class FrmQCMain
                     Next
                 Else
                     If strByotoText.Equals(NO_ENTRY_DATA) Then
-                        byotoId = "-1"
+                        byotoId = QCConstants.BYOTO_ID_UNSET
                     Else
-                        byotoId = "-2"
+                        byotoId = QCConstants.BYOTO_ID_ALL
                     End If
                 End If
             Else
-                byotoId = "-9"
+                byotoId = QCConstants.BYOTO_ID_OFF
             End If
 
             Return byotoId
@@ -830,7 +830,7 @@ Public Class FrmQCMain
         Catch ex As Exception
             LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, ex.Message)
             QCCommon.OutputLog(CLASS_NAME, "GetByotoID", ErrorLevel.ErrorLevel1, ex.Message)
-            Return "-9"
+            Return QCConstants.BYOTO_ID_OFF
         End Try
     End Function
 
