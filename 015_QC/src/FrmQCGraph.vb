@@ -167,39 +167,39 @@ Partial Public Class FrmQCGraph
 
             Dim nLineNum As Integer = 6
 
-            Dim sUnitDisp As String = "Meiryo"
+            Dim sFontName As String = "Meiryo"
 
 
             'Scale and offset of each control level (mg/dL)
-            Dim nHorizontalGGTMax As Double = 750
-            Dim nHorizontalGGTMin As Double = 0
-            Dim nGGTMeanY As Double = 125
-            Dim nGGTMeanYOffset As Double = 300
+            Dim nHighRangeMax As Double = 750
+            Dim nHighRangeMin As Double = 0
+            Dim nHighRangeStep As Double = 125
+            Dim nHighOffsetY As Double = 300
 
-            Dim nHorizontalALPMax As Double = 240
-            Dim nHorizontalALPMin As Double = 0
-            Dim nALPMeanY As Double = 40
-            Dim nALPMeanYOffset As Double = 0
+            Dim nNormalRangeMax As Double = 240
+            Dim nNormalRangeMin As Double = 0
+            Dim nNormalRangeStep As Double = 40
+            Dim nNormalOffsetY As Double = 0
 
-            Dim nHorizontalTotalMax As Double = 120
-            Dim nHorizontalTotalMin As Double = 0
-            Dim nTotalMeanY As Double = 20
-            Dim nTotalMeanYOffset As Double = -25
+            Dim nLowRangeMax As Double = 120
+            Dim nLowRangeMin As Double = 0
+            Dim nLowRangeStep As Double = 20
+            Dim nLowOffsetY As Double = -25
 
             ' In mmol/L mode only the maxima are converted. The offsets stay in mg/dL because they
             ' are applied before the values themselves are converted.
             If Not _UnitFlg = "1" Then
-                nHorizontalGGTMax = MathCalc.GetTransValuemmol(750)
-                nHorizontalGGTMin = 0
-                nGGTMeanY = MathCalc.GetTransValuemmol(125)
+                nHighRangeMax = MathCalc.GetTransValuemmol(750)
+                nHighRangeMin = 0
+                nHighRangeStep = MathCalc.GetTransValuemmol(125)
 
-                nHorizontalALPMax = MathCalc.GetTransValuemmol(240)
-                nHorizontalALPMin = 0
-                nALPMeanY = MathCalc.GetTransValuemmol(40)
+                nNormalRangeMax = MathCalc.GetTransValuemmol(240)
+                nNormalRangeMin = 0
+                nNormalRangeStep = MathCalc.GetTransValuemmol(40)
 
-                nHorizontalTotalMax = MathCalc.GetTransValuemmol(120)
-                nHorizontalTotalMin = 0
-                nTotalMeanY = MathCalc.GetTransValuemmol(20)
+                nLowRangeMax = MathCalc.GetTransValuemmol(120)
+                nLowRangeMin = 0
+                nLowRangeStep = MathCalc.GetTransValuemmol(20)
             End If
 
             'Symbol size
@@ -290,28 +290,28 @@ Partial Public Class FrmQCGraph
             Dim penBaseLineDate As New Pen(ColorTranslator.FromHtml("#D9D9D9"))
             Dim penHorizontalLine As New Pen(ColorTranslator.FromHtml("#000000")) 'Pen of dark horizontal line
             ' Shared by the limit ticks of all three reagent types.
-            Dim penTotal As New Pen(Color.Black)
-            Dim penALP As New Pen(Color.Orange)
-            Dim penGGT As New Pen(Color.MediumPurple)
-            Dim penMean As New Pen(Color.CornflowerBlue)
+            Dim penLimit As New Pen(Color.Black)
+            Dim penLow As New Pen(Color.Orange)
+            Dim penNormal As New Pen(Color.MediumPurple)
+            Dim penHigh As New Pen(Color.CornflowerBlue)
             ' Alpha 64 makes this pen translucent. Its width is set to the graph width before use,
             ' so one vertical line through the centre tints the whole plot area.
             Dim penSeparate As New Pen(Color.FromArgb(64, ColorTranslator.FromHtml("#E4E4E4")))
 
             'Brush
-            Dim sbBrushALP As New SolidBrush(Color.Orange)
-            Dim sbBrushGGT As New SolidBrush(Color.MediumPurple)
-            Dim sbBrushMean As New SolidBrush(Color.CornflowerBlue)
+            Dim sbBrushLow As New SolidBrush(Color.Orange)
+            Dim sbBrushNormal As New SolidBrush(Color.MediumPurple)
+            Dim sbBrushHigh As New SolidBrush(Color.CornflowerBlue)
             Dim sbBrushAlarm As New SolidBrush(Color.Red)
             Dim sbBrushSunday As New SolidBrush(ColorTranslator.FromHtml("#FF3300"))
             Dim sbBrushSaturday As New SolidBrush(ColorTranslator.FromHtml("#0066FF"))
 
             'Font
-            Dim fontTotalScale As New Font(sUnitDisp, CSng(nPrecAvg))
-            Dim fontLimitScale As New Font(sUnitDisp, CSng(nPrecLimit))
-            Dim fontUnit As New Font(sUnitDisp, CSng(nPrecAvg))
-            Dim fontKikiNo As New Font(sUnitDisp, CSng(nPrecLimit))
-            Dim fontMaxMin As New Font(sUnitDisp, CSng(nPrecAvg))
+            Dim fontTotalScale As New Font(sFontName, CSng(nPrecAvg))
+            Dim fontLimitScale As New Font(sFontName, CSng(nPrecLimit))
+            Dim fontUnit As New Font(sFontName, CSng(nPrecAvg))
+            Dim fontKikiNo As New Font(sFontName, CSng(nPrecLimit))
+            Dim fontMaxMin As New Font(sFontName, CSng(nPrecAvg))
 
             ' Created after the width and height adjustments so the shared bitmap matches the
             ' final PictureBox size.
@@ -761,7 +761,7 @@ Partial Public Class FrmQCGraph
                 ''''''''''''''''''''''''''''''
                 qcdv.Table = dsDataList.Tables(0)
                 ' Type 1 is the Low control. It is drawn with the orange pen and brush on the
-                ' Total scale.
+                ' Low scale.
                 qcdv.RowFilter = "REAGENT_TYPE = " & 1
                 'Fix the order of data measured at the same time
                 qcdv.Sort = "MEAS_DAY, MEAS_TIME"
@@ -770,24 +770,24 @@ Partial Public Class FrmQCGraph
 
                     For i As Integer = 0 To qcdv.Count - 1 Step 1
                         'Acquisition of data 
-                        Dim dataTotal As New QCDB.QCDataInfo
+                        Dim dataLow As New QCDB.QCDataInfo
                         ' Copies this row's fields into the info object read below.
-                        qcd.SetQCDataInfo(qcdv(i).Row, dataTotal)
+                        qcd.SetQCDataInfo(qcdv(i).Row, dataLow)
 
-                        sValue = CStr(dataTotal.MeasValue)
-                        sLower = dataTotal.LowerLimit
-                        sUpper = dataTotal.UpperLimit
-                        sDate = dataTotal.MeasDay
-                        sTime = dataTotal.MeasTime
-                        nQCPass = dataTotal.QCPass
+                        sValue = CStr(dataLow.MeasValue)
+                        sLower = dataLow.LowerLimit
+                        sUpper = dataLow.UpperLimit
+                        sDate = dataLow.MeasDay
+                        sTime = dataLow.MeasTime
+                        nQCPass = dataLow.QCPass
                         ' These conversions sit outside the per-row Try, so a value that CDbl
                         ' cannot parse ends the whole drawing through the outer handler instead
                         ' of skipping the row. A limit that cannot be parsed is left as it is, and
                         ' its tick is skipped below. The offset is added in mg/dL, before any
                         ' mmol conversion.
-                        sValue = CStr(CDbl(sValue) + nTotalMeanYOffset)
-                        If IsNumeric(sLower) Then sLower = CStr(CDbl(sLower) + nTotalMeanYOffset)
-                        If IsNumeric(sUpper) Then sUpper = CStr(CDbl(sUpper) + nTotalMeanYOffset)
+                        sValue = CStr(CDbl(sValue) + nLowOffsetY)
+                        If IsNumeric(sLower) Then sLower = CStr(CDbl(sLower) + nLowOffsetY)
+                        If IsNumeric(sUpper) Then sUpper = CStr(CDbl(sUpper) + nLowOffsetY)
 
                         Try
                             If Not _UnitFlg = "1" Then
@@ -797,7 +797,7 @@ Partial Public Class FrmQCGraph
                             End If
 
                             'Number of days from start date
-                            dDate = DateTime.Parse(dataTotal.MeasDayConv)
+                            dDate = DateTime.Parse(dataLow.MeasDayConv)
                             ' Whole days from the start date. This selects the day column.
                             nDateNum = CInt(DateDiff(DateInterval.Day, startDate, dDate, Microsoft.VisualBasic.FirstDayOfWeek.Sunday, Microsoft.VisualBasic.FirstWeekOfYear.Jan1))
 
@@ -806,27 +806,27 @@ Partial Public Class FrmQCGraph
                             'Pic
                             fPlotXPic = fLeftTop_ForPic_XPosition + nTextSpaceHoldY * nDateNum + QCCommon.GetSecond(sTime) * nTextSpaceHoldY / 86400
                             'Coordinate in y-range
-                            fPlotY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nHorizontalTotalMax)
+                            fPlotY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nLowRangeMax)
                             'Pic
-                            fPlotYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nHorizontalTotalMax)
+                            fPlotYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nLowRangeMax)
 
                             'Data line
                             If nLowAlarmNum > 0 Then
                                 ' The connecting line is drawn before this point's symbol so the
                                 ' symbol sits on top. The previous symbol is redrawn further down
                                 ' because this new segment covers half of it.
-                                pictureGraphics.DrawLine(penALP, fPrevX, fPrevY, fPlotX, fPlotY)
+                                pictureGraphics.DrawLine(penLow, fPrevX, fPrevY, fPlotX, fPlotY)
                                 'pic
-                                picGraphics.DrawLine(penALP, fPrevXPic, fPrevYPic, fPlotXPic, fPlotYPic)
+                                picGraphics.DrawLine(penLow, fPrevXPic, fPrevYPic, fPlotXPic, fPlotYPic)
                             End If
 
                             ' Any nonzero QCPass draws the symbol red, while only a QCPass of
                             ' exactly 1 is counted as NG further down.
                             If nQCPass = 0 Then
                                 ' This data is OK(Quality Control passed)
-                                pictureGraphics.FillEllipse(sbBrushALP, CSng(fPlotX - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                pictureGraphics.FillEllipse(sbBrushLow, CSng(fPlotX - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                                 'Pic 
-                                picGraphics.FillEllipse(sbBrushALP, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                picGraphics.FillEllipse(sbBrushLow, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                             Else
                                 ' This data is NG(Quality Control error)
                                 pictureGraphics.FillEllipse(sbBrushAlarm, CSng(fPlotX - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
@@ -844,12 +844,12 @@ Partial Public Class FrmQCGraph
                                 ' Only the x of the tick is set outside the drawing call. If the
                                 ' Catch fires, the y values are set to -1.
                                 fLowerX = fPlotX - nSymbolSize / 2
-                                fLowerY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nHorizontalTotalMax)
+                                fLowerY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nLowRangeMax)
                                 fLowerXPic = fPlotXPic - nSymbolSize / 2
-                                fLowerYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nHorizontalTotalMax)
-                                pictureGraphics.DrawLine(penTotal, fLowerX, fLowerY, fLowerX + nSymbolSize, fLowerY)
+                                fLowerYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nLowRangeMax)
+                                pictureGraphics.DrawLine(penLimit, fLowerX, fLowerY, fLowerX + nSymbolSize, fLowerY)
                                 'Pic
-                                picGraphics.DrawLine(penTotal, fLowerXPic, fLowerYPic, fLowerXPic + nSymbolSize, fLowerYPic)
+                                picGraphics.DrawLine(penLimit, fLowerXPic, fLowerYPic, fLowerXPic + nSymbolSize, fLowerYPic)
                             Catch ex As Exception
                                 ' -1 marks the lower limit as not drawn, so the redraw of the
                                 ' previous limit skips it.
@@ -860,12 +860,12 @@ Partial Public Class FrmQCGraph
                             'Display the upper limit
                             Try
                                 fUpperX = fPlotX - nSymbolSize / 2
-                                fUpperY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nHorizontalTotalMax)
+                                fUpperY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nLowRangeMax)
                                 fUpperXPic = fPlotXPic - nSymbolSize / 2
-                                fUpperYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nHorizontalTotalMax)
-                                pictureGraphics.DrawLine(penTotal, fUpperX, fUpperY, fUpperX + nSymbolSize, fUpperY)
+                                fUpperYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nLowRangeMax)
+                                pictureGraphics.DrawLine(penLimit, fUpperX, fUpperY, fUpperX + nSymbolSize, fUpperY)
                                 'Pic
-                                picGraphics.DrawLine(penTotal, fUpperXPic, fUpperYPic, fUpperXPic + nSymbolSize, fUpperYPic)
+                                picGraphics.DrawLine(penLimit, fUpperXPic, fUpperYPic, fUpperXPic + nSymbolSize, fUpperYPic)
                             Catch ex As Exception
                                 fUpperY = -1
                                 fUpperYPic = -1
@@ -879,9 +879,9 @@ Partial Public Class FrmQCGraph
                                 'Draw the previous symbol again over the line
                                 If nOldQCPass = 0 Then
                                     ' This data is OK(Quality Control passed)
-                                    pictureGraphics.FillEllipse(sbBrushALP, CSng(fPrevX - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                    pictureGraphics.FillEllipse(sbBrushLow, CSng(fPrevX - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                                     'Pic
-                                    picGraphics.FillEllipse(sbBrushALP, CSng(fPrevXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                    picGraphics.FillEllipse(sbBrushLow, CSng(fPrevXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                                 Else
                                     ' This data is NG(Quality Control error)
                                     pictureGraphics.FillEllipse(sbBrushAlarm, CSng(fPrevX - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
@@ -895,9 +895,9 @@ Partial Public Class FrmQCGraph
                                 Try
                                     ' Only a limit that was drawn (y not set to -1) is redrawn.
                                     If fPrevLowerY >= 0 Then
-                                        pictureGraphics.DrawLine(penTotal, fPrevLowerX, fPrevLowerY, fPrevLowerX + nSymbolSize, fPrevLowerY)
+                                        pictureGraphics.DrawLine(penLimit, fPrevLowerX, fPrevLowerY, fPrevLowerX + nSymbolSize, fPrevLowerY)
                                         'Pic
-                                        picGraphics.DrawLine(penTotal, fPrevLowerXPic, fPrevLowerYPic, fPrevLowerXPic + nSymbolSize, fPrevLowerYPic)
+                                        picGraphics.DrawLine(penLimit, fPrevLowerXPic, fPrevLowerYPic, fPrevLowerXPic + nSymbolSize, fPrevLowerYPic)
                                     End If
                                 Catch ex As Exception
 
@@ -906,9 +906,9 @@ Partial Public Class FrmQCGraph
                                 'Previous upper limit
                                 Try
                                     If fPrevUpperY >= 0 Then
-                                        pictureGraphics.DrawLine(penTotal, fPrevUpperX, fPrevUpperY, fPrevUpperX + nSymbolSize, fPrevUpperY)
+                                        pictureGraphics.DrawLine(penLimit, fPrevUpperX, fPrevUpperY, fPrevUpperX + nSymbolSize, fPrevUpperY)
                                         'Pic
-                                        picGraphics.DrawLine(penTotal, fPrevUpperXPic, fPrevUpperYPic, fPrevUpperXPic + nSymbolSize, fPrevUpperYPic)
+                                        picGraphics.DrawLine(penLimit, fPrevUpperXPic, fPrevUpperYPic, fPrevUpperXPic + nSymbolSize, fPrevUpperYPic)
                                     End If
                                 Catch ex As Exception
 
@@ -958,7 +958,7 @@ Partial Public Class FrmQCGraph
                 ''''''''''''''''''''''''''''
                 qcdv.Table = dsDataList.Tables(0)
                 ' Type 2 is the Normal control. It is drawn with the purple pen and brush on the
-                ' ALP scale.
+                ' Normal scale.
                 qcdv.RowFilter = "REAGENT_TYPE = " & 2
                 'Fix the order of data measured at the same time
                 qcdv.Sort = "MEAS_DAY, MEAS_TIME"
@@ -966,21 +966,21 @@ Partial Public Class FrmQCGraph
                 If qcdv.Count > 0 Then
                     For i As Integer = 0 To qcdv.Count - 1 Step 1
                         'Acquisition of data
-                        Dim dataStatic As New QCDB.QCDataInfo
-                        qcd.SetQCDataInfo(qcdv(i).Row, dataStatic)
+                        Dim dataNormal As New QCDB.QCDataInfo
+                        qcd.SetQCDataInfo(qcdv(i).Row, dataNormal)
 
-                        sValue = CStr(dataStatic.MeasValue)
-                        sLower = dataStatic.LowerLimit
-                        sUpper = dataStatic.UpperLimit
-                        sDate = dataStatic.MeasDay
-                        sTime = dataStatic.MeasTime
-                        nQCPass = dataStatic.QCPass
+                        sValue = CStr(dataNormal.MeasValue)
+                        sLower = dataNormal.LowerLimit
+                        sUpper = dataNormal.UpperLimit
+                        sDate = dataNormal.MeasDay
+                        sTime = dataNormal.MeasTime
+                        nQCPass = dataNormal.QCPass
                         ' Conversions outside the per-row Try: a non-numeric value here ends the
                         ' whole drawing through the outer handler; a limit that cannot be parsed
                         ' only loses its tick.
-                        sValue = CStr(CDbl(sValue) + nALPMeanYOffset)
-                        If IsNumeric(sLower) Then sLower = CStr(CDbl(sLower) + nALPMeanYOffset)
-                        If IsNumeric(sUpper) Then sUpper = CStr(CDbl(sUpper) + nALPMeanYOffset)
+                        sValue = CStr(CDbl(sValue) + nNormalOffsetY)
+                        If IsNumeric(sLower) Then sLower = CStr(CDbl(sLower) + nNormalOffsetY)
+                        If IsNumeric(sUpper) Then sUpper = CStr(CDbl(sUpper) + nNormalOffsetY)
 
                         Try
                             If Not _UnitFlg = "1" Then
@@ -990,7 +990,7 @@ Partial Public Class FrmQCGraph
                             End If
 
                             'Number of days from start date
-                            dDate = DateTime.Parse(dataStatic.MeasDayConv)
+                            dDate = DateTime.Parse(dataNormal.MeasDayConv)
                             nDateNum = CInt(DateDiff(DateInterval.Day, startDate, dDate, Microsoft.VisualBasic.FirstDayOfWeek.Sunday, Microsoft.VisualBasic.FirstWeekOfYear.Jan1))
 
                             'Coordinate in x-range
@@ -998,22 +998,22 @@ Partial Public Class FrmQCGraph
                             'Pic
                             fPlotXPic = fLeftTop_ForPic_XPosition + nTextSpaceHoldY * nDateNum + QCCommon.GetSecond(sTime) * nTextSpaceHoldY / 86400
                             'Coordinate in y-range
-                            fPlotY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nHorizontalALPMax)
+                            fPlotY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nNormalRangeMax)
                             'Pic
-                            fPlotYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nHorizontalALPMax)
+                            fPlotYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nNormalRangeMax)
 
                             'Data line
                             If nNormalAlarmNum > 0 Then
-                                pictureGraphics.DrawLine(penGGT, fPrevX, fPrevY, fPlotX, fPlotY)
+                                pictureGraphics.DrawLine(penNormal, fPrevX, fPrevY, fPlotX, fPlotY)
                                 'Pic 
-                                picGraphics.DrawLine(penGGT, fPrevXPic, fPrevYPic, fPlotXPic, fPlotYPic)
+                                picGraphics.DrawLine(penNormal, fPrevXPic, fPrevYPic, fPlotXPic, fPlotYPic)
                             End If
 
                             If nQCPass = 0 Then
                                 ' This data is OK(Quality Control passed)
-                                pictureGraphics.FillEllipse(sbBrushGGT, CSng(fPlotX - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                pictureGraphics.FillEllipse(sbBrushNormal, CSng(fPlotX - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                                 'Pic
-                                picGraphics.FillEllipse(sbBrushGGT, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                picGraphics.FillEllipse(sbBrushNormal, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                             Else
                                 ' This data is NG(Quality Control error)
                                 pictureGraphics.FillEllipse(sbBrushAlarm, CSng(fPlotX - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
@@ -1026,12 +1026,12 @@ Partial Public Class FrmQCGraph
                             'Display the lower limit
                             Try
                                 fLowerX = fPlotX - nSymbolSize / 2
-                                fLowerY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nHorizontalALPMax)
+                                fLowerY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nNormalRangeMax)
                                 fLowerXPic = fPlotXPic - nSymbolSize / 2
-                                fLowerYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nHorizontalALPMax)
-                                pictureGraphics.DrawLine(penTotal, fLowerX, fLowerY, fLowerX + nSymbolSize, fLowerY)
+                                fLowerYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nNormalRangeMax)
+                                pictureGraphics.DrawLine(penLimit, fLowerX, fLowerY, fLowerX + nSymbolSize, fLowerY)
                                 'Pic
-                                picGraphics.DrawLine(penTotal, fLowerXPic, fLowerYPic, fLowerXPic + nSymbolSize, fLowerYPic)
+                                picGraphics.DrawLine(penLimit, fLowerXPic, fLowerYPic, fLowerXPic + nSymbolSize, fLowerYPic)
                             Catch ex As Exception
                                 fLowerY = -1
                                 fLowerYPic = -1
@@ -1039,12 +1039,12 @@ Partial Public Class FrmQCGraph
                             'Display the upper limit
                             Try
                                 fUpperX = fPlotX - nSymbolSize / 2
-                                fUpperY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nHorizontalALPMax)
+                                fUpperY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nNormalRangeMax)
                                 fUpperXPic = fPlotXPic - nSymbolSize / 2
-                                fUpperYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nHorizontalALPMax)
-                                pictureGraphics.DrawLine(penTotal, fUpperX, fUpperY, fUpperX + nSymbolSize, fUpperY)
+                                fUpperYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nNormalRangeMax)
+                                pictureGraphics.DrawLine(penLimit, fUpperX, fUpperY, fUpperX + nSymbolSize, fUpperY)
                                 'Pic
-                                picGraphics.DrawLine(penTotal, fUpperXPic, fUpperYPic, fUpperXPic + nSymbolSize, fUpperYPic)
+                                picGraphics.DrawLine(penLimit, fUpperXPic, fUpperYPic, fUpperXPic + nSymbolSize, fUpperYPic)
                             Catch ex As Exception
                                 fUpperY = -1
                                 fUpperYPic = -1
@@ -1056,9 +1056,9 @@ Partial Public Class FrmQCGraph
                                 'Draw the previous symbol again over the line
                                 If nOldQCPass = 0 Then
                                     ' This data is OK(Quality Control passed)
-                                    pictureGraphics.FillEllipse(sbBrushGGT, CSng(fPrevX - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                    pictureGraphics.FillEllipse(sbBrushNormal, CSng(fPrevX - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                                     'Pic
-                                    picGraphics.FillEllipse(sbBrushGGT, CSng(fPrevXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                    picGraphics.FillEllipse(sbBrushNormal, CSng(fPrevXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                                 Else
                                     ' This data is NG(Quality Control error)
                                     pictureGraphics.FillEllipse(sbBrushAlarm, CSng(fPrevX - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
@@ -1071,9 +1071,9 @@ Partial Public Class FrmQCGraph
                                 'Previous lower limit
                                 Try
                                     If fPrevLowerY >= 0 Then
-                                        pictureGraphics.DrawLine(penTotal, fPrevLowerX, fPrevLowerY, fPrevLowerX + nSymbolSize, fPrevLowerY)
+                                        pictureGraphics.DrawLine(penLimit, fPrevLowerX, fPrevLowerY, fPrevLowerX + nSymbolSize, fPrevLowerY)
                                         'Pic
-                                        picGraphics.DrawLine(penTotal, fPrevLowerXPic, fPrevLowerYPic, fPrevLowerXPic + nSymbolSize, fPrevLowerYPic)
+                                        picGraphics.DrawLine(penLimit, fPrevLowerXPic, fPrevLowerYPic, fPrevLowerXPic + nSymbolSize, fPrevLowerYPic)
                                     End If
                                 Catch ex As Exception
 
@@ -1082,9 +1082,9 @@ Partial Public Class FrmQCGraph
                                 'Previous upper limit
                                 Try
                                     If fPrevUpperY >= 0 Then
-                                        pictureGraphics.DrawLine(penTotal, fPrevUpperX, fPrevUpperY, fPrevUpperX + nSymbolSize, fPrevUpperY)
+                                        pictureGraphics.DrawLine(penLimit, fPrevUpperX, fPrevUpperY, fPrevUpperX + nSymbolSize, fPrevUpperY)
                                         'Pic
-                                        picGraphics.DrawLine(penTotal, fPrevUpperXPic, fPrevUpperYPic, fPrevUpperXPic + nSymbolSize, fPrevUpperYPic)
+                                        picGraphics.DrawLine(penLimit, fPrevUpperXPic, fPrevUpperYPic, fPrevUpperXPic + nSymbolSize, fPrevUpperYPic)
                                     End If
                                 Catch ex As Exception
 
@@ -1134,7 +1134,7 @@ Partial Public Class FrmQCGraph
                 ''''''''''''''''''''''''''
                 qcdv.Table = dsDataList.Tables(0)
                 ' Type 3 is the High control. It is drawn with the cornflower-blue pen and brush
-                ' on the GGT scale.
+                ' on the High scale.
                 qcdv.RowFilter = "REAGENT_TYPE = " & 3
                 'Fix the order of data measured at the same time
                 qcdv.Sort = "MEAS_DAY, MEAS_TIME"
@@ -1143,19 +1143,19 @@ Partial Public Class FrmQCGraph
                     For i As Integer = 0 To qcdv.Count - 1 Step 1
 
                         'Acquisition of data
-                        Dim dataControl As New QCDB.QCDataInfo
-                        qcd.SetQCDataInfo(qcdv(i).Row, dataControl)
+                        Dim dataHigh As New QCDB.QCDataInfo
+                        qcd.SetQCDataInfo(qcdv(i).Row, dataHigh)
 
-                        sValue = CStr(dataControl.MeasValue)
-                        sLower = dataControl.LowerLimit
-                        sUpper = dataControl.UpperLimit
-                        sDate = dataControl.MeasDay
-                        sTime = dataControl.MeasTime
-                        nQCPass = dataControl.QCPass
-                        ' The GGT offset is added in mg/dL, before any mmol conversion.
-                        sValue = CStr(CDbl(sValue) + nGGTMeanYOffset)
-                        If IsNumeric(sLower) Then sLower = CStr(CDbl(sLower) + nGGTMeanYOffset)
-                        If IsNumeric(sUpper) Then sUpper = CStr(CDbl(sUpper) + nGGTMeanYOffset)
+                        sValue = CStr(dataHigh.MeasValue)
+                        sLower = dataHigh.LowerLimit
+                        sUpper = dataHigh.UpperLimit
+                        sDate = dataHigh.MeasDay
+                        sTime = dataHigh.MeasTime
+                        nQCPass = dataHigh.QCPass
+                        ' The High offset is added in mg/dL, before any mmol conversion.
+                        sValue = CStr(CDbl(sValue) + nHighOffsetY)
+                        If IsNumeric(sLower) Then sLower = CStr(CDbl(sLower) + nHighOffsetY)
+                        If IsNumeric(sUpper) Then sUpper = CStr(CDbl(sUpper) + nHighOffsetY)
 
                         Try
                             If Not _UnitFlg = "1" Then
@@ -1165,7 +1165,7 @@ Partial Public Class FrmQCGraph
                             End If
 
                             'Number of days from start date
-                            dDate = DateTime.Parse(dataControl.MeasDayConv)
+                            dDate = DateTime.Parse(dataHigh.MeasDayConv)
                             nDateNum = CInt(DateDiff(DateInterval.Day, startDate, dDate, Microsoft.VisualBasic.FirstDayOfWeek.Sunday, Microsoft.VisualBasic.FirstWeekOfYear.Jan1))
 
                             'Coordinate in x-range (drawing pixel position) 
@@ -1173,22 +1173,22 @@ Partial Public Class FrmQCGraph
                             'Coordinate in pic x-range (drawing pixel position) 
                             fPlotXPic = fLeftTop_ForPic_XPosition + nTextSpaceHoldY * nDateNum + QCCommon.GetSecond(sTime) * nTextSpaceHoldY / 86400
                             'Coordinate in y-range (drawing pixel position) 
-                            fPlotY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nHorizontalGGTMax)
+                            fPlotY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nHighRangeMax)
                             'Pic Coordinate in y-range
-                            fPlotYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nHorizontalGGTMax)
+                            fPlotYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sValue) / nHighRangeMax)
 
                             'Data line
                             If nHighAlarmNum > 0 Then
-                                pictureGraphics.DrawLine(penMean, fPrevX, fPrevY, fPlotX, fPlotY)
+                                pictureGraphics.DrawLine(penHigh, fPrevX, fPrevY, fPlotX, fPlotY)
                                 'Pic 
-                                picGraphics.DrawLine(penMean, fPrevXPic, fPrevYPic, fPlotXPic, fPlotYPic)
+                                picGraphics.DrawLine(penHigh, fPrevXPic, fPrevYPic, fPlotXPic, fPlotYPic)
                             End If
 
                             If nQCPass = 0 Then
                                 ' This data is OK(Quality Control passed)
-                                pictureGraphics.FillEllipse(sbBrushMean, CSng(fPlotX - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                pictureGraphics.FillEllipse(sbBrushHigh, CSng(fPlotX - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                                 'Pic 
-                                picGraphics.FillEllipse(sbBrushMean, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                picGraphics.FillEllipse(sbBrushHigh, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                             Else
                                 ' This data is NG(Quality Control error)
                                 pictureGraphics.FillEllipse(sbBrushAlarm, CSng(fPlotX - Math.Ceiling(nSymbolSize / 2)), CSng(fPlotY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
@@ -1201,12 +1201,12 @@ Partial Public Class FrmQCGraph
                             'Display lower limit
                             Try
                                 fLowerX = fPlotX - nSymbolSize / 2
-                                fLowerY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nHorizontalGGTMax)
+                                fLowerY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nHighRangeMax)
                                 fLowerXPic = fPlotXPic - nSymbolSize / 2
-                                fLowerYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nHorizontalGGTMax)
-                                pictureGraphics.DrawLine(penTotal, fLowerX, fLowerY, fLowerX + nSymbolSize, fLowerY)
+                                fLowerYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sLower) / nHighRangeMax)
+                                pictureGraphics.DrawLine(penLimit, fLowerX, fLowerY, fLowerX + nSymbolSize, fLowerY)
                                 'Pic 
-                                picGraphics.DrawLine(penTotal, fLowerXPic, fLowerYPic, fLowerXPic + nSymbolSize, fLowerYPic)
+                                picGraphics.DrawLine(penLimit, fLowerXPic, fLowerYPic, fLowerXPic + nSymbolSize, fLowerYPic)
                             Catch ex As Exception
                                 fLowerY = -1
                                 fLowerYPic = -1
@@ -1216,12 +1216,12 @@ Partial Public Class FrmQCGraph
                                 fUpperX = fPlotX - nSymbolSize / 2
                                 ' A -1 in the Catch below marks the tick as not drawn for the
                                 ' later redraw.
-                                fUpperY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nHorizontalGGTMax)
+                                fUpperY = fLeftTop_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nHighRangeMax)
                                 fUpperXPic = fPlotXPic - nSymbolSize / 2
-                                fUpperYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nHorizontalGGTMax)
-                                pictureGraphics.DrawLine(penTotal, fUpperX, fUpperY, fUpperX + nSymbolSize, fUpperY)
+                                fUpperYPic = fLeftTop_ForPic_YPosition + nGraphHeight - CSng(nGraphHeight * CDbl(sUpper) / nHighRangeMax)
+                                pictureGraphics.DrawLine(penLimit, fUpperX, fUpperY, fUpperX + nSymbolSize, fUpperY)
                                 'Pic 
-                                picGraphics.DrawLine(penTotal, fUpperXPic, fUpperYPic, fUpperXPic + nSymbolSize, fUpperYPic)
+                                picGraphics.DrawLine(penLimit, fUpperXPic, fUpperYPic, fUpperXPic + nSymbolSize, fUpperYPic)
                             Catch ex As Exception
                                 fUpperY = -1
                                 fUpperYPic = -1
@@ -1235,9 +1235,9 @@ Partial Public Class FrmQCGraph
                                 'Draw the previous symbol again over the line
                                 If nOldQCPass = 0 Then
                                     ' This data is OK(Quality Control passed)
-                                    pictureGraphics.FillEllipse(sbBrushMean, CSng(fPrevX - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                    pictureGraphics.FillEllipse(sbBrushHigh, CSng(fPrevX - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                                     'Pic 
-                                    picGraphics.FillEllipse(sbBrushMean, CSng(fPrevXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
+                                    picGraphics.FillEllipse(sbBrushHigh, CSng(fPrevXPic - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevYPic - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
                                 Else
                                     ' This data is NG(Quality Control error)
                                     pictureGraphics.FillEllipse(sbBrushAlarm, CSng(fPrevX - Math.Ceiling(nSymbolSize / 2)), CSng(fPrevY - Math.Ceiling(nSymbolSize / 2)), nSymbolSize, nSymbolSize)
@@ -1250,9 +1250,9 @@ Partial Public Class FrmQCGraph
                                 'Previous lower limit
                                 Try
                                     If fPrevLowerY >= 0 Then
-                                        pictureGraphics.DrawLine(penTotal, fPrevLowerX, fPrevLowerY, fPrevLowerX + nSymbolSize, fPrevLowerY)
+                                        pictureGraphics.DrawLine(penLimit, fPrevLowerX, fPrevLowerY, fPrevLowerX + nSymbolSize, fPrevLowerY)
                                         'Pic
-                                        picGraphics.DrawLine(penTotal, fPrevLowerXPic, fPrevLowerYPic, fPrevLowerXPic + nSymbolSize, fPrevLowerYPic)
+                                        picGraphics.DrawLine(penLimit, fPrevLowerXPic, fPrevLowerYPic, fPrevLowerXPic + nSymbolSize, fPrevLowerYPic)
                                     End If
                                 Catch ex As Exception
 
@@ -1261,9 +1261,9 @@ Partial Public Class FrmQCGraph
                                 'Previous upper limit
                                 Try
                                     If fPrevUpperY >= 0 Then
-                                        pictureGraphics.DrawLine(penTotal, fPrevUpperX, fPrevUpperY, fPrevUpperX + nSymbolSize, fPrevUpperY)
+                                        pictureGraphics.DrawLine(penLimit, fPrevUpperX, fPrevUpperY, fPrevUpperX + nSymbolSize, fPrevUpperY)
                                         'Pic
-                                        picGraphics.DrawLine(penTotal, fPrevUpperXPic, fPrevUpperYPic, fPrevUpperXPic + nSymbolSize, fPrevUpperYPic)
+                                        picGraphics.DrawLine(penLimit, fPrevUpperXPic, fPrevUpperYPic, fPrevUpperXPic + nSymbolSize, fPrevUpperYPic)
                                     End If
                                 Catch ex As Exception
 
@@ -1366,9 +1366,9 @@ Partial Public Class FrmQCGraph
                 fPlotX = fRightTop_XPosition - (sizeVal.Width + (nSymbolSize * nPrintMaxText) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
                 fPlotXPic = fRightTop_ForPic_XPosition - (sizeVal.Width + (nSymbolSize * nPrintMaxText) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
 
-                pictureGraphics.FillEllipse(sbBrushALP, CSng(fPlotX - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
+                pictureGraphics.FillEllipse(sbBrushLow, CSng(fPlotX - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
                 'Pic
-                picGraphics.FillEllipse(sbBrushALP, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_ForPic_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
+                picGraphics.FillEllipse(sbBrushLow, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_ForPic_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
 
                 fPlotX = fRightTop_XPosition - (sizeVal.Width + (nSymbolSize * (nPrintMaxText - 1)) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
                 fPlotXPic = fRightTop_ForPic_XPosition - (sizeVal.Width + (nSymbolSize * (nPrintMaxText - 1)) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
@@ -1382,9 +1382,9 @@ Partial Public Class FrmQCGraph
                 fPlotX = fRightTop_XPosition - (sizeVal.Width + (nSymbolSize * nPrintMaxText) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
                 fPlotXPic = fRightTop_ForPic_XPosition - (sizeVal.Width + (nSymbolSize * nPrintMaxText) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
 
-                pictureGraphics.FillEllipse(sbBrushGGT, CSng(fPlotX - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
+                pictureGraphics.FillEllipse(sbBrushNormal, CSng(fPlotX - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
                 'Pic
-                picGraphics.FillEllipse(sbBrushGGT, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_ForPic_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
+                picGraphics.FillEllipse(sbBrushNormal, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_ForPic_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
 
                 fPlotX = fRightTop_XPosition - (sizeVal.Width + (nSymbolSize * (nPrintMaxText - 1)) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
                 fPlotXPic = fRightTop_ForPic_XPosition - (sizeVal.Width + (nSymbolSize * (nPrintMaxText - 1)) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
@@ -1399,9 +1399,9 @@ Partial Public Class FrmQCGraph
                 fPlotX = fRightTop_XPosition - (sizeVal.Width + (nSymbolSize * nPrintMaxText) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
                 fPlotXPic = fRightTop_ForPic_XPosition - (sizeVal.Width + (nSymbolSize * nPrintMaxText) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
 
-                pictureGraphics.FillEllipse(sbBrushMean, CSng(fPlotX - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
+                pictureGraphics.FillEllipse(sbBrushHigh, CSng(fPlotX - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
                 'Pic
-                picGraphics.FillEllipse(sbBrushMean, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_ForPic_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
+                picGraphics.FillEllipse(sbBrushHigh, CSng(fPlotXPic - Math.Ceiling(nSymbolSize / nWriteBSPrintY_3)), fLeftTop_ForPic_YPosition - nWriteBSPrintY, nSymbolSize, nSymbolSize)
 
                 fPlotX = fRightTop_XPosition - (sizeVal.Width + (nSymbolSize * (nPrintMaxText - 1)) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
                 fPlotXPic = fRightTop_ForPic_XPosition - (sizeVal.Width + (nSymbolSize * (nPrintMaxText - 1)) + (nWriteBSPrintY_4 * (nPrintMaxText - 1)) + (nSymbolSize * (nPrintMaxText - 1)))
@@ -1456,8 +1456,8 @@ Partial Public Class FrmQCGraph
             '////////Drawing process of each machine(loop) (end)
 
             pictureGraphics.Dispose()
-            DisposeAll(penBlack, penBaseLineProduct, penBaseLineDate, penHorizontalLine, penTotal, penALP, penGGT, penMean, penSeparate, _
-                       sbBrushALP, sbBrushGGT, sbBrushMean, sbBrushAlarm, sbBrushSunday, sbBrushSaturday, _
+            DisposeAll(penBlack, penBaseLineProduct, penBaseLineDate, penHorizontalLine, penLimit, penLow, penNormal, penHigh, penSeparate, _
+                       sbBrushLow, sbBrushNormal, sbBrushHigh, sbBrushAlarm, sbBrushSunday, sbBrushSaturday, _
                        fontTotalScale, fontLimitScale, fontUnit, fontKikiNo, fontMaxMin)
             ' The shared bitmap is shown only after every machine has been drawn. An error before
             ' this point leaves the old image, and the form closes.
