@@ -69,15 +69,15 @@ Partial Public Class FrmQCGraph
             Dim iImageRow As Integer = 1      '画像数 / 縦行
 
             Dim iColumnNum As Integer     '日付数
-            Dim iMonthName As String      'フォント名
-            Dim fFontSize As Single       'マーカーサイズ
-            Dim GraphPen As Integer       'Y軸目盛数
+            Dim strFontName As String     'フォント名
+            Dim fMarkerSize As Single     'マーカーサイズ
+            Dim iScaleCount As Integer    'Y軸目盛数
 
             Dim dBaseMax As Double        'Y軸最大値の初期値
             Dim dBaseMin As Double        'Y軸最小値の初期値
             Dim dBaseScale As Double      'Y軸目盛の値の初期値
-            Dim maxPrice As Double        'Y軸最大値
-            Dim minPrice As Double        'Y軸最小値
+            Dim dAxisMax As Double        'Y軸最大値
+            Dim dAxisMin As Double        'Y軸最小値
             Dim dScaleValue As Double     'Y軸目盛の値
 
             'グラフの大きさ
@@ -270,8 +270,8 @@ Partial Public Class FrmQCGraph
                 intEndSy = intEndSy / (iImageCnt * 0.7)
             End If
 
-            GraphPen = 6
-            iMonthName = "Meiryo"
+            iScaleCount = 6
+            strFontName = "Meiryo"
 
             'グラフを描画する設定
             dBaseMax = 300
@@ -285,16 +285,16 @@ Partial Public Class FrmQCGraph
                 dBaseMax = MathCalc.GetTransValuemmol(dBaseMax)
                 dBaseScale = MathCalc.GetTransValuemmol(dBaseScale)
             End If
-            maxPrice = dBaseMax
-            minPrice = dBaseMin
+            dAxisMax = dBaseMax
+            dAxisMin = dBaseMin
             dScaleValue = dBaseScale
 
-            fFontSize = 10.0F
+            fMarkerSize = 10.0F
             ' Marker size is 10 for one analyzer, 9 for two and 8 for three or more.
             If iMaxSerialNo = 2 Then
-                fFontSize = 9.0F
+                fMarkerSize = 9.0F
             ElseIf iMaxSerialNo >= 2 Then
-                fFontSize = 8.0F
+                fMarkerSize = 8.0F
             End If
 
             'Set Image
@@ -375,15 +375,15 @@ Partial Public Class FrmQCGraph
             SaturdayColor = New SolidBrush(ColorTranslator.FromHtml("#0066FF"))
 
             'Y軸の目盛の数字のフォント
-            QCVFont = New Font(iMonthName, iRgntNameH)
+            QCVFont = New Font(strFontName, iRgntNameH)
             '単位フォント
-            QCVFontUnit = New Font(iMonthName, lblTitleFontSize)
+            QCVFontUnit = New Font(strFontName, lblTitleFontSize)
             'X軸のフォント
-            MeasDayFont = New Font(iMonthName, iRgntNameH)
+            MeasDayFont = New Font(strFontName, iRgntNameH)
             '凡例のフォント
-            LegendFont = New Font(iMonthName, lblTitleFontSize)
+            LegendFont = New Font(strFontName, lblTitleFontSize)
             '機器名表示フォント
-            SerialNoFont = New Font(iMonthName, iRgntNameH)
+            SerialNoFont = New Font(strFontName, iRgntNameH)
 
             '画面表示用の画像を設定
             bm = New Bitmap(PicGraph.Width, PicGraph.Height)
@@ -538,8 +538,8 @@ Partial Public Class FrmQCGraph
                     End If
 
                     ' 上限がキリのいい数になる様調整
-                    maxPrice = Math.Ceiling(dMaxValue / dBaseMax) * dBaseMax
-                    minPrice = dBaseMin
+                    dAxisMax = Math.Ceiling(dMaxValue / dBaseMax) * dBaseMax
+                    dAxisMin = dBaseMin
                     ' 目盛線の間隔
                     dScaleValue = Math.Ceiling(dMaxValue / dBaseMax) * dBaseScale
 
@@ -685,11 +685,11 @@ Partial Public Class FrmQCGraph
                     Else
 
                         '数字が見難い処理
-                        fFontSize = 8.0F
+                        fMarkerSize = 8.0F
                         If iMaxSerialNo = 2 Then
-                            fFontSize = 6.0F
+                            fMarkerSize = 6.0F
                         ElseIf iMaxSerialNo >= 2 Then
-                            fFontSize = 6.0F
+                            fMarkerSize = 6.0F
                         End If
                         If iDay = 1 Then
 
@@ -710,8 +710,8 @@ Partial Public Class FrmQCGraph
                 PenGraphScale.DashStyle = Drawing2D.DashStyle.Dash
 
                 'y軸の数字
-                For iEY = 0 To GraphPen
-                    ' GraphPen = 6 intervals gives seven labels, (6 - iEY) * step + min. With a
+                For iEY = 0 To iScaleCount
+                    ' iScaleCount = 6 intervals gives seven labels, (6 - iEY) * step + min. With a
                     ' step of 50 they read 300, 250, ..., 0 from the top.
                     If iEY = 0 Then
                         If _UnitFlg = "1" Then
@@ -725,31 +725,31 @@ Partial Public Class FrmQCGraph
                         g.DrawString(strScaleImage, QCVFontUnit, Brushes.Black, dWidthW - stringSize.Width + iScaleW, dGraphFH - stringSize.Height)
                         gWidthPanel.DrawString(strScaleImage, QCVFontUnit, Brushes.Black, dW - stringSize.Width + iScaleW, dGH - stringSize.Height)
 
-                        strScaleImage = CStr((GraphPen - iEY) * dScaleValue + minPrice)
+                        strScaleImage = CStr((iScaleCount - iEY) * dScaleValue + dAxisMin)
                         stringSize = g.MeasureString(strScaleImage, QCVFont, CInt(dGraphWidth), sf)
 
                         '1番上の数
                         g.DrawString(strScaleImage, QCVFont, Brushes.Black, dWidthW - stringSize.Width - iSpaceH, dGraphFH)
                         gWidthPanel.DrawString(strScaleImage, QCVFont, Brushes.Black, dW - stringSize.Width - iSpaceH, dGH)
-                    ElseIf iEY = GraphPen Then
-                        strScaleImage = CStr((GraphPen - iEY) * dScaleValue + minPrice)
+                    ElseIf iEY = iScaleCount Then
+                        strScaleImage = CStr((iScaleCount - iEY) * dScaleValue + dAxisMin)
                         stringSize = g.MeasureString(strScaleImage, QCVFont, CInt(dGraphWidth), sf)
 
                         '1番下の数
-                        g.DrawString(strScaleImage, QCVFont, Brushes.Black, dWidthW - stringSize.Width - iSpaceH, dGraphFH - stringSize.Height / 1.5 + iEY * (dGraphHeight / GraphPen))
-                        gWidthPanel.DrawString(strScaleImage, QCVFont, Brushes.Black, dW - stringSize.Width - iSpaceH, dGH - stringSize.Height / 1.5 + iEY * (dGraphHeight / GraphPen))
+                        g.DrawString(strScaleImage, QCVFont, Brushes.Black, dWidthW - stringSize.Width - iSpaceH, dGraphFH - stringSize.Height / 1.5 + iEY * (dGraphHeight / iScaleCount))
+                        gWidthPanel.DrawString(strScaleImage, QCVFont, Brushes.Black, dW - stringSize.Width - iSpaceH, dGH - stringSize.Height / 1.5 + iEY * (dGraphHeight / iScaleCount))
                     Else
                         'その他の数
-                        strScaleImage = CStr((GraphPen - iEY) * dScaleValue + minPrice)
+                        strScaleImage = CStr((iScaleCount - iEY) * dScaleValue + dAxisMin)
                         stringSize = g.MeasureString(strScaleImage, QCVFont, CInt(dGraphWidth), sf)
-                        g.DrawString(strScaleImage, QCVFont, Brushes.Black, dWidthW - stringSize.Width - iSpaceH, dGraphFH - stringSize.Height / 2 + iEY * (dGraphHeight / GraphPen))
-                        gWidthPanel.DrawString(strScaleImage, QCVFont, Brushes.Black, dW - stringSize.Width - iSpaceH, dGH - stringSize.Height / 2 + iEY * (dGraphHeight / GraphPen))
+                        g.DrawString(strScaleImage, QCVFont, Brushes.Black, dWidthW - stringSize.Width - iSpaceH, dGraphFH - stringSize.Height / 2 + iEY * (dGraphHeight / iScaleCount))
+                        gWidthPanel.DrawString(strScaleImage, QCVFont, Brushes.Black, dW - stringSize.Width - iSpaceH, dGH - stringSize.Height / 2 + iEY * (dGraphHeight / iScaleCount))
                     End If
 
                     ' Only inner gridlines are drawn; the top and bottom coincide with the frame.
-                    If Not (iEY = 0 Or iEY = GraphPen) Then
-                        g.DrawLine(PenGraphScale, dWidthW + 1, dGraphFH + iEY * (dGraphHeight / GraphPen), dGraphDW - 1, dGraphFH + iEY * (dGraphHeight / GraphPen))
-                        gWidthPanel.DrawLine(PenGraphScale, dW + 1, dGH + iEY * (dGraphHeight / GraphPen), dD - 1, dGH + iEY * (dGraphHeight / GraphPen))
+                    If Not (iEY = 0 Or iEY = iScaleCount) Then
+                        g.DrawLine(PenGraphScale, dWidthW + 1, dGraphFH + iEY * (dGraphHeight / iScaleCount), dGraphDW - 1, dGraphFH + iEY * (dGraphHeight / iScaleCount))
+                        gWidthPanel.DrawLine(PenGraphScale, dW + 1, dGH + iEY * (dGraphHeight / iScaleCount), dD - 1, dGH + iEY * (dGraphHeight / iScaleCount))
                     End If
 
                 Next iEY
@@ -806,11 +806,11 @@ Partial Public Class FrmQCGraph
                             ' plot.
                             ImageX2 = dW + stSxUnitLine * stDayDiff + QCCommon.GetSecond(stYMDTitleText) * stSxUnitLine / 86400
 
-                            ' Maps 0..maxPrice onto the bottom..top of the plot. With a height of
-                            ' 400 and maxPrice of 300, a value of 150 sits 200 px above the
-                            ' bottom. Values above maxPrice land above the frame.
-                            ImageY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / maxPrice)
-                            ImageY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / maxPrice)
+                            ' Maps 0..dAxisMax onto the bottom..top of the plot. With a height of
+                            ' 400 and dAxisMax of 300, a value of 150 sits 200 px above the
+                            ' bottom. Values above dAxisMax land above the frame.
+                            ImageY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / dAxisMax)
+                            ImageY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / dAxisMax)
 
                             ' The segment is drawn before the marker so the marker covers its end.
                             If (DO_cnt > 0) Then
@@ -821,11 +821,11 @@ Partial Public Class FrmQCGraph
                             ' Any nonzero QCPass gets a red marker, but only a value of 1 is added
                             ' to the NG counters below.
                             If iZERoDiff = 0 Then
-                                g.FillEllipse(LowColor, CSng(ImageX - Math.Ceiling(fFontSize / 2)), CSng(ImageY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                gWidthPanel.FillEllipse(LowColor, CSng(ImageX2 - Math.Ceiling(fFontSize / 2)), CSng(ImageY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                g.FillEllipse(LowColor, CSng(ImageX - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                gWidthPanel.FillEllipse(LowColor, CSng(ImageX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                             Else
-                                g.FillEllipse(ErrorColor, CSng(ImageX - Math.Ceiling(fFontSize / 2)), CSng(ImageY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                gWidthPanel.FillEllipse(ErrorColor, CSng(ImageX2 - Math.Ceiling(fFontSize / 2)), CSng(ImageY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                g.FillEllipse(ErrorColor, CSng(ImageX - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                gWidthPanel.FillEllipse(ErrorColor, CSng(ImageX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                             End If
 
                             ' Limit ticks are drawn without anti-aliasing, then anti-aliasing is
@@ -837,13 +837,13 @@ Partial Public Class FrmQCGraph
                             ' 0.
                             Try
                                 '下限ラインの座標計算
-                                LowPosX = ImageX - fFontSize / 2
-                                LowPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / maxPrice)
-                                LowPosX2 = ImageX2 - fFontSize / 2
-                                LowPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / maxPrice)
+                                LowPosX = ImageX - fMarkerSize / 2
+                                LowPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / dAxisMax)
+                                LowPosX2 = ImageX2 - fMarkerSize / 2
+                                LowPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / dAxisMax)
 
-                                g.DrawLine(PenGraph, LowPosX, LowPosY, LowPosX + fFontSize, LowPosY)
-                                gWidthPanel.DrawLine(PenGraph, LowPosX2, LowPosY2, LowPosX2 + fFontSize, LowPosY2)
+                                g.DrawLine(PenGraph, LowPosX, LowPosY, LowPosX + fMarkerSize, LowPosY)
+                                gWidthPanel.DrawLine(PenGraph, LowPosX2, LowPosY2, LowPosX2 + fMarkerSize, LowPosY2)
 
                             Catch ex4 As Exception
                                 LowPosY = -1
@@ -852,13 +852,13 @@ Partial Public Class FrmQCGraph
 
                             Try
                                 '上限ラインの座標計算
-                                NormalPosX = ImageX - fFontSize / 2
-                                NormalPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / maxPrice)
-                                NormalPosX2 = ImageX2 - fFontSize / 2
-                                NormalPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / maxPrice)
+                                NormalPosX = ImageX - fMarkerSize / 2
+                                NormalPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / dAxisMax)
+                                NormalPosX2 = ImageX2 - fMarkerSize / 2
+                                NormalPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / dAxisMax)
 
-                                g.DrawLine(PenGraph, NormalPosX, NormalPosY, NormalPosX + fFontSize, NormalPosY)
-                                gWidthPanel.DrawLine(PenGraph, NormalPosX2, NormalPosY2, NormalPosX2 + fFontSize, NormalPosY2)
+                                g.DrawLine(PenGraph, NormalPosX, NormalPosY, NormalPosX + fMarkerSize, NormalPosY)
+                                gWidthPanel.DrawLine(PenGraph, NormalPosX2, NormalPosY2, NormalPosX2 + fMarkerSize, NormalPosY2)
 
                             Catch ex5 As Exception
                                 NormalPosY = -1
@@ -873,11 +873,11 @@ Partial Public Class FrmQCGraph
                             If (DO_cnt > 0) Then
                                 '前のデータを上に再描画
                                 If iPrevQCPass = 0 Then
-                                    g.FillEllipse(LowColor, CSng(ImagePrevX - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                    gWidthPanel.FillEllipse(LowColor, CSng(ImagePrevX2 - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                    g.FillEllipse(LowColor, CSng(ImagePrevX - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                    gWidthPanel.FillEllipse(LowColor, CSng(ImagePrevX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                                 Else
-                                    g.FillEllipse(ErrorColor, CSng(ImagePrevX - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                    gWidthPanel.FillEllipse(ErrorColor, CSng(ImagePrevX2 - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                    g.FillEllipse(ErrorColor, CSng(ImagePrevX - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                    gWidthPanel.FillEllipse(ErrorColor, CSng(ImagePrevX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                                 End If
 
                                 g.SmoothingMode = Drawing2D.SmoothingMode.Default
@@ -885,15 +885,15 @@ Partial Public Class FrmQCGraph
 
                                 Try
                                     If ImagePrevLowY >= 0 Then
-                                        g.DrawLine(PenGraph, ImagePrevLowX, ImagePrevLowY, ImagePrevLowX + fFontSize, ImagePrevLowY)
-                                        gWidthPanel.DrawLine(PenGraph, ImagePrevLowX2, ImagePrevLowY2, ImagePrevLowX2 + fFontSize, ImagePrevLowY2)
+                                        g.DrawLine(PenGraph, ImagePrevLowX, ImagePrevLowY, ImagePrevLowX + fMarkerSize, ImagePrevLowY)
+                                        gWidthPanel.DrawLine(PenGraph, ImagePrevLowX2, ImagePrevLowY2, ImagePrevLowX2 + fMarkerSize, ImagePrevLowY2)
                                     End If
                                 Catch ex6 As Exception
                                 End Try
                                 Try
                                     If ImagePrevNormalY >= 0 Then
-                                        g.DrawLine(PenGraph, ImagePrevNormalX, ImagePrevNormalY, ImagePrevNormalX + fFontSize, ImagePrevNormalY)
-                                        gWidthPanel.DrawLine(PenGraph, ImagePrevNormalX2, ImagePrevNormalY2, ImagePrevNormalX2 + fFontSize, ImagePrevNormalY2)
+                                        g.DrawLine(PenGraph, ImagePrevNormalX, ImagePrevNormalY, ImagePrevNormalX + fMarkerSize, ImagePrevNormalY)
+                                        gWidthPanel.DrawLine(PenGraph, ImagePrevNormalX2, ImagePrevNormalY2, ImagePrevNormalX2 + fMarkerSize, ImagePrevNormalY2)
                                     End If
                                 Catch ex7 As Exception
                                 End Try
@@ -974,8 +974,8 @@ Partial Public Class FrmQCGraph
                             ImageX = dWidthW + stSxLine * stDayDiff + QCCommon.GetSecond(stYMDTitleText) * stSxLine / 86400
                             ImageX2 = dW + stSxUnitLine * stDayDiff + QCCommon.GetSecond(stYMDTitleText) * stSxUnitLine / 86400
 
-                            ImageY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / maxPrice)
-                            ImageY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / maxPrice)
+                            ImageY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / dAxisMax)
+                            ImageY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / dAxisMax)
 
                             If (DC_cnt > 0) Then
                                 g.DrawLine(PenFillNormal, ImagePrevX, ImagePrevY, ImageX, ImageY)
@@ -983,24 +983,24 @@ Partial Public Class FrmQCGraph
                             End If
 
                             If iZERoDiff = 0 Then
-                                g.FillEllipse(NormalColor, CSng(ImageX - Math.Ceiling(fFontSize / 2)), CSng(ImageY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                gWidthPanel.FillEllipse(NormalColor, CSng(ImageX2 - Math.Ceiling(fFontSize / 2)), CSng(ImageY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                g.FillEllipse(NormalColor, CSng(ImageX - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                gWidthPanel.FillEllipse(NormalColor, CSng(ImageX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                             Else
-                                g.FillEllipse(ErrorColor, CSng(ImageX - Math.Ceiling(fFontSize / 2)), CSng(ImageY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                gWidthPanel.FillEllipse(ErrorColor, CSng(ImageX2 - Math.Ceiling(fFontSize / 2)), CSng(ImageY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                g.FillEllipse(ErrorColor, CSng(ImageX - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                gWidthPanel.FillEllipse(ErrorColor, CSng(ImageX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                             End If
 
                             g.SmoothingMode = Drawing2D.SmoothingMode.Default
                             gWidthPanel.SmoothingMode = Drawing2D.SmoothingMode.Default
                             Try
                                 '下限ラインの座標計算
-                                LowPosX = ImageX - fFontSize / 2
-                                LowPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / maxPrice)
-                                LowPosX2 = ImageX2 - fFontSize / 2
-                                LowPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / maxPrice)
+                                LowPosX = ImageX - fMarkerSize / 2
+                                LowPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / dAxisMax)
+                                LowPosX2 = ImageX2 - fMarkerSize / 2
+                                LowPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / dAxisMax)
 
-                                g.DrawLine(PenGraph, LowPosX, LowPosY, LowPosX + fFontSize, LowPosY)
-                                gWidthPanel.DrawLine(PenGraph, LowPosX2, LowPosY2, LowPosX2 + fFontSize, LowPosY2)
+                                g.DrawLine(PenGraph, LowPosX, LowPosY, LowPosX + fMarkerSize, LowPosY)
+                                gWidthPanel.DrawLine(PenGraph, LowPosX2, LowPosY2, LowPosX2 + fMarkerSize, LowPosY2)
 
                             Catch ex8 As Exception
                                 LowPosY = -1
@@ -1009,13 +1009,13 @@ Partial Public Class FrmQCGraph
 
                             Try
                                 '上限ラインの座標計算
-                                NormalPosX = ImageX - fFontSize / 2
-                                NormalPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / maxPrice)
-                                NormalPosX2 = ImageX2 - fFontSize / 2
-                                NormalPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / maxPrice)
+                                NormalPosX = ImageX - fMarkerSize / 2
+                                NormalPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / dAxisMax)
+                                NormalPosX2 = ImageX2 - fMarkerSize / 2
+                                NormalPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / dAxisMax)
 
-                                g.DrawLine(PenGraph, NormalPosX, NormalPosY, NormalPosX + fFontSize, NormalPosY)
-                                gWidthPanel.DrawLine(PenGraph, NormalPosX2, NormalPosY2, NormalPosX2 + fFontSize, NormalPosY2)
+                                g.DrawLine(PenGraph, NormalPosX, NormalPosY, NormalPosX + fMarkerSize, NormalPosY)
+                                gWidthPanel.DrawLine(PenGraph, NormalPosX2, NormalPosY2, NormalPosX2 + fMarkerSize, NormalPosY2)
 
                             Catch ex9 As Exception
                                 NormalPosY = -1
@@ -1027,11 +1027,11 @@ Partial Public Class FrmQCGraph
                             If (DC_cnt > 0) Then
                                 '前のデータを上に再描画
                                 If iPrevQCPass = 0 Then
-                                    g.FillEllipse(NormalColor, CSng(ImagePrevX - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                    gWidthPanel.FillEllipse(NormalColor, CSng(ImagePrevX2 - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                    g.FillEllipse(NormalColor, CSng(ImagePrevX - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                    gWidthPanel.FillEllipse(NormalColor, CSng(ImagePrevX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                                 Else
-                                    g.FillEllipse(ErrorColor, CSng(ImagePrevX - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                    gWidthPanel.FillEllipse(ErrorColor, CSng(ImagePrevX2 - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                    g.FillEllipse(ErrorColor, CSng(ImagePrevX - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                    gWidthPanel.FillEllipse(ErrorColor, CSng(ImagePrevX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                                 End If
 
                                 g.SmoothingMode = Drawing2D.SmoothingMode.Default
@@ -1039,15 +1039,15 @@ Partial Public Class FrmQCGraph
 
                                 Try
                                     If ImagePrevLowY >= 0 Then
-                                        g.DrawLine(PenGraph, ImagePrevLowX, ImagePrevLowY, ImagePrevLowX + fFontSize, ImagePrevLowY)
-                                        gWidthPanel.DrawLine(PenGraph, ImagePrevLowX2, ImagePrevLowY2, ImagePrevLowX2 + fFontSize, ImagePrevLowY2)
+                                        g.DrawLine(PenGraph, ImagePrevLowX, ImagePrevLowY, ImagePrevLowX + fMarkerSize, ImagePrevLowY)
+                                        gWidthPanel.DrawLine(PenGraph, ImagePrevLowX2, ImagePrevLowY2, ImagePrevLowX2 + fMarkerSize, ImagePrevLowY2)
                                     End If
                                 Catch ex10 As Exception
                                 End Try
                                 Try
                                     If ImagePrevNormalY >= 0 Then
-                                        g.DrawLine(PenGraph, ImagePrevNormalX, ImagePrevNormalY, ImagePrevNormalX + fFontSize, ImagePrevNormalY)
-                                        gWidthPanel.DrawLine(PenGraph, ImagePrevNormalX2, ImagePrevNormalY2, ImagePrevNormalX2 + fFontSize, ImagePrevNormalY2)
+                                        g.DrawLine(PenGraph, ImagePrevNormalX, ImagePrevNormalY, ImagePrevNormalX + fMarkerSize, ImagePrevNormalY)
+                                        gWidthPanel.DrawLine(PenGraph, ImagePrevNormalX2, ImagePrevNormalY2, ImagePrevNormalX2 + fMarkerSize, ImagePrevNormalY2)
                                     End If
                                 Catch ex11 As Exception
                                 End Try
@@ -1125,8 +1125,8 @@ Partial Public Class FrmQCGraph
                             ImageX = dWidthW + stSxLine * stDayDiff + QCCommon.GetSecond(stYMDTitleText) * stSxLine / 86400
                             ImageX2 = dW + stSxUnitLine * stDayDiff + QCCommon.GetSecond(stYMDTitleText) * stSxUnitLine / 86400
 
-                            ImageY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / maxPrice)
-                            ImageY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / maxPrice)
+                            ImageY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / dAxisMax)
+                            ImageY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strScaleImage) / dAxisMax)
 
                             If (UP_cnt > 0) Then
                                 g.DrawLine(PenFillHigh, ImagePrevX, ImagePrevY, ImageX, ImageY)
@@ -1134,24 +1134,24 @@ Partial Public Class FrmQCGraph
                             End If
 
                             If iZERoDiff = 0 Then
-                                g.FillEllipse(HighColor, CSng(ImageX - Math.Ceiling(fFontSize / 2)), CSng(ImageY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                gWidthPanel.FillEllipse(HighColor, CSng(ImageX2 - Math.Ceiling(fFontSize / 2)), CSng(ImageY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                g.FillEllipse(HighColor, CSng(ImageX - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                gWidthPanel.FillEllipse(HighColor, CSng(ImageX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                             Else
-                                g.FillEllipse(ErrorColor, CSng(ImageX - Math.Ceiling(fFontSize / 2)), CSng(ImageY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                gWidthPanel.FillEllipse(ErrorColor, CSng(ImageX2 - Math.Ceiling(fFontSize / 2)), CSng(ImageY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                g.FillEllipse(ErrorColor, CSng(ImageX - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                gWidthPanel.FillEllipse(ErrorColor, CSng(ImageX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImageY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                             End If
 
                             g.SmoothingMode = Drawing2D.SmoothingMode.Default
                             gWidthPanel.SmoothingMode = Drawing2D.SmoothingMode.Default
                             Try
                                 '下限ラインの座標計算
-                                LowPosX = ImageX - fFontSize / 2
-                                LowPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / maxPrice)
-                                LowPosX2 = ImageX2 - fFontSize / 2
-                                LowPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / maxPrice)
+                                LowPosX = ImageX - fMarkerSize / 2
+                                LowPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / dAxisMax)
+                                LowPosX2 = ImageX2 - fMarkerSize / 2
+                                LowPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strLowKind) / dAxisMax)
 
-                                g.DrawLine(PenGraph, LowPosX, LowPosY, LowPosX + fFontSize, LowPosY)
-                                gWidthPanel.DrawLine(PenGraph, LowPosX2, LowPosY2, LowPosX2 + fFontSize, LowPosY2)
+                                g.DrawLine(PenGraph, LowPosX, LowPosY, LowPosX + fMarkerSize, LowPosY)
+                                gWidthPanel.DrawLine(PenGraph, LowPosX2, LowPosY2, LowPosX2 + fMarkerSize, LowPosY2)
 
                             Catch ex12 As Exception
                                 LowPosY = -1
@@ -1160,13 +1160,13 @@ Partial Public Class FrmQCGraph
 
                             Try
                                 '上限ラインの座標計算
-                                NormalPosX = ImageX - fFontSize / 2
-                                NormalPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / maxPrice)
-                                NormalPosX2 = ImageX2 - fFontSize / 2
-                                NormalPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / maxPrice)
+                                NormalPosX = ImageX - fMarkerSize / 2
+                                NormalPosY = dGraphFH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / dAxisMax)
+                                NormalPosX2 = ImageX2 - fMarkerSize / 2
+                                NormalPosY2 = dGH + dGraphHeight - CSng(dGraphHeight * CDbl(strNormalKind) / dAxisMax)
 
-                                g.DrawLine(PenGraph, NormalPosX, NormalPosY, NormalPosX + fFontSize, NormalPosY)
-                                gWidthPanel.DrawLine(PenGraph, NormalPosX2, NormalPosY2, NormalPosX2 + fFontSize, NormalPosY2)
+                                g.DrawLine(PenGraph, NormalPosX, NormalPosY, NormalPosX + fMarkerSize, NormalPosY)
+                                gWidthPanel.DrawLine(PenGraph, NormalPosX2, NormalPosY2, NormalPosX2 + fMarkerSize, NormalPosY2)
 
                             Catch ex13 As Exception
                                 NormalPosY = -1
@@ -1178,11 +1178,11 @@ Partial Public Class FrmQCGraph
                             If (UP_cnt > 0) Then
                                 '前のデータを上に再描画
                                 If iPrevQCPass = 0 Then
-                                    g.FillEllipse(HighColor, CSng(ImagePrevX - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                    gWidthPanel.FillEllipse(HighColor, CSng(ImagePrevX2 - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                    g.FillEllipse(HighColor, CSng(ImagePrevX - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                    gWidthPanel.FillEllipse(HighColor, CSng(ImagePrevX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                                 Else
-                                    g.FillEllipse(ErrorColor, CSng(ImagePrevX - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
-                                    gWidthPanel.FillEllipse(ErrorColor, CSng(ImagePrevX2 - Math.Ceiling(fFontSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fFontSize / 2)), fFontSize, fFontSize)
+                                    g.FillEllipse(ErrorColor, CSng(ImagePrevX - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
+                                    gWidthPanel.FillEllipse(ErrorColor, CSng(ImagePrevX2 - Math.Ceiling(fMarkerSize / 2)), CSng(ImagePrevY2 - Math.Ceiling(fMarkerSize / 2)), fMarkerSize, fMarkerSize)
                                 End If
 
                                 g.SmoothingMode = Drawing2D.SmoothingMode.Default
@@ -1190,15 +1190,15 @@ Partial Public Class FrmQCGraph
 
                                 Try
                                     If ImagePrevLowY >= 0 Then
-                                        g.DrawLine(PenGraph, ImagePrevLowX, ImagePrevLowY, ImagePrevLowX + fFontSize, ImagePrevLowY)
-                                        gWidthPanel.DrawLine(PenGraph, ImagePrevLowX2, ImagePrevLowY2, ImagePrevLowX2 + fFontSize, ImagePrevLowY2)
+                                        g.DrawLine(PenGraph, ImagePrevLowX, ImagePrevLowY, ImagePrevLowX + fMarkerSize, ImagePrevLowY)
+                                        gWidthPanel.DrawLine(PenGraph, ImagePrevLowX2, ImagePrevLowY2, ImagePrevLowX2 + fMarkerSize, ImagePrevLowY2)
                                     End If
                                 Catch ex14 As Exception
                                 End Try
                                 Try
                                     If ImagePrevNormalY >= 0 Then
-                                        g.DrawLine(PenGraph, ImagePrevNormalX, ImagePrevNormalY, ImagePrevNormalX + fFontSize, ImagePrevNormalY)
-                                        gWidthPanel.DrawLine(PenGraph, ImagePrevNormalX2, ImagePrevNormalY2, ImagePrevNormalX2 + fFontSize, ImagePrevNormalY2)
+                                        g.DrawLine(PenGraph, ImagePrevNormalX, ImagePrevNormalY, ImagePrevNormalX + fMarkerSize, ImagePrevNormalY)
+                                        gWidthPanel.DrawLine(PenGraph, ImagePrevNormalX2, ImagePrevNormalY2, ImagePrevNormalX2 + fMarkerSize, ImagePrevNormalY2)
                                     End If
                                 Catch ex15 As Exception
                                 End Try
@@ -1269,59 +1269,59 @@ Partial Public Class FrmQCGraph
                 ' Legend entries are right-aligned to the plot's right edge. Each entry's offset
                 ' covers the measured width of it and all entries after it, plus one marker and
                 ' one gap per entry. Its text starts one marker width to the right of its marker.
-                ' With fFontSize 10 and a last entry 60 wide, the High marker goes at right-70 and
+                ' With fMarkerSize 10 and a last entry 60 wide, the High marker goes at right-70 and
                 ' its text at right-60.
-                ImageX = dGraphDW - (stringSize.Width + fFontSize * iLineNo + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
-                ImageX2 = dD - (stringSize.Width + fFontSize * iLineNo + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
+                ImageX = dGraphDW - (stringSize.Width + fMarkerSize * iLineNo + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
+                ImageX2 = dD - (stringSize.Width + fMarkerSize * iLineNo + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
 
                 ' iMark2W shifts the marker left by half of its size for one or two analyzers, and
                 ' by a quarter for three or more.
-                g.FillEllipse(ErrorColor, CSng(ImageX - Math.Ceiling(fFontSize / iMark2W)), dGraphFH - iLegendMarkH, fFontSize, fFontSize)
-                gWidthPanel.FillEllipse(ErrorColor, CSng(ImageX2 - Math.Ceiling(fFontSize / iMark2W)), dGH - iLegendMarkH, fFontSize, fFontSize)
+                g.FillEllipse(ErrorColor, CSng(ImageX - Math.Ceiling(fMarkerSize / iMark2W)), dGraphFH - iLegendMarkH, fMarkerSize, fMarkerSize)
+                gWidthPanel.FillEllipse(ErrorColor, CSng(ImageX2 - Math.Ceiling(fMarkerSize / iMark2W)), dGH - iLegendMarkH, fMarkerSize, fMarkerSize)
 
-                ImageX = dGraphDW - (stringSize.Width + fFontSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
-                ImageX2 = dD - (stringSize.Width + fFontSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
+                ImageX = dGraphDW - (stringSize.Width + fMarkerSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
+                ImageX2 = dD - (stringSize.Width + fMarkerSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
                 g.DrawString("NG (" & CStr(NG_cnt) & ")", LegendFont, Brushes.Black, ImageX, dGraphFH - iRgntNameMarginH)
                 gWidthPanel.DrawString("NG (" & CStr(NG_cnt) & ")", LegendFont, Brushes.Black, ImageX2, dGH - iRgntNameMarginH)
 
                 iLineNo = 3
                 stringSize = g.MeasureString(DO_text & " (" & CStr(DO_cnt - DO_NG_cnt) & ")" & DC_text & " (" & CStr(DC_cnt - DC_NG_cnt) & ")" & UP_text & " (" & CStr(UP_cnt - UP_NG_cnt) & ")", LegendFont, CInt(dGraphWidth), sf)
 
-                ImageX = dGraphDW - (stringSize.Width + fFontSize * iLineNo + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
-                ImageX2 = dD - (stringSize.Width + fFontSize * iLineNo + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
+                ImageX = dGraphDW - (stringSize.Width + fMarkerSize * iLineNo + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
+                ImageX2 = dD - (stringSize.Width + fMarkerSize * iLineNo + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
 
-                g.FillEllipse(LowColor, CSng(ImageX - Math.Ceiling(fFontSize / iMark2W)), dGraphFH - iLegendMarkH, fFontSize, fFontSize)
-                gWidthPanel.FillEllipse(LowColor, CSng(ImageX2 - Math.Ceiling(fFontSize / iMark2W)), dGH - iLegendMarkH, fFontSize, fFontSize)
+                g.FillEllipse(LowColor, CSng(ImageX - Math.Ceiling(fMarkerSize / iMark2W)), dGraphFH - iLegendMarkH, fMarkerSize, fMarkerSize)
+                gWidthPanel.FillEllipse(LowColor, CSng(ImageX2 - Math.Ceiling(fMarkerSize / iMark2W)), dGH - iLegendMarkH, fMarkerSize, fMarkerSize)
 
-                ImageX = dGraphDW - (stringSize.Width + fFontSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
-                ImageX2 = dD - (stringSize.Width + fFontSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
+                ImageX = dGraphDW - (stringSize.Width + fMarkerSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
+                ImageX2 = dD - (stringSize.Width + fMarkerSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
                 g.DrawString(DO_text & " (" & CStr(DO_cnt - DO_NG_cnt) & ")", LegendFont, Brushes.Black, ImageX, dGraphFH - iRgntNameMarginH)
                 gWidthPanel.DrawString(DO_text & " (" & CStr(DO_cnt - DO_NG_cnt) & ")", LegendFont, Brushes.Black, ImageX2, dGH - iRgntNameMarginH)
 
                 iLineNo = 2
                 stringSize = g.MeasureString(DC_text & " (" & CStr(DC_cnt - DC_NG_cnt) & ")" & UP_text & " (" & CStr(UP_cnt - UP_NG_cnt) & ")", LegendFont, CInt(dGraphWidth), sf)
 
-                ImageX = dGraphDW - (stringSize.Width + fFontSize * iLineNo + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
-                ImageX2 = dD - (stringSize.Width + fFontSize * iLineNo + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
+                ImageX = dGraphDW - (stringSize.Width + fMarkerSize * iLineNo + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
+                ImageX2 = dD - (stringSize.Width + fMarkerSize * iLineNo + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
 
-                g.FillEllipse(NormalColor, CSng(ImageX - Math.Ceiling(fFontSize / iMark2W)), dGraphFH - iLegendMarkH, fFontSize, fFontSize)
-                gWidthPanel.FillEllipse(NormalColor, CSng(ImageX2 - Math.Ceiling(fFontSize / iMark2W)), dGH - iLegendMarkH, fFontSize, fFontSize)
+                g.FillEllipse(NormalColor, CSng(ImageX - Math.Ceiling(fMarkerSize / iMark2W)), dGraphFH - iLegendMarkH, fMarkerSize, fMarkerSize)
+                gWidthPanel.FillEllipse(NormalColor, CSng(ImageX2 - Math.Ceiling(fMarkerSize / iMark2W)), dGH - iLegendMarkH, fMarkerSize, fMarkerSize)
 
-                ImageX = dGraphDW - (stringSize.Width + fFontSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
-                ImageX2 = dD - (stringSize.Width + fFontSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
+                ImageX = dGraphDW - (stringSize.Width + fMarkerSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
+                ImageX2 = dD - (stringSize.Width + fMarkerSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
                 g.DrawString(DC_text & " (" & CStr(DC_cnt - DC_NG_cnt) & ")", LegendFont, Brushes.Black, ImageX, dGraphFH - iRgntNameMarginH)
                 gWidthPanel.DrawString(DC_text & " (" & CStr(DC_cnt - DC_NG_cnt) & ")", LegendFont, Brushes.Black, ImageX2, dGH - iRgntNameMarginH)
 
                 iLineNo = 1
                 stringSize = g.MeasureString(UP_text & " (" & CStr(UP_cnt - UP_NG_cnt) & ")", LegendFont, CInt(dGraphWidth), sf)
 
-                ImageX = dGraphDW - (stringSize.Width + fFontSize * iLineNo + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
-                ImageX2 = dD - (stringSize.Width + fFontSize * iLineNo + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
-                g.FillEllipse(HighColor, CSng(ImageX - Math.Ceiling(fFontSize / iMark2W)), dGraphFH - iLegendMarkH, fFontSize, fFontSize)
-                gWidthPanel.FillEllipse(HighColor, CSng(ImageX2 - Math.Ceiling(fFontSize / iMark2W)), dGH - iLegendMarkH, fFontSize, fFontSize)
+                ImageX = dGraphDW - (stringSize.Width + fMarkerSize * iLineNo + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
+                ImageX2 = dD - (stringSize.Width + fMarkerSize * iLineNo + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
+                g.FillEllipse(HighColor, CSng(ImageX - Math.Ceiling(fMarkerSize / iMark2W)), dGraphFH - iLegendMarkH, fMarkerSize, fMarkerSize)
+                gWidthPanel.FillEllipse(HighColor, CSng(ImageX2 - Math.Ceiling(fMarkerSize / iMark2W)), dGH - iLegendMarkH, fMarkerSize, fMarkerSize)
 
-                ImageX = dGraphDW - (stringSize.Width + fFontSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
-                ImageX2 = dD - (stringSize.Width + fFontSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fFontSize * (iLineNo - 1))
+                ImageX = dGraphDW - (stringSize.Width + fMarkerSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
+                ImageX2 = dD - (stringSize.Width + fMarkerSize * (iLineNo - 1) + iBetweenH * (iLineNo - 1) + fMarkerSize * (iLineNo - 1))
                 g.DrawString(UP_text & " (" & CStr(UP_cnt - UP_NG_cnt) & ")", LegendFont, Brushes.Black, ImageX, dGraphFH - iRgntNameMarginH)
                 gWidthPanel.DrawString(UP_text & " (" & CStr(UP_cnt - UP_NG_cnt) & ")", LegendFont, Brushes.Black, ImageX2, dGH - iRgntNameMarginH)
 
