@@ -263,18 +263,18 @@ Partial Public Class FrmQCGraph
             '*************************************************************
             '*** Font sizes and text positions ***
             '*************************************************************
-            Dim nPrecAvg As Integer = 9
-            Dim nPrecLimit As Integer = 8
-            Dim nPrecMinMax As Integer = 5
+            Dim nFontSize As Integer = 9
+            Dim nSmallFontSize As Integer = 8
+            Dim nDayTextSpaceHoldY As Integer = 5
             Dim nLimitValueInfoX As Integer = 0
             Dim nDayTextSpaceHoldX As Integer = 5
             If nMachineNum = 2 Then
                 nLimitValueInfoX = 10
             End If
             If nMachineNum > 2 Then
-                nPrecAvg = 8
-                nPrecLimit = 7
-                nPrecMinMax = 2
+                nFontSize = 8
+                nSmallFontSize = 7
+                nDayTextSpaceHoldY = 2
                 nLimitValueInfoX = 15
                 nDayTextSpaceHoldX = 2
             End If
@@ -307,11 +307,11 @@ Partial Public Class FrmQCGraph
             Dim sbBrushSaturday As New SolidBrush(ColorTranslator.FromHtml("#0066FF"))
 
             'Font
-            Dim fontTotalScale As New Font(sFontName, CSng(nPrecAvg))
-            Dim fontLimitScale As New Font(sFontName, CSng(nPrecLimit))
-            Dim fontUnit As New Font(sFontName, CSng(nPrecAvg))
-            Dim fontKikiNo As New Font(sFontName, CSng(nPrecLimit))
-            Dim fontMaxMin As New Font(sFontName, CSng(nPrecAvg))
+            Dim fontTotalScale As New Font(sFontName, CSng(nFontSize))
+            Dim fontLimitScale As New Font(sFontName, CSng(nSmallFontSize))
+            Dim fontUnit As New Font(sFontName, CSng(nFontSize))
+            Dim fontKikiNo As New Font(sFontName, CSng(nSmallFontSize))
+            Dim fontMaxMin As New Font(sFontName, CSng(nFontSize))
 
             ' Created after the width and height adjustments so the shared bitmap matches the
             ' final PictureBox size.
@@ -506,17 +506,17 @@ Partial Public Class FrmQCGraph
                     If nDays <= 2 Then
                         ' Up to 19 days, Sunday dates are drawn red and Saturday dates blue.
                         If nWeekday = vbSunday Then 'Sunday
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nDayTextSpaceHoldY)
                             'Pic
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nDayTextSpaceHoldY)
                         ElseIf nWeekday = vbSaturday Then 'Saturday
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nDayTextSpaceHoldY)
                             'Pic
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nDayTextSpaceHoldY)
                         Else
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nDayTextSpaceHoldY)
                             'Pic
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nDayTextSpaceHoldY)
 
                         End If
                         ' The day at Y = 0 lies on the frame edge, so its dividing line is not
@@ -537,17 +537,17 @@ Partial Public Class FrmQCGraph
                     ElseIf nDays > 2 AndAlso nDays <= 19 Then
 
                         If nWeekday = vbSunday Then 'Sunday
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nDayTextSpaceHoldY)
                             'Pic
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSunday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nDayTextSpaceHoldY)
                         ElseIf nWeekday = vbSaturday Then 'Saturday
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nDayTextSpaceHoldY)
                             'Pic
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, sbBrushSaturday, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nDayTextSpaceHoldY)
                         Else
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) + nPXTemp, fRightTop_YPosition + nDayTextSpaceHoldY)
                             'Pic
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nPrecMinMax)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) + nPYTemp, fRightTop_ForPic_YPosition + nDayTextSpaceHoldY)
                         End If
                         If Y > 0 Then
                             pictureGraphics.DrawLine(penBaseLineProduct, (nTextSpaceHoldX * Y) + fLeftTop_XPosition, fLeftTop_YPosition + 1, (nTextSpaceHoldX * Y) + fLeftTop_XPosition, fRightTop_YPosition)
@@ -561,8 +561,8 @@ Partial Public Class FrmQCGraph
                         If nPrintMonth <> 31 And nPrintMonth Mod 5 = 1 Then
                             ' From 20 days on, labels are centred on the day's line instead of
                             ' inside the day column.
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) - (sizeVal.Width / 2), fRightTop_YPosition + nPrecMinMax)
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) - (sizeVal.Width / 2), fRightTop_ForPic_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) - (sizeVal.Width / 2), fRightTop_YPosition + nDayTextSpaceHoldY)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) - (sizeVal.Width / 2), fRightTop_ForPic_YPosition + nDayTextSpaceHoldY)
 
                             If Y > 0 Then
                                 pictureGraphics.DrawLine(penBaseLineProduct, (nTextSpaceHoldX * Y) + fLeftTop_XPosition, fLeftTop_YPosition + 1, (nTextSpaceHoldX * Y) + fLeftTop_XPosition, fRightTop_YPosition - 1)
@@ -580,8 +580,8 @@ Partial Public Class FrmQCGraph
                     ElseIf nDays > 31 AndAlso nDays <= 62 Then
                         ' Day 31 is excluded for the same reason: 31 mod 10 = 1.
                         If nPrintMonth <> 31 And nPrintMonth Mod 10 = 1 Then
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) - (sizeVal.Width / 2), fRightTop_YPosition + nPrecMinMax)
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) - (sizeVal.Width / 2), fRightTop_ForPic_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) - (sizeVal.Width / 2), fRightTop_YPosition + nDayTextSpaceHoldY)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) - (sizeVal.Width / 2), fRightTop_ForPic_YPosition + nDayTextSpaceHoldY)
 
                             If Y > 0 Then
                                 pictureGraphics.DrawLine(penBaseLineProduct, (nTextSpaceHoldX * Y) + fLeftTop_XPosition, fLeftTop_YPosition + 1, (nTextSpaceHoldX * Y) + fLeftTop_XPosition, fRightTop_YPosition - 1)
@@ -598,8 +598,8 @@ Partial Public Class FrmQCGraph
 
                     ElseIf nDays > 62 AndAlso nDays <= 93 Then
                         If nPrintMonth = 1 Or nPrintMonth = 16 Then
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) - (sizeVal.Width / 2), fRightTop_YPosition + nPrecMinMax)
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) - (sizeVal.Width / 2), fRightTop_ForPic_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) - (sizeVal.Width / 2), fRightTop_YPosition + nDayTextSpaceHoldY)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) - (sizeVal.Width / 2), fRightTop_ForPic_YPosition + nDayTextSpaceHoldY)
                             If Y > 0 Then
                                 pictureGraphics.DrawLine(penBaseLineProduct, (nTextSpaceHoldX * Y) + fLeftTop_XPosition, fLeftTop_YPosition + 1, (nTextSpaceHoldX * Y) + fLeftTop_XPosition, fRightTop_YPosition - 1)
                                 'Pic 
@@ -618,9 +618,9 @@ Partial Public Class FrmQCGraph
                             nSymbolSize = 6
                         End If
                         If nPrintMonth = 1 Then
-                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) - (sizeVal.Width / 2), fRightTop_YPosition + nPrecMinMax)
+                            pictureGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_XPosition + (nTextSpaceHoldX * Y) - (sizeVal.Width / 2), fRightTop_YPosition + nDayTextSpaceHoldY)
                             'Pic
-                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) - (sizeVal.Width / 2), fRightTop_ForPic_YPosition + nPrecMinMax)
+                            picGraphics.DrawString(dDate.ToString("M/d"), fontUnit, Brushes.Black, fLeftTop_ForPic_XPosition + (nTextSpaceHoldY * Y) - (sizeVal.Width / 2), fRightTop_ForPic_YPosition + nDayTextSpaceHoldY)
                             If Y > 0 Then
                                 pictureGraphics.DrawLine(penBaseLineProduct, (nTextSpaceHoldX * Y) + fLeftTop_XPosition, fLeftTop_YPosition + 1, (nTextSpaceHoldX * Y) + fLeftTop_XPosition, fRightTop_YPosition - 1)
                                 'Pic 
