@@ -162,7 +162,7 @@ Partial Public Class FrmQCGraph
             Dim nGraphYaxisTextSize_1_2 As Integer = 8
 
             'Offset of the date labels
-            Dim nYaxisLabel As Integer = 5
+            Dim nXaxisLabelOffset As Integer = 5
 
             'Offset of X direction of the unit
             Dim drawUnitOffset As Integer = 0
@@ -189,7 +189,7 @@ Partial Public Class FrmQCGraph
             Dim penHigh As New Pen(Color.CornflowerBlue)
 
             ' Alpha 64 keeps the tint faint over the white background.
-            Dim penJoinLine20th As New Pen(Color.FromArgb(64, ColorTranslator.FromHtml("#E4E4E4")))
+            Dim penAreaTint As New Pen(Color.FromArgb(64, ColorTranslator.FromHtml("#E4E4E4")))
 
             Dim brushLowData As New SolidBrush(Color.Orange)
             Dim brushNORMALData As New SolidBrush(Color.MediumPurple)
@@ -205,7 +205,7 @@ Partial Public Class FrmQCGraph
             Dim fntYaxis As New Font(sGraphFont, nGraphYaxisTextSize_1_2)
 
             'Daily (X-axis)
-            Dim fntYLabel1_2 As New Font(sGraphFont, nGraphAxisTextSize)
+            Dim fntXaxisLabel As New Font(sGraphFont, nGraphAxisTextSize)
 
             'Comment of legend
             Dim fntLegend As New Font(sGraphFont, nGraphYaxisTextSize_1_2)
@@ -307,8 +307,8 @@ Partial Public Class FrmQCGraph
             oGraph.DrawLine(penBorder, pvX1, pvY2, pvX2, pvY2)
             ' A line as wide as the paint area, drawn down its centre, tints the whole plot area
             ' in one call.
-            penJoinLine20th.Width = dPaintAreaW
-            oGraph.DrawLine(penJoinLine20th, pvX1 + dPaintAreaW / 2, pvY1 _
+            penAreaTint.Width = dPaintAreaW
+            oGraph.DrawLine(penAreaTint, pvX1 + dPaintAreaW / 2, pvY1 _
              , pvX1 + dPaintAreaW / 2, pvY2)
 
             '#1.1.1  Display of X-axis
@@ -322,7 +322,7 @@ Partial Public Class FrmQCGraph
                 Dim nDW As Integer
                 Dim sngOffsetX As Single
                 strElemDate = dtmpDate.ToString("M/d")
-                szStr = oGraph.MeasureString(strElemDate, fntYLabel1_2, CInt(dPaintAreaW), sf)
+                szStr = oGraph.MeasureString(strElemDate, fntXaxisLabel, CInt(dPaintAreaW), sf)
                 ' The label is centred in its day column. If the column is narrower than the text,
                 ' the offset goes negative and the label starts left of the column.
                 sngOffsetX = (perPlotW - szStr.Width) / 2
@@ -342,23 +342,23 @@ Partial Public Class FrmQCGraph
                     If nDW = 1 Then
                         'Sunday
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
-                        , fntYLabel1_2 _
+                        , fntXaxisLabel _
                         , brushSunday _
                         , pvX1 + perPlotW * plotCount + sngOffsetX _
-                        , pvY2 + nYaxisLabel)
+                        , pvY2 + nXaxisLabelOffset)
                     ElseIf nDW = 7 Then
                         'Saturday
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
-                        , fntYLabel1_2 _
+                        , fntXaxisLabel _
                         , brushSaturday _
                         , pvX1 + perPlotW * plotCount + sngOffsetX _
-                        , pvY2 + nYaxisLabel)
+                        , pvY2 + nXaxisLabelOffset)
                     Else
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
-                        , fntYLabel1_2 _
+                        , fntXaxisLabel _
                         , Brushes.Black _
                         , pvX1 + perPlotW * plotCount + sngOffsetX _
-                        , pvY2 + nYaxisLabel)
+                        , pvY2 + nXaxisLabelOffset)
                     End If
 
                     '    Vertical line
@@ -388,23 +388,23 @@ Partial Public Class FrmQCGraph
                     If nDW = 1 Then
                         'Sunday
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
-                        , fntYLabel1_2 _
+                        , fntXaxisLabel _
                         , brushSunday _
                         , pvX1 + perPlotW * plotCount + sngOffsetX _
-                        , pvY2 + nYaxisLabel)
+                        , pvY2 + nXaxisLabelOffset)
                     ElseIf nDW = 7 Then
                         'Satureday
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
-                        , fntYLabel1_2 _
+                        , fntXaxisLabel _
                         , brushSaturday _
                         , pvX1 + perPlotW * plotCount + sngOffsetX _
-                        , pvY2 + nYaxisLabel)
+                        , pvY2 + nXaxisLabelOffset)
                     Else
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
-                        , fntYLabel1_2 _
+                        , fntXaxisLabel _
                         , Brushes.Black _
                         , pvX1 + perPlotW * plotCount + sngOffsetX _
-                        , pvY2 + nYaxisLabel)
+                        , pvY2 + nXaxisLabelOffset)
                     End If
                     '    Vertical line
                     If plotCount > 0 Then
@@ -423,10 +423,10 @@ Partial Public Class FrmQCGraph
                         ' From 20 days on, the label is centred on the day boundary line instead
                         ' of inside the column.
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
-                        , fntYLabel1_2 _
+                        , fntXaxisLabel _
                         , Brushes.Black _
                         , pvX1 + perPlotW * plotCount - szStr.Width / 2 _
-                        , pvY2 + nYaxisLabel)
+                        , pvY2 + nXaxisLabelOffset)
                         'Vertical solid line
                         If plotCount > 0 Then
                             oGraph.DrawLine(penGridFine _
@@ -451,10 +451,10 @@ Partial Public Class FrmQCGraph
                     ' in the shorter range.
                     If nStartMonth <> 31 And nStartMonth Mod 10 = 1 Then
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
-                        , fntYLabel1_2 _
+                        , fntXaxisLabel _
                         , Brushes.Black _
                         , pvX1 + perPlotW * plotCount - szStr.Width / 2 _
-                        , pvY2 + nYaxisLabel)
+                        , pvY2 + nXaxisLabelOffset)
                         'Vertical solid line
                         If plotCount > 0 Then
                             oGraph.DrawLine(penGridFine _
@@ -479,10 +479,10 @@ Partial Public Class FrmQCGraph
                     ' get no vertical line at all.
                     If nStartMonth = 1 Or nStartMonth = 16 Then
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
-                        , fntYLabel1_2 _
+                        , fntXaxisLabel _
                         , Brushes.Black _
                         , pvX1 + perPlotW * plotCount - szStr.Width / 2 _
-                        , pvY2 + nYaxisLabel)
+                        , pvY2 + nXaxisLabelOffset)
                         'Vertical solid line
                         If plotCount > 0 Then
                             oGraph.DrawLine(penGridFine _
@@ -498,10 +498,10 @@ Partial Public Class FrmQCGraph
                     SizeofDot = 8
                     If nStartMonth = 1 Then
                         oGraph.DrawString(dtmpDate.ToString("M/d") _
-                        , fntYLabel1_2 _
+                        , fntXaxisLabel _
                         , Brushes.Black _
                         , pvX1 + perPlotW * plotCount - szStr.Width / 2 _
-                        , pvY2 + nYaxisLabel)
+                        , pvY2 + nXaxisLabelOffset)
                         'Vertical solid line
                         If plotCount > 0 Then
                             oGraph.DrawLine(penGridFine _
@@ -1126,9 +1126,9 @@ Partial Public Class FrmQCGraph
              )
             ' The Graphics is released before the bitmap is handed to the picture box, which keeps
             ' using the bitmap as its image.
-            DisposeAll(penBorder, penGridFine, penDaylne, penAxis, penGridCenter, penLow, penNORMAL, penHigh, penJoinLine20th, _
+            DisposeAll(penBorder, penGridFine, penDaylne, penAxis, penGridCenter, penLow, penNORMAL, penHigh, penAreaTint, _
              brushLowData, brushNORMALData, brushHighData, brushNG, brushSunday, brushSaturday, _
-             fntYaxisLabel, fntYaxis, fntYLabel1_2, fntLegend, fntFacility)
+             fntYaxisLabel, fntYaxis, fntXaxisLabel, fntLegend, fntFacility)
             oGraph.Dispose()
             ReplaceImage(PicGraphDisp, oBitmap)
 
