@@ -1063,7 +1063,7 @@ Public Class FrmQCMain
     Private Function OutputCsv(ByVal FileName As String) As Boolean
         Try
             Dim ret As Boolean
-            Dim outputCnt As Integer
+            Dim nRtn As Integer
             ret = False
             Dim dtset As New DataSet
 
@@ -1083,9 +1083,9 @@ Public Class FrmQCMain
 
             strByotoId = GetByotoID()
 
-            outputCnt = db.GetQCDataList(strSerialNo, strByotoId, _startDate, _endDate, dtset, "")
+            nRtn = db.GetQCDataList(strSerialNo, strByotoId, _startDate, _endDate, dtset, "")
 
-            If outputCnt = QCDB.DB_RET_ERR Then
+            If nRtn = QCDB.DB_RET_ERR Then
                 LogLib.LogWriter.WriteActionLog(1, Me.CLASS_NAME, EventLogEntryType.Error, "Error occurred when obtaining quality control data." + QCDB.Message())
                 QCCommon.OutputLog(CLASS_NAME, "OutputCsv", ErrorLevel.ErrorLevel1, "Error occurred when obtaining quality control data." + QCDB.Message())
                 Common.MSGB.ShowErrorMSGBox("Error occurred when obtaining quality control data." + QCDB.Message(), Nothing)
