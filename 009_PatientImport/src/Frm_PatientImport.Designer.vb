@@ -79,7 +79,7 @@ Partial Class Frm_PatientImport
         '
         Me.Cmd_TimerStop.Location = New System.Drawing.Point(374, 15)
         Me.Cmd_TimerStop.Name = "Cmd_TimerStop"
-        Me.Cmd_TimerStop.Size = New System.Drawing.Size(MC_MAXLEN_TIMER, 35)
+        Me.Cmd_TimerStop.Size = New System.Drawing.Size(60, 35)
         Me.Cmd_TimerStop.TabIndex = 2
         Me.Cmd_TimerStop.Text = "Stop"
         Me.Cmd_TimerStop.UseVisualStyleBackColor = True
@@ -88,7 +88,7 @@ Partial Class Frm_PatientImport
         '
         Me.Cmd_TimerSet.Location = New System.Drawing.Point(308, 15)
         Me.Cmd_TimerSet.Name = "Cmd_TimerSet"
-        Me.Cmd_TimerSet.Size = New System.Drawing.Size(MC_MAXLEN_TIMER, 35)
+        Me.Cmd_TimerSet.Size = New System.Drawing.Size(60, 35)
         Me.Cmd_TimerSet.TabIndex = 1
         Me.Cmd_TimerSet.Text = "Start"
         Me.Cmd_TimerSet.UseVisualStyleBackColor = True
@@ -245,7 +245,7 @@ Partial Class Frm_PatientImport
         Me.Lst_Err.Location = New System.Drawing.Point(14, 546)
         Me.Lst_Err.Name = "Lst_Err"
         Me.Lst_Err.Size = New System.Drawing.Size(442, 112)
-        Me.Lst_Err.TabIndex = MC_CSV_SPLIT_CNT
+        Me.Lst_Err.TabIndex = 11
         '
         'Worker
         '

@@ -152,7 +152,7 @@ Partial Public Class Frm_PatientImport
                 ' date, which is also 11 characters ("[yyyy/MM/dd"). If they differ, the file is
                 ' emptied by reopening it without append. Any error here, including an empty file
                 ' with no first line, is skipped.
-                If Not (Microsoft.VisualBasic.Left(logs(0), MC_CSV_SPLIT_CNT) = ("[" & Format(Now, "yyyy/MM/dd"))) Then
+                If Not (Microsoft.VisualBasic.Left(logs(0), 11) = ("[" & Format(Now, "yyyy/MM/dd"))) Then
                     Dim objStreamWriter2 = New System.IO.StreamWriter(strLogFullPath, False, _
                                                                             System.Text.Encoding.UTF8)
                     objStreamWriter2.Close()
