@@ -158,38 +158,38 @@ Partial Public Class Frm_PatientImport
                             'CSVのデータをセットする
                             Call S_Clear_KartePatient()
                             With P_PatientKarte
-                                .ID = GetRepStrSplit(Item, 0)
+                                .ID = GetRepStrSplit(Item, CsvLayoutOmron.PatientID)
 
                                 'ゼロ埋め（IDの左側をゼロで埋める）
                                 If .ID <> String.Empty Then .ID = .ID.PadLeft(mintIdMaxLenZeroPadding, "0"c)
 
                                 ' Both the kana name and the display name are taken from column 2.
-                                .NameKana = GetRepStrSplit(Item, 2)
-                                .NM = GetRepStrSplit(Item, 2)
-                                .Birthday = GetRepStrSplit(Item, 3)
-                                .Seibetsu = GetRepStrSplit(Item, 4)
-                                .Nyuin_Date = GetRepStrSplit(Item, 5)
-                                .Taiin_Date = GetRepStrSplit(Item, 6)
-                                .Byoto_Cd = GetRepStrSplit(Item, 7)
+                                .NameKana = GetRepStrSplit(Item, CsvLayoutOmron.PatientNmKanji)
+                                .NM = GetRepStrSplit(Item, CsvLayoutOmron.PatientNmKanji)
+                                .Birthday = GetRepStrSplit(Item, CsvLayoutOmron.BirthDay)
+                                .Seibetsu = GetRepStrSplit(Item, CsvLayoutOmron.Sex)
+                                .Nyuin_Date = GetRepStrSplit(Item, CsvLayoutOmron.EnterDate)
+                                .Taiin_Date = GetRepStrSplit(Item, CsvLayoutOmron.LeaveDate)
+                                .Byoto_Cd = GetRepStrSplit(Item, CsvLayoutOmron.Ward)
 
                                 '部屋番号
                                 'どちらかが空の場合は区切りなしで連結する
-                                If GetRepStrSplit(Item, 8) = String.Empty OrElse GetRepStrSplit(Item, 9) = String.Empty Then
-                                    .Room_No = GetRepStrSplit(Item, 8) & GetRepStrSplit(Item, 9)
+                                If GetRepStrSplit(Item, CsvLayoutOmron.RoomNo) = String.Empty OrElse GetRepStrSplit(Item, CsvLayoutOmron.BedNo) = String.Empty Then
+                                    .Room_No = GetRepStrSplit(Item, CsvLayoutOmron.RoomNo) & GetRepStrSplit(Item, CsvLayoutOmron.BedNo)
                                 Else
                                     ' Joining with a hyphen would turn 30 characters into 31 and
                                     ' trip the 30-character room check. At exactly 30 the parts
                                     ' are joined bare. Otherwise "301" and "A" give "301-A".
-                                    If Len(GetRepStrSplit(Item, 8) & GetRepStrSplit(Item, 9)) = 30 Then
-                                        .Room_No = GetRepStrSplit(Item, 8) & GetRepStrSplit(Item, 9)
+                                    If Len(GetRepStrSplit(Item, CsvLayoutOmron.RoomNo) & GetRepStrSplit(Item, CsvLayoutOmron.BedNo)) = 30 Then
+                                        .Room_No = GetRepStrSplit(Item, CsvLayoutOmron.RoomNo) & GetRepStrSplit(Item, CsvLayoutOmron.BedNo)
                                     Else
-                                        .Room_No = GetRepStrSplit(Item, 8) & "-" & GetRepStrSplit(Item, 9)
+                                        .Room_No = GetRepStrSplit(Item, CsvLayoutOmron.RoomNo) & "-" & GetRepStrSplit(Item, CsvLayoutOmron.BedNo)
                                     End If
                                 End If
 
                                 '更新時間
                                 '变更数据的操作时间（CSV最终访问时间）
-                                .Last_Access_Datetime = GetRepStrSplit(Item, 10)
+                                .Last_Access_Datetime = GetRepStrSplit(Item, CsvLayoutOmron.Last_Access_DateTime)
                             End With
 
                             'データレイアウトのチェック

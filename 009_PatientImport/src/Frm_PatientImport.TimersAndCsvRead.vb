@@ -604,29 +604,29 @@ Partial Public Class Frm_PatientImport
                 With P_PatientKarte
                     ' A row with fewer than 11 fields gets empty strings for the missing ones,
                     ' because GetRepStrSplit catches the out-of-range index and logs it.
-                    .ID = GetRepStrSplit(arrStr, 0)
+                    .ID = GetRepStrSplit(arrStr, CsvLayout.PatientID)
                     ' With a width of 8, "123" becomes "00000123". An ID already as long or
                     ' longer, a blank ID, or a width of 0, leaves the ID unchanged.
                     If .ID <> String.Empty Then .ID = .ID.PadLeft(mintIdMaxLenZeroPadding, "0"c)
                     ' Column 1 is never read, and column 2 fills both NameKana and NM.
-                    .NameKana = GetRepStrSplit(arrStr, 2)
-                    .NM = GetRepStrSplit(arrStr, 2)
-                    .Birthday = GetRepStrSplit(arrStr, 3)
-                    .Seibetsu = GetRepStrSplit(arrStr, 4)
-                    .Nyuin_Date = GetRepStrSplit(arrStr, 5)
-                    .Taiin_Date = GetRepStrSplit(arrStr, 6)
-                    .Byoto_Cd = GetRepStrSplit(arrStr, 7)
+                    .NameKana = GetRepStrSplit(arrStr, CsvLayout.PatientNmKanji)
+                    .NM = GetRepStrSplit(arrStr, CsvLayout.PatientNmKanji)
+                    .Birthday = GetRepStrSplit(arrStr, CsvLayout.BirthDay)
+                    .Seibetsu = GetRepStrSplit(arrStr, CsvLayout.Sex)
+                    .Nyuin_Date = GetRepStrSplit(arrStr, CsvLayout.EnterDate)
+                    .Taiin_Date = GetRepStrSplit(arrStr, CsvLayout.LeaveDate)
+                    .Byoto_Cd = GetRepStrSplit(arrStr, CsvLayout.Ward)
                     '病室と部屋番号は組み合わせを表記
-                    If Not Trim(GetRepStrSplit(arrStr, 8)) = String.Empty AndAlso Not Trim(GetRepStrSplit(arrStr, 9)) = String.Empty Then
-                        If Len(Trim(GetRepStrSplit(arrStr, 8)) & Trim(GetRepStrSplit(arrStr, 9))) = 30 Then
-                            .Room_No = GetRepStrSplit(arrStr, 8) + GetRepStrSplit(arrStr, 9)
+                    If Not Trim(GetRepStrSplit(arrStr, CsvLayout.RoomNo)) = String.Empty AndAlso Not Trim(GetRepStrSplit(arrStr, CsvLayout.BedNo)) = String.Empty Then
+                        If Len(Trim(GetRepStrSplit(arrStr, CsvLayout.RoomNo)) & Trim(GetRepStrSplit(arrStr, CsvLayout.BedNo))) = 30 Then
+                            .Room_No = GetRepStrSplit(arrStr, CsvLayout.RoomNo) + GetRepStrSplit(arrStr, CsvLayout.BedNo)
                         Else
-                            .Room_No = GetRepStrSplit(arrStr, 8) + "-" + GetRepStrSplit(arrStr, 9)
+                            .Room_No = GetRepStrSplit(arrStr, CsvLayout.RoomNo) + "-" + GetRepStrSplit(arrStr, CsvLayout.BedNo)
                         End If
                     Else
-                        .Room_No = GetRepStrSplit(arrStr, 8) + GetRepStrSplit(arrStr, 9)
+                        .Room_No = GetRepStrSplit(arrStr, CsvLayout.RoomNo) + GetRepStrSplit(arrStr, CsvLayout.BedNo)
                     End If
-                    .Last_Access_Datetime = GetRepStrSplit(arrStr, 10)
+                    .Last_Access_Datetime = GetRepStrSplit(arrStr, CsvLayout.Last_Access_DateTime)
                 End With
 
                 ' A failed check skips the database work for this row only, and the loop goes on
