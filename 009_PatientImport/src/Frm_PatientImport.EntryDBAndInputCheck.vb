@@ -180,7 +180,7 @@ Partial Public Class Frm_PatientImport
                                     ' Joining with a hyphen would turn 30 characters into 31 and
                                     ' trip the 30-character room check. At exactly 30 the parts
                                     ' are joined bare. Otherwise "301" and "A" give "301-A".
-                                    If Len(GetRepStrSplit(Item, CsvLayoutOmron.RoomNo) & GetRepStrSplit(Item, CsvLayoutOmron.BedNo)) = 30 Then
+                                    If Len(GetRepStrSplit(Item, CsvLayoutOmron.RoomNo) & GetRepStrSplit(Item, CsvLayoutOmron.BedNo)) = MC_MAXLEN_ROOM Then
                                         .Room_No = GetRepStrSplit(Item, CsvLayoutOmron.RoomNo) & GetRepStrSplit(Item, CsvLayoutOmron.BedNo)
                                     Else
                                         .Room_No = GetRepStrSplit(Item, CsvLayoutOmron.RoomNo) & "-" & GetRepStrSplit(Item, CsvLayoutOmron.BedNo)
@@ -545,8 +545,8 @@ Partial Public Class Frm_PatientImport
 
                 strValue = " Patient ID:[" & .ID & "]"
                 ' An over-long name is only reported here, and the row is still accepted.
-                If Len(.NM) > 50 Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV patient name exceeds " & 50 & "characters and is cut off for registry:[") & .NM & "]" & strValue)
+                If Len(.NM) > MC_MAXLEN_NAME Then
+                    strError = GetCheckInputErrorMsg(strError, CStr("CSV patient name exceeds " & MC_MAXLEN_NAME & "characters and is cut off for registry:[") & .NM & "]" & strValue)
                 End If
                 If CheckDateFormat(.Birthday) = False Then
                     strError = GetCheckInputErrorMsg(strError, CStr("CSV date of birth is invalid:[") & .Birthday & "]" & strValue)
@@ -597,11 +597,11 @@ Partial Public Class Frm_PatientImport
                     strError = GetCheckInputErrorMsg(strError, CStr("CSV discharge date is invalid:[") & .Taiin_Date & "]" & strValue)
                     .Taiin_Date = ""
                 End If
-                If Len(.Byoto_Cd) > 30 Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV ward exceeds " & 30 & " characters and is cut off for registry:[") & .Byoto_Cd & "]" & strValue)
+                If Len(.Byoto_Cd) > MC_MAXLEN_BYOTO Then
+                    strError = GetCheckInputErrorMsg(strError, CStr("CSV ward exceeds " & MC_MAXLEN_BYOTO & " characters and is cut off for registry:[") & .Byoto_Cd & "]" & strValue)
                 End If
-                If Len(.Room_No) > 30 Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV room number + CSV bed number exceeds " & 30 & " characters and is cut off for registry:[") & .Room_No & "]" & strValue)
+                If Len(.Room_No) > MC_MAXLEN_ROOM Then
+                    strError = GetCheckInputErrorMsg(strError, CStr("CSV room number + CSV bed number exceeds " & MC_MAXLEN_ROOM & " characters and is cut off for registry:[") & .Room_No & "]" & strValue)
                 End If
                 ' Both a future value and an unparseable value are replaced with the run
                 ' timestamp. The parse error is logged ahead of the replacement message.

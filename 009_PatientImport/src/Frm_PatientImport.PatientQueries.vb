@@ -260,19 +260,19 @@ Partial Public Class Frm_PatientImport
                     .NM = "Not registered"
                 ElseIf Not .NameKana = String.Empty AndAlso .NM = String.Empty Then
                     '漢字ブランクは、カナ50以内（先頭から）を抽出し漢字にコピー
-                    .NameKana = LeftVB6(.NameKana, 50)
-                    .NM = LeftVB6(.NameKana, 50).ToString
+                    .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
+                    .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME).ToString
                 ElseIf .NameKana = String.Empty AndAlso Not .NM = String.Empty Then
                     'カナブランクは、カナ氏名を「Not registered」にして登録
                     .NameKana = "Not registered"
-                    .NM = LeftVB6(.NM, 50)
+                    .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                 Else
-                    .NameKana = LeftVB6(.NameKana, 50)
-                    .NM = LeftVB6(.NM, 50)
+                    .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
+                    .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                 End If
 
-                .Byoto_Cd = LeftVB6(.Byoto_Cd, 30)
-                .Room_No = LeftVB6(.Room_No, 30)
+                .Byoto_Cd = LeftVB6(.Byoto_Cd, MC_MAXLEN_BYOTO)
+                .Room_No = LeftVB6(.Room_No, MC_MAXLEN_ROOM)
 
                 .Birthday = Replace(.Birthday, "/", "")
                 .Nyuin_Date = Replace(.Nyuin_Date, "/", "")
@@ -398,26 +398,26 @@ Partial Public Class Frm_PatientImport
                         G_ChangeFLGKana = True
                     ElseIf Not .NameKana = String.Empty AndAlso .NM = String.Empty Then
                         '漢字ブランクは、カナ50以内（先頭から）を抽出し漢字にコピーして更新
-                        .NameKana = LeftVB6(.NameKana, 50)
-                        .NM = LeftVB6(.NameKana, 50).ToString
+                        .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
+                        .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME).ToString
                         G_ChangeFLGKanji = False 'カナ・漢字変換防止用
                         G_ChangeFLGKana = False 'カナ・漢字変換防止用
                     ElseIf .NameKana = String.Empty AndAlso Not .NM = String.Empty Then
                         'カナブランクは、カナ氏名を「Not registered」にして更新
                         '更新日は更新する(new GD)　2019/05/28 2019/07/03
                         .NameKana = "Not registered"
-                        .NM = LeftVB6(.NM, 50)
+                        .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                         G_ChangeFLGKanji = False 'カナ・漢字変換防止用
                         G_ChangeFLGKana = True 'カナ・漢字変換防止用 2019/07/03
                     Else
-                        .NameKana = LeftVB6(.NameKana, 50)
-                        .NM = LeftVB6(.NM, 50)
+                        .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
+                        .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                         G_ChangeFLGKanji = False 'カナ・漢字変換防止用
                         G_ChangeFLGKana = False 'カナ・漢字変換防止用
                     End If
 
-                    .Byoto_Cd = LeftVB6(.Byoto_Cd, 30)
-                    .Room_No = LeftVB6(.Room_No, 30)
+                    .Byoto_Cd = LeftVB6(.Byoto_Cd, MC_MAXLEN_BYOTO)
+                    .Room_No = LeftVB6(.Room_No, MC_MAXLEN_ROOM)
 
                     .Birthday = Replace(.Birthday, "/", "")
                     .Nyuin_Date = Replace(.Nyuin_Date, "/", "")

@@ -66,23 +66,23 @@ Partial Public Class Frm_PatientImport
                     ' the kana text.
                     ElseIf .NameKana <> String.Empty And .NM = String.Empty Then
                         '1.ｶﾅ氏名あり、氏名なしの場合
-                        .NameKana = LeftVB6(.NameKana, 50)
-                        .NM = LeftVB6(.NameKana, 50).ToString
+                        .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
+                        .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME).ToString
 
                     ElseIf .NameKana = String.Empty And .NM <> String.Empty Then
                         '2.ｶﾅ氏名なし、氏名ありの場合
                         .NameKana = "Not registered"
-                        .NM = LeftVB6(.NM, 50)
+                        .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
 
                     Else
                         '3.ｶﾅ氏名あり、氏名ありの場合
-                        .NameKana = LeftVB6(.NameKana, 50)
-                        .NM = LeftVB6(.NM, 50)
+                        .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
+                        .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                     End If
 
                     '文字列の長さが規定をオーバーするケース
-                    .Byoto_Cd = LeftVB6(.Byoto_Cd, 30)
-                    .Room_No = LeftVB6(.Room_No, 30)
+                    .Byoto_Cd = LeftVB6(.Byoto_Cd, MC_MAXLEN_BYOTO)
+                    .Room_No = LeftVB6(.Room_No, MC_MAXLEN_ROOM)
 
                     'DateTime型への変換エラーを防ぐ
                     .Birthday = Replace(.Birthday, "/", "")
@@ -210,15 +210,15 @@ Partial Public Class Frm_PatientImport
 
                     ElseIf .NameKana <> String.Empty And .NM = String.Empty Then
                         '1.ｶﾅ氏名あり、氏名なしの場合
-                        .NameKana = LeftVB6(.NameKana, 50)
-                        .NM = LeftVB6(.NameKana, 50).ToString
+                        .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
+                        .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME).ToString
                         blnNameKanji = False
                         blnNameKana = False
 
                     ElseIf .NameKana = String.Empty And .NM <> String.Empty Then
                         '2.ｶﾅ氏名なし、氏名ありの場合
                         .NameKana = "Not registered"
-                        .NM = LeftVB6(.NM, 50)
+                        .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                         blnNameKanji = False
                         ' Only the kana is a placeholder here, so only a stored real kana is
                         ' protected.
@@ -226,15 +226,15 @@ Partial Public Class Frm_PatientImport
 
                     Else
                         '3.ｶﾅ氏名あり、氏名ありの場合
-                        .NameKana = LeftVB6(.NameKana, 50)
-                        .NM = LeftVB6(.NM, 50)
+                        .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
+                        .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                         blnNameKanji = False
                         blnNameKana = False
                     End If
 
                     '文字列の長さが規定をオーバーするケース
-                    .Byoto_Cd = LeftVB6(.Byoto_Cd, 30)
-                    .Room_No = LeftVB6(.Room_No, 30)
+                    .Byoto_Cd = LeftVB6(.Byoto_Cd, MC_MAXLEN_BYOTO)
+                    .Room_No = LeftVB6(.Room_No, MC_MAXLEN_ROOM)
 
                     'DateTime型への変換エラーを防ぐ
                     .Birthday = Replace(.Birthday, "/", "")
@@ -371,8 +371,8 @@ Partial Public Class Frm_PatientImport
 
                 ElseIf .NameKana <> String.Empty And .NM = String.Empty Then
                     '1.ｶﾅ氏名あり、氏名なしの場合
-                    .NameKana = LeftVB6(.NameKana, 50)
-                    .NM = LeftVB6(.NameKana, 50).ToString
+                    .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
+                    .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME).ToString
                     blnNameKanji = False
                     blnNameKana = False
 
@@ -380,22 +380,22 @@ Partial Public Class Frm_PatientImport
                 ElseIf .NameKana = String.Empty And .NM <> String.Empty Then
                     '2.ｶﾅ氏名なし、氏名ありの場合
                     .NameKana = "Not registered"
-                    .NM = LeftVB6(.NM, 50)
+                    .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                     blnNameKanji = False
                     blnNameKana = True
 
                 Else
                     '3.ｶﾅ氏名あり、氏名ありの場合
-                    .NameKana = LeftVB6(.NameKana, 50)
-                    .NM = LeftVB6(.NM, 50)
+                    .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
+                    .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                     blnNameKanji = False
                     blnNameKana = False
                 End If
 
 
                 '文字列の長さが規定をオーバーするケース
-                .Byoto_Cd = LeftVB6(.Byoto_Cd, 30)
-                .Room_No = LeftVB6(.Room_No, 30)
+                .Byoto_Cd = LeftVB6(.Byoto_Cd, MC_MAXLEN_BYOTO)
+                .Room_No = LeftVB6(.Room_No, MC_MAXLEN_ROOM)
 
                 'DateTime型への変換エラーを防ぐ
                 .Birthday = Replace(.Birthday, "/", "")

@@ -94,11 +94,11 @@ Partial Public Class Frm_PatientImport
             End If
 
             'ID最大桁数取得
-            mstrIdMaxLen = 15
+            mstrIdMaxLen = MC_MAXLEN_PID
             mstrIdMaxLen = Common.XML.GetValueByPatientImport("csv", "IdMaxLen")
             If mstrIdMaxLen = String.Empty Then
-                mstrIdMaxLen = 15
-                Output_LocalLogMsg("Unable to obtain the maximum digit number of patient ID. Use initial values." & Space(1) & "PatientImport.config/csv/IdMaxLen" & Space(1) & 15)
+                mstrIdMaxLen = MC_MAXLEN_PID
+                Output_LocalLogMsg("Unable to obtain the maximum digit number of patient ID. Use initial values." & Space(1) & "PatientImport.config/csv/IdMaxLen" & Space(1) & MC_MAXLEN_PID)
             End If
 
             'ログ先頭文字取得

@@ -127,8 +127,8 @@ Partial Public Class Frm_PatientImport
             End If
             ' Fractions pass this check because CInt rounds, so "0.6" counts as 1 here, while the
             ' timer later gets 600 ms.
-            If CInt(Txt_TimerInterval.Text) < 1 Or CInt(Txt_TimerInterval.Text) > MC_MAXLEN_TIMER Then
-                MessageBox.Show("Enter the value from " & 1 & " to " & MC_MAXLEN_TIMER & ".", "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            If CInt(Txt_TimerInterval.Text) < MC_MINLEN_TIMER Or CInt(Txt_TimerInterval.Text) > MC_MAXLEN_TIMER Then
+                MessageBox.Show("Enter the value from " & MC_MINLEN_TIMER & " to " & MC_MAXLEN_TIMER & ".", "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Txt_TimerInterval.Focus()
                 Return False
             End If
@@ -618,7 +618,7 @@ Partial Public Class Frm_PatientImport
                     .Byoto_Cd = GetRepStrSplit(arrStr, CsvLayout.Ward)
                     '病室と部屋番号は組み合わせを表記
                     If Not Trim(GetRepStrSplit(arrStr, CsvLayout.RoomNo)) = String.Empty AndAlso Not Trim(GetRepStrSplit(arrStr, CsvLayout.BedNo)) = String.Empty Then
-                        If Len(Trim(GetRepStrSplit(arrStr, CsvLayout.RoomNo)) & Trim(GetRepStrSplit(arrStr, CsvLayout.BedNo))) = 30 Then
+                        If Len(Trim(GetRepStrSplit(arrStr, CsvLayout.RoomNo)) & Trim(GetRepStrSplit(arrStr, CsvLayout.BedNo))) = MC_MAXLEN_ROOM Then
                             .Room_No = GetRepStrSplit(arrStr, CsvLayout.RoomNo) + GetRepStrSplit(arrStr, CsvLayout.BedNo)
                         Else
                             .Room_No = GetRepStrSplit(arrStr, CsvLayout.RoomNo) + "-" + GetRepStrSplit(arrStr, CsvLayout.BedNo)
