@@ -94,9 +94,9 @@ Partial Public Class Frm_PatientImport
 
             ' Only "ON", "On" and "on" enable the warn log; any other spelling, such as "oN", does
             ' not.
-            If mstrWarnLog = "ON" Or _
-               mstrWarnLog = "On" Or _
-               mstrWarnLog = "on" Then
+            If mstrWarnLog = MC_WARNLOG_ON Or _
+               mstrWarnLog = MC_WARNLOG_ON1 Or _
+               mstrWarnLog = MC_WARNLOG_ON2 Then
                 ' Output_LocalWarnLogMsg also calls Output_LocalLogInvestigationAll, so with the
                 ' warn log on, that routine runs twice for one message.
                 Output_LocalWarnLogMsg(strText)
@@ -116,9 +116,9 @@ Partial Public Class Frm_PatientImport
     ''' </summary>
     Public Sub Output_LocalWarnLogMsg(ByVal strText As String)
 
-        If mstrWarnLog = "ON" Or _
-           mstrWarnLog = "On" Or _
-           mstrWarnLog = "on" Then
+        If mstrWarnLog = MC_WARNLOG_ON Or _
+           mstrWarnLog = MC_WARNLOG_ON1 Or _
+           mstrWarnLog = MC_WARNLOG_ON2 Then
 
             Dim strLogFullPath As String
             Dim logFolder As String = IO.Path.GetDirectoryName( _
@@ -182,7 +182,7 @@ Partial Public Class Frm_PatientImport
 
             ' Exact, case-sensitive match, unlike the warn log flag, which accepts three
             ' spellings.
-            If mstrTempCheckOutput <> "ON" Then
+            If mstrTempCheckOutput <> MC_TEMP_CHECK_OUTPUT_ON Then
                 Exit Sub
             End If
 
@@ -221,7 +221,7 @@ Partial Public Class Frm_PatientImport
         Dim strLog As String
         Dim strFullPath As String
         Try
-            If mstrTempCheckOutput <> "ON" Then
+            If mstrTempCheckOutput <> MC_TEMP_CHECK_OUTPUT_ON Then
                 Exit Sub
             End If
 

@@ -199,7 +199,7 @@ Partial Public Class Frm_PatientImport
             ' and nothing is logged. The same applies to Optimization and OptimizationTime.
             If mstrWarnLog = String.Empty Then
                 If isLoad Then
-                    mstrWarnLog = "OFF"
+                    mstrWarnLog = MC_WARNLOG_OFF
                     Output_LocalLogMsg("Unable to obtain PatientImport.config csv/WarnLog. Use initial values.:" & mstrWarnLog)
                 End If
             End If
@@ -208,7 +208,7 @@ Partial Public Class Frm_PatientImport
             mstrOptimization = Common.XML.GetValueByPatientImport("csv", "Optimization")
             If mstrOptimization = String.Empty Then
                 If isLoad Then
-                    mstrOptimization = "OFF"
+                    mstrOptimization = MC_OPTIMIZATION_OFF
                     Output_LocalLogMsg("Unable to obtain PatientImport.config csv/Optimization. Use initial values.:" & mstrOptimization)
                 End If
             End If
@@ -308,7 +308,7 @@ Partial Public Class Frm_PatientImport
             strTempCheckOutput = String.Empty
             strTempCheckOutput = Common.XML.GetValueByPatientImport("csv", MC_TEMP_CHECK_OUTPUT)
             If strTempCheckOutput = String.Empty Then
-                mstrTempCheckOutput = "OFF"
+                mstrTempCheckOutput = MC_DEF_TEMP_CHECK_OUTPUT
 
                 If Common.XML.IsExistKeyPatientImport("csv", MC_TEMP_CHECK_OUTPUT) = False Then
                     Common.XML.SetKeyBySettingConfigPatientImport("csv", MC_TEMP_CHECK_OUTPUT)
@@ -325,7 +325,7 @@ Partial Public Class Frm_PatientImport
             ' The checkbox is only ever switched on, and only at load. A value other than "ON"
             ' leaves it as it is.
             If isLoad Then
-                If mstrTempCheckOutput = "ON" Then
+                If mstrTempCheckOutput = MC_TEMP_CHECK_OUTPUT_ON Then
                     If chkTempCheckOutput.Checked = False Then
                         chkTempCheckOutput.Checked = True
                     End If
@@ -338,7 +338,7 @@ Partial Public Class Frm_PatientImport
             strCheckCsvWaitSec = Common.XML.GetValueByPatientImport("csv", MC_CHECK_CSV_WAIT_SEC)
             If strCheckCsvWaitSec = String.Empty Then
                 ' When the value is empty the wait is 0, so no scaling is needed.
-                mCheckCsvWaitSec = CType("0", Integer)
+                mCheckCsvWaitSec = CType(MC_DEF_CHECK_CSV_WAIT_SEC, Integer)
 
                 ' Unlike the other keys, adding a missing CheckCsvWaitSec key writes no log line.
                 If Common.XML.IsExistKeyPatientImport("csv", MC_CHECK_CSV_WAIT_SEC) = False Then
@@ -354,7 +354,7 @@ Partial Public Class Frm_PatientImport
                     ' caught here, as is non-numeric text, and both give 0.
                     mCheckCsvWaitSec = CType(strCheckCsvWaitSec, Integer) * 1000
                 Catch ex As Exception
-                    mCheckCsvWaitSec = CType("0", Integer)
+                    mCheckCsvWaitSec = CType(MC_DEF_CHECK_CSV_WAIT_SEC, Integer)
                 End Try
             End If
             '2007/05/15 csv待機時間を秒で 追加 End

@@ -325,7 +325,7 @@ Partial Public Class Frm_PatientImport
             End If
             ' Only these three spellings switch compaction on. Any other value, such as "oN",
             ' leaves it off.
-            If mstrOptimization = "ON" Or mstrOptimization = "On" Or mstrOptimization = "on" Then
+            If mstrOptimization = MC_OPTIMIZATION_ON Or mstrOptimization = MC_OPTIMIZATION_ON1 Or mstrOptimization = MC_OPTIMIZATION_ON2 Then
                 '時刻の比較
                 If Now.ToString("HHmm") = mstrOptimizationTime Then
                     '取込処理中でない

@@ -293,9 +293,9 @@ Partial Public Class Frm_PatientImport
         Try
             ' The value is stored as the text "ON" or "OFF", the form written to the config file.
             If chkTempCheckOutput.Checked = True Then
-                mstrTempCheckOutput = "ON"
+                mstrTempCheckOutput = MC_TEMP_CHECK_OUTPUT_ON
             Else
-                mstrTempCheckOutput = "OFF"
+                mstrTempCheckOutput = MC_TEMP_CHECK_OUTPUT_OFF
             End If
 
             ' The setting is written on every click. If the write fails, the field and checkbox
