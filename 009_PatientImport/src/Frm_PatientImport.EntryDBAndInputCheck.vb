@@ -532,13 +532,13 @@ Partial Public Class Frm_PatientImport
                 End If
                 'IDの桁数チェック
                 If Len(.ID) > mstrIdMaxLen Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV patient ID exceeds " & mstrIdMaxLen & "digits and is not registered.:[") & .ID & "]")
+                    strError = GetCheckInputErrorMsg(strError, "CSV patient ID exceeds " & mstrIdMaxLen & "digits and is not registered.:[" & .ID & "]")
                     Output_LocalLogMsg(strError & " FILE:[" & strFileName & "]")
                     Return False
                 End If
                 'ID 1byte alphanumeric チェック
                 If Not System.Text.RegularExpressions.Regex.IsMatch(.ID, "^[A-Za-z0-9]+$") Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV patient ID is not one-byte alphanumeric characters and is not registered.:[") & .ID & "]")
+                    strError = GetCheckInputErrorMsg(strError, "CSV patient ID is not one-byte alphanumeric characters and is not registered.:[" & .ID & "]")
                     Output_LocalLogMsg(strError & " FILE:[" & strFileName & "]")
                     Return False
                 End If
@@ -546,10 +546,10 @@ Partial Public Class Frm_PatientImport
                 strValue = " Patient ID:[" & .ID & "]"
                 ' An over-long name is only reported here, and the row is still accepted.
                 If Len(.NM) > MC_MAXLEN_NAME Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV patient name exceeds " & MC_MAXLEN_NAME & "characters and is cut off for registry:[") & .NM & "]" & strValue)
+                    strError = GetCheckInputErrorMsg(strError, "CSV patient name exceeds " & MC_MAXLEN_NAME & "characters and is cut off for registry:[" & .NM & "]" & strValue)
                 End If
                 If CheckDateFormat(.Birthday) = False Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV date of birth is invalid:[") & .Birthday & "]" & strValue)
+                    strError = GetCheckInputErrorMsg(strError, "CSV date of birth is invalid:[" & .Birthday & "]" & strValue)
                     .Birthday = ""
                 End If
                 If .Birthday <> "" Then
@@ -561,20 +561,20 @@ Partial Public Class Frm_PatientImport
                         ' Both sides are fixed-width yyyyMMdd strings, so string comparison orders
                         ' them as dates. A future birthday is blanked.
                         If Format(CDate(strB), MC_YYYYMMDD) > Format(Now, MC_YYYYMMDD) Then
-                            strError = GetCheckInputErrorMsg(strError, CStr("CSV date of birth is a future date:[") & .Birthday & "]" & strValue)
+                            strError = GetCheckInputErrorMsg(strError, "CSV date of birth is a future date:[" & .Birthday & "]" & strValue)
                             .Birthday = ""
                         End If
                     Catch ex As Exception
-                        strError = GetCheckInputErrorMsg(strError, CStr("CSV date of birth is invalid:[") & .Birthday & "]" & strValue)
+                        strError = GetCheckInputErrorMsg(strError, "CSV date of birth is invalid:[" & .Birthday & "]" & strValue)
                         .Birthday = ""
                     End Try
                 End If
                 ' A sex code outside 1 to 3 is reported but kept as it is.
                 If .Seibetsu <> "1" AndAlso .Seibetsu <> "2" AndAlso .Seibetsu <> "3" Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV sex is except (1:Male, 2:Female, 3:Other):[") & .Seibetsu & "]" & strValue)
+                    strError = GetCheckInputErrorMsg(strError, "CSV sex is except (1:Male, 2:Female, 3:Other):[" & .Seibetsu & "]" & strValue)
                 End If
                 If CheckDateFormat(.Nyuin_Date) = False Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV admission date is invalid:[") & .Nyuin_Date & "]" & strValue)
+                    strError = GetCheckInputErrorMsg(strError, "CSV admission date is invalid:[" & .Nyuin_Date & "]" & strValue)
                     .Nyuin_Date = ""
                 End If
                 If .Nyuin_Date <> "" Then
@@ -584,24 +584,24 @@ Partial Public Class Frm_PatientImport
                     End If
                     Try
                         If Format(CDate(strB), MC_YYYYMMDD) > Format(Now, MC_YYYYMMDD) Then
-                            strError = GetCheckInputErrorMsg(strError, CStr("CSV admission date is a future date:[") & .Nyuin_Date & "]" & strValue)
+                            strError = GetCheckInputErrorMsg(strError, "CSV admission date is a future date:[" & .Nyuin_Date & "]" & strValue)
                             .Nyuin_Date = ""
                         End If
                     Catch ex As Exception
-                        strError = GetCheckInputErrorMsg(strError, CStr("CSV admission date is invalid:[") & .Nyuin_Date & "]" & strValue)
+                        strError = GetCheckInputErrorMsg(strError, "CSV admission date is invalid:[" & .Nyuin_Date & "]" & strValue)
                         .Nyuin_Date = ""
                     End Try
                 End If
                 ' The discharge date is checked for format only, not for lying in the future.
                 If CheckDateFormat(.Taiin_Date) = False Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV discharge date is invalid:[") & .Taiin_Date & "]" & strValue)
+                    strError = GetCheckInputErrorMsg(strError, "CSV discharge date is invalid:[" & .Taiin_Date & "]" & strValue)
                     .Taiin_Date = ""
                 End If
                 If Len(.Byoto_Cd) > MC_MAXLEN_BYOTO Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV ward exceeds " & MC_MAXLEN_BYOTO & " characters and is cut off for registry:[") & .Byoto_Cd & "]" & strValue)
+                    strError = GetCheckInputErrorMsg(strError, "CSV ward exceeds " & MC_MAXLEN_BYOTO & " characters and is cut off for registry:[" & .Byoto_Cd & "]" & strValue)
                 End If
                 If Len(.Room_No) > MC_MAXLEN_ROOM Then
-                    strError = GetCheckInputErrorMsg(strError, CStr("CSV room number + CSV bed number exceeds " & MC_MAXLEN_ROOM & " characters and is cut off for registry:[") & .Room_No & "]" & strValue)
+                    strError = GetCheckInputErrorMsg(strError, "CSV room number + CSV bed number exceeds " & MC_MAXLEN_ROOM & " characters and is cut off for registry:[" & .Room_No & "]" & strValue)
                 End If
                 ' Both a future value and an unparseable value are replaced with the run
                 ' timestamp. The parse error is logged ahead of the replacement message.
@@ -612,13 +612,13 @@ Partial Public Class Frm_PatientImport
                             ' Both sides are 14-digit yyyyMMddHHmmss strings, so string order
                             ' matches time order.
                             If Format(CDate(.Last_Access_Datetime), MC_YYYYMMDDHHMMSS14) > Format(Now, MC_YYYYMMDDHHMMSS14) Then
-                                strError = GetCheckInputErrorMsg(strError, CStr("CSV final access date is a future date and changed to the current date:[") & .Last_Access_Datetime & "]" & strValue)
+                                strError = GetCheckInputErrorMsg(strError, "CSV final access date is a future date and changed to the current date:[" & .Last_Access_Datetime & "]" & strValue)
                                 .Last_Access_Datetime = mstrNow
                             End If
                         End If
                     Catch ex As Exception
                         strError = GetCheckInputErrorMsg(strError, ex.Message & strValue)
-                        strError = GetCheckInputErrorMsg(strError, CStr("CSV final access date is a future date and changed to the current date:[") & .Last_Access_Datetime & "]" & strValue)
+                        strError = GetCheckInputErrorMsg(strError, "CSV final access date is a future date and changed to the current date:[" & .Last_Access_Datetime & "]" & strValue)
                         .Last_Access_Datetime = mstrNow
                     End Try
                 End If

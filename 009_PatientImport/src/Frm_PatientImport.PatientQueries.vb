@@ -261,7 +261,7 @@ Partial Public Class Frm_PatientImport
                 ElseIf Not .NameKana = String.Empty AndAlso .NM = String.Empty Then
                     '漢字ブランクは、カナ50以内（先頭から）を抽出し漢字にコピー
                     .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
-                    .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME).ToString
+                    .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME)
                 ElseIf .NameKana = String.Empty AndAlso Not .NM = String.Empty Then
                     'カナブランクは、カナ氏名を「Not registered」にして登録
                     .NameKana = "Not registered"
@@ -399,7 +399,7 @@ Partial Public Class Frm_PatientImport
                     ElseIf Not .NameKana = String.Empty AndAlso .NM = String.Empty Then
                         '漢字ブランクは、カナ50以内（先頭から）を抽出し漢字にコピーして更新
                         .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
-                        .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME).ToString
+                        .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME)
                         G_ChangeFLGKanji = False 'カナ・漢字変換防止用
                         G_ChangeFLGKana = False 'カナ・漢字変換防止用
                     ElseIf .NameKana = String.Empty AndAlso Not .NM = String.Empty Then

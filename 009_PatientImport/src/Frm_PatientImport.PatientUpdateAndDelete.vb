@@ -67,7 +67,7 @@ Partial Public Class Frm_PatientImport
                     ElseIf .NameKana <> String.Empty And .NM = String.Empty Then
                         '1.ｶﾅ氏名あり、氏名なしの場合
                         .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
-                        .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME).ToString
+                        .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME)
 
                     ElseIf .NameKana = String.Empty And .NM <> String.Empty Then
                         '2.ｶﾅ氏名なし、氏名ありの場合
@@ -211,7 +211,7 @@ Partial Public Class Frm_PatientImport
                     ElseIf .NameKana <> String.Empty And .NM = String.Empty Then
                         '1.ｶﾅ氏名あり、氏名なしの場合
                         .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
-                        .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME).ToString
+                        .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME)
                         blnNameKanji = False
                         blnNameKana = False
 
@@ -372,7 +372,7 @@ Partial Public Class Frm_PatientImport
                 ElseIf .NameKana <> String.Empty And .NM = String.Empty Then
                     '1.ｶﾅ氏名あり、氏名なしの場合
                     .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
-                    .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME).ToString
+                    .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME)
                     blnNameKanji = False
                     blnNameKana = False
 
