@@ -208,7 +208,7 @@ Public Class BCRDataModel
         Data.NameKanji = "Not registered"
         Data.SaveDateTime = Now.ToString("yyyyMMddHHmmss")
         Data.CardSerial = "0"
-        Data.NyugaiFlg = CStr(2)
+        Data.NyugaiFlg = "2"
         Data.LastAccessDateTime = prmLastAccessDateTime
         Return Data
     End Function
