@@ -115,7 +115,7 @@ Public Class EditPicture
         ' Only heights come from settings; widths stay as designed. PicDispArea's height is the
         ' height of every crop and of the saved PNG, so the preview controls are given the same
         ' height to show all of it.
-        If My.Settings.METER_TYPE = 1 Then
+        If My.Settings.METER_TYPE = MyConstants.METER_TYPE_GT1830 Then
 
             PicDispArea.Height = My.Settings.IMG_HEIGHT_16Bit
             Panel7.Height = My.Settings.IMG_HEIGHT_16Bit

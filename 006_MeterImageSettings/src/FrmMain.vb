@@ -130,10 +130,10 @@ Public Class FrmMain
             InitComponent() 'コントロール初期表示処理
             mDb = New Common.DBCommon
             mDb.Connect()
-            mSyoriKbn = -1
+            mSyoriKbn = MyConstants.SYORI_KBN_NONE
             ' A meter type of 1 picks the first height, and any other value picks the second.
             ' Setting Checked fires the CheckedChanged handlers, which save METER_TYPE again.
-            If My.Settings.METER_TYPE = 1 Then
+            If My.Settings.METER_TYPE = MyConstants.METER_TYPE_GT1830 Then
                 RdoMeterType1830.Checked = True
                 RdoMeterType1840.Checked = False
                 Pnl16BitPreview.Height = My.Settings.IMG_HEIGHT_16Bit
@@ -1006,7 +1006,7 @@ Public Class FrmMain
     Private Sub RdoMeterType1830_CheckedChanged(sender As Object, e As EventArgs) Handles RdoMeterType1830.CheckedChanged
         Pnl16BitPreview.Height = My.Settings.IMG_HEIGHT_16Bit
         Pic16Bit.Height = My.Settings.IMG_HEIGHT_16Bit
-        My.Settings.METER_TYPE = 1
+        My.Settings.METER_TYPE = MyConstants.METER_TYPE_GT1830
         My.Settings.Save()
     End Sub
 
@@ -1014,7 +1014,7 @@ Public Class FrmMain
     Private Sub RdoMeterType1840_CheckedChanged(sender As Object, e As EventArgs) Handles RdoMeterType1840.CheckedChanged
         Pnl16BitPreview.Height = My.Settings.IMG_HEIGHT2_16Bit
         Pic16Bit.Height = My.Settings.IMG_HEIGHT2_16Bit
-        My.Settings.METER_TYPE = 2
+        My.Settings.METER_TYPE = MyConstants.METER_TYPE_GT1840
         My.Settings.Save()
     End Sub
 End Class
