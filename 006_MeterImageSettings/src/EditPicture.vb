@@ -78,17 +78,17 @@ Public Class EditPicture
         ListView()
 
 
-        CmbImgEditPosition.Items.Add("上端左寄せ")
-        CmbImgEditPosition.Items.Add("上端中央寄せ")
-        CmbImgEditPosition.Items.Add("上端右寄せ")
+        CmbImgEditPosition.Items.Add(MyConstants.IMG_POSITION_01_LEFT_TOP)
+        CmbImgEditPosition.Items.Add(MyConstants.IMG_POSITION_02_CENTER_TOP)
+        CmbImgEditPosition.Items.Add(MyConstants.IMG_POSITION_03_RIGHT_TOP)
 
-        CmbImgEditPosition.Items.Add("中段左寄せ")
-        CmbImgEditPosition.Items.Add("中段中央寄せ")
-        CmbImgEditPosition.Items.Add("中段右寄せ")
+        CmbImgEditPosition.Items.Add(MyConstants.IMG_POSITION_04_LEFT_CENTER)
+        CmbImgEditPosition.Items.Add(MyConstants.IMG_POSITION_05_CENTER)
+        CmbImgEditPosition.Items.Add(MyConstants.IMG_POSITION_06_RIGHT_CENTER)
 
-        CmbImgEditPosition.Items.Add("下段左寄せ")
-        CmbImgEditPosition.Items.Add("下段中央寄せ")
-        CmbImgEditPosition.Items.Add("下段右寄せ")
+        CmbImgEditPosition.Items.Add(MyConstants.IMG_POSITION_07_LEFT_BOTTOM)
+        CmbImgEditPosition.Items.Add(MyConstants.IMG_POSITION_08_CENTER_BOTTOM)
+        CmbImgEditPosition.Items.Add(MyConstants.IMG_POSITION_09_RIGHT_BOTTOM)
 
         txtMessageSet.Text = My.Settings.IMG_EDIT_TEXT_16Bit
         ' Setting format is "name,size,style,colour"; size is parsed as Single and style is cast
@@ -825,14 +825,14 @@ Public Class EditPicture
                 ' These strings must match the nine items added in EditPicture_Load exactly; any
                 ' other value falls through to the bottom row and the right column. Middle row
                 ' example: a 220-high area with 40-high text gives fntY = 90.
-                If CmbImgEditPosition.SelectedItem.ToString().Equals("上端左寄せ") Or _
-                          CmbImgEditPosition.SelectedItem.ToString().Equals("上端中央寄せ") Or _
-            CmbImgEditPosition.SelectedItem.ToString().Equals("上端右寄せ") Then
+                If CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_01_LEFT_TOP) Or _
+                          CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_02_CENTER_TOP) Or _
+            CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_03_RIGHT_TOP) Then
                     fntY = 0F
 
-                ElseIf CmbImgEditPosition.SelectedItem.ToString().Equals("中段左寄せ") Or _
-            CmbImgEditPosition.SelectedItem.ToString().Equals("中段中央寄せ") Or _
-            CmbImgEditPosition.SelectedItem.ToString().Equals("中段右寄せ") Then
+                ElseIf CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_04_LEFT_CENTER) Or _
+            CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_05_CENTER) Or _
+            CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_06_RIGHT_CENTER) Then
 
                     fntY = (PicDispArea.Height - mesSize.Height) / 2
                 Else
@@ -840,14 +840,14 @@ Public Class EditPicture
                     fntY = PicDispArea.Height - mesSize.Height
                 End If
 
-                If CmbImgEditPosition.SelectedItem.ToString().Equals("上端左寄せ") Or _
-                                  CmbImgEditPosition.SelectedItem.ToString().Equals("中段左寄せ") Or _
-                                  CmbImgEditPosition.SelectedItem.ToString().Equals("下段左寄せ") Then
+                If CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_01_LEFT_TOP) Or _
+                                  CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_04_LEFT_CENTER) Or _
+                                  CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_07_LEFT_BOTTOM) Then
 
                     fntX = 0F
-                ElseIf CmbImgEditPosition.SelectedItem.ToString().Equals("上端中央寄せ") Or _
-            CmbImgEditPosition.SelectedItem.ToString().Equals("中段中央寄せ") Or _
-            CmbImgEditPosition.SelectedItem.ToString().Equals("下段中央寄せ") Then
+                ElseIf CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_02_CENTER_TOP) Or _
+            CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_05_CENTER) Or _
+            CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_08_CENTER_BOTTOM) Then
 
                     fntX = (PicDispArea.Width - mesSize.Width) / 2
                 Else
@@ -922,14 +922,14 @@ Public Class EditPicture
                 Dim mesSize As SizeF = g.MeasureString(resmsg, _
                                                        fnt, _
                                                        PicDispArea.Width * 2, FMT)
-                If CmbImgEditPosition.SelectedItem.ToString().Equals("上端左寄せ") Or _
-                          CmbImgEditPosition.SelectedItem.ToString().Equals("上端中央寄せ") Or _
-            CmbImgEditPosition.SelectedItem.ToString().Equals("上端右寄せ") Then
+                If CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_01_LEFT_TOP) Or _
+                          CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_02_CENTER_TOP) Or _
+            CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_03_RIGHT_TOP) Then
                     fntY = 0F
 
-                ElseIf CmbImgEditPosition.SelectedItem.ToString().Equals("中段左寄せ") Or _
-            CmbImgEditPosition.SelectedItem.ToString().Equals("中段中央寄せ") Or _
-            CmbImgEditPosition.SelectedItem.ToString().Equals("中段右寄せ") Then
+                ElseIf CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_04_LEFT_CENTER) Or _
+            CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_05_CENTER) Or _
+            CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_06_RIGHT_CENTER) Then
 
                     fntY = (PicDispArea.Height - mesSize.Height) / 2
                 Else
@@ -937,14 +937,14 @@ Public Class EditPicture
                     fntY = PicDispArea.Height - mesSize.Height
                 End If
 
-                If CmbImgEditPosition.SelectedItem.ToString().Equals("上端左寄せ") Or _
-                                  CmbImgEditPosition.SelectedItem.ToString().Equals("中段左寄せ") Or _
-                                  CmbImgEditPosition.SelectedItem.ToString().Equals("下段左寄せ") Then
+                If CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_01_LEFT_TOP) Or _
+                                  CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_04_LEFT_CENTER) Or _
+                                  CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_07_LEFT_BOTTOM) Then
 
                     fntX = 0F
-                ElseIf CmbImgEditPosition.SelectedItem.ToString().Equals("上端中央寄せ") Or _
-            CmbImgEditPosition.SelectedItem.ToString().Equals("中段中央寄せ") Or _
-            CmbImgEditPosition.SelectedItem.ToString().Equals("下段中央寄せ") Then
+                ElseIf CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_02_CENTER_TOP) Or _
+            CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_05_CENTER) Or _
+            CmbImgEditPosition.SelectedItem.ToString().Equals(MyConstants.IMG_POSITION_08_CENTER_BOTTOM) Then
 
                     fntX = (PicDispArea.Width - mesSize.Width) / 2
                 Else

@@ -277,7 +277,7 @@ Public Class FrmMain
                         ' The first file whose path contains "default." wins, in the order
                         ' GetFiles returns them. If none is found, strPath stays empty and the
                         ' else branch clears the image.
-                        If fileNames(i).IndexOf("default.") > 0 Then
+                        If fileNames(i).IndexOf(MyConstants.DEFAULT_IMG_NAME) > 0 Then
                             strPath = fileNames(i)
                             Exit For
                         End If
@@ -356,7 +356,7 @@ Public Class FrmMain
                 ' Saves the current image as default.<ext> in the work folder. This needs
                 ' mImgPath16Bit to name an existing file, because that file is opened and its
                 ' extension picks the format.
-                newpath = My.Settings.IMG_PATH_16Bit.Replace("<%APP_PATH%>", Application.StartupPath) & "\default."
+                newpath = My.Settings.IMG_PATH_16Bit.Replace("<%APP_PATH%>", Application.StartupPath) & "\" & MyConstants.DEFAULT_IMG_NAME
                 bitExt = LCase(mImgPath16Bit.Substring(mImgPath16Bit.LastIndexOf(".") + 1))
                 newpath = Path.GetFullPath(newpath & bitExt)
                 mBmp16Bit.Save(newpath, GetImageFormat(bitExt))
@@ -365,7 +365,7 @@ Public Class FrmMain
                     For i = 0 To filenames.Length - 1
                         ' Deletes every other "default." file, so Set16BitImage finds only the
                         ' new one.
-                        If filenames(i).IndexOf("default.") > 0 Then
+                        If filenames(i).IndexOf(MyConstants.DEFAULT_IMG_NAME) > 0 Then
                             If newpath.Equals(filenames(i)) Then
                                 '今回残るファイル
                             Else
