@@ -153,20 +153,20 @@ Public Class mainForm
 
                 Else
                     ' 起動引数がある場合は自動実行
-                    mstrStartDate = prms(2)
+                    mstrStartDate = prms(MC_STARTDATE)
                     ' Auto mode needs three arguments after the executable; a missing one leaves
                     ' Manual mode as above. Positions 4 and 5 are optional and stay Nothing when
                     ' absent.
-                    mstrEndDate = prms(3)
-                    mstrSerialNo = prms(1)
+                    mstrEndDate = prms(MC_ENDDATE)
+                    mstrSerialNo = prms(MC_SERIALNO)
 
                     ' ver.3.0.1追加 START
-                    If (prms.Length > 4) Then
-                        mstrOrderNoregistKarteSend = prms(4)
+                    If (prms.Length > MC_ORDER_NOREGIST_KARTESEND) Then
+                        mstrOrderNoregistKarteSend = prms(MC_ORDER_NOREGIST_KARTESEND)
                     End If
 
-                    If (prms.Length > 5) Then
-                        mstrOrderNo = prms(5)
+                    If (prms.Length > MC_ORDER_NO) Then
+                        mstrOrderNo = prms(MC_ORDER_NO)
                     End If
                     ' ver.3.0.1追加 END
 
