@@ -481,9 +481,9 @@ Public Class OrderRegistModel
                 ' a 14-digit local timestamp.
                 .OrderStatus = "1"
                 .OrderTz = _OrderTzIndex.Id
-                .CompleteStatus = "0"
+                .CompleteStatus = DataOrderDao.DefCompleteStatusOff
                 .LastAccessDatetime = Now.ToString("yyyyMMddHHmmss")
-                .RegistKbn = "1"
+                .RegistKbn = DataOrderDao.DefRegistKbnOn
                 .CompleteDatetime = ""
             End With
 
