@@ -203,10 +203,10 @@ Public Class BCRDataModel
         ' SaveDateTime is a 14-digit stamp of the current local time.
         Dim Data As New DataPatientDao.DataPatient
         Data.PatientID = PatientId
-        Data.PatientNm = "Not registered"
-        Data.NameKana = "Not registered"
-        Data.NameKanji = "Not registered"
-        Data.SaveDateTime = Now.ToString("yyyyMMddHHmmss")
+        Data.PatientNm = Frm_PatientImport.MC_NAME_DEFAULT
+        Data.NameKana = Frm_PatientImport.MC_KANA_DEFAULT
+        Data.NameKanji = Frm_PatientImport.MC_NAME_DEFAULT
+        Data.SaveDateTime = Now.ToString(Frm_PatientImport.MC_YYYYMMDDHHMMSS14)
         Data.CardSerial = "0"
         Data.NyugaiFlg = "2"
         Data.LastAccessDateTime = prmLastAccessDateTime

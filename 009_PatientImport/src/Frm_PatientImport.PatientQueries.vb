@@ -256,15 +256,15 @@ Partial Public Class Frm_PatientImport
             With P_PatientKarte
                 If .NameKana = String.Empty AndAlso .NM = String.Empty Then
                     '両方共ブランクは、カナ氏名を「Not registered」、漢字氏名を「Not registered」にして登録
-                    .NameKana = "Not registered"
-                    .NM = "Not registered"
+                    .NameKana = MC_KANA_DEFAULT
+                    .NM = MC_NAME_DEFAULT
                 ElseIf Not .NameKana = String.Empty AndAlso .NM = String.Empty Then
                     '漢字ブランクは、カナ50以内（先頭から）を抽出し漢字にコピー
                     .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
                     .NM = LeftVB6(.NameKana, MC_MAXLEN_NAME)
                 ElseIf .NameKana = String.Empty AndAlso Not .NM = String.Empty Then
                     'カナブランクは、カナ氏名を「Not registered」にして登録
-                    .NameKana = "Not registered"
+                    .NameKana = MC_KANA_DEFAULT
                     .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                 Else
                     .NameKana = LeftVB6(.NameKana, MC_MAXLEN_KANA)
@@ -392,8 +392,8 @@ Partial Public Class Frm_PatientImport
                     If .NameKana = String.Empty AndAlso .NM = String.Empty Then
                         '両方共ブランクは、カナ氏名を「Not registered」、漢字氏名を「Not registered」にして更新
                         '更新日は更新する(new GD)　2019/05/28  2019/07/03
-                        .NameKana = "Not registered"
-                        .NM = "Not registered"
+                        .NameKana = MC_KANA_DEFAULT
+                        .NM = MC_NAME_DEFAULT
                         G_ChangeFLGKanji = True
                         G_ChangeFLGKana = True
                     ElseIf Not .NameKana = String.Empty AndAlso .NM = String.Empty Then
@@ -405,7 +405,7 @@ Partial Public Class Frm_PatientImport
                     ElseIf .NameKana = String.Empty AndAlso Not .NM = String.Empty Then
                         'カナブランクは、カナ氏名を「Not registered」にして更新
                         '更新日は更新する(new GD)　2019/05/28 2019/07/03
-                        .NameKana = "Not registered"
+                        .NameKana = MC_KANA_DEFAULT
                         .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                         G_ChangeFLGKanji = False 'カナ・漢字変換防止用
                         G_ChangeFLGKana = True 'カナ・漢字変換防止用 2019/07/03
@@ -428,26 +428,26 @@ Partial Public Class Frm_PatientImport
                     .Last_Access_Datetime = Replace(.Last_Access_Datetime, " ", "")
 
                     'ADD 2019/05/28---------------------------------------------------------------------
-                    If wstrNameKanji = "" OrElse wstrNameKanji = "Not registered" OrElse G_ChangeFLGKanji = False Then
+                    If wstrNameKanji = "" OrElse wstrNameKanji = MC_NAME_DEFAULT OrElse G_ChangeFLGKanji = False Then
                         wstrNameKanji = G_PatientInf.NM
                     End If
 
-                    If wstrNameKana = "" OrElse wstrNameKana = "Not registered" OrElse G_ChangeFLGKana = False Then
+                    If wstrNameKana = "" OrElse wstrNameKana = MC_KANA_DEFAULT OrElse G_ChangeFLGKana = False Then
                         wstrNameKana = G_PatientInf.NameKana
                     End If
 
-                    If wstrName = "" OrElse wstrName = "Not registered" OrElse G_ChangeFLGKanji = False Then
+                    If wstrName = "" OrElse wstrName = MC_NAME_DEFAULT OrElse G_ChangeFLGKanji = False Then
                         wstrName = G_PatientInf.NM
                     End If
 
-                    If mstrName <> String.Empty AndAlso wstrNameKanji = "Not registered" Then
+                    If mstrName <> String.Empty AndAlso wstrNameKanji = MC_NAME_DEFAULT Then
                         wstrNameKanji = mstrName
                     End If
-                    If mstrNameKana <> String.Empty AndAlso wstrNameKana = "Not registered" Then
+                    If mstrNameKana <> String.Empty AndAlso wstrNameKana = MC_KANA_DEFAULT Then
                         wstrNameKana = mstrNameKana
                     End If
 
-                    If mstrName <> String.Empty AndAlso wstrName = "Not registered" Then
+                    If mstrName <> String.Empty AndAlso wstrName = MC_NAME_DEFAULT Then
                         wstrName = mstrName
                     End If
                     'ADD 2019/05/28---------------------------------------------------------------------

@@ -59,8 +59,8 @@ Partial Public Class Frm_PatientImport
                     If .NameKana = String.Empty And .NM = String.Empty Then
 
                         '1.ｶﾅ氏名なし、氏名なしの場合
-                        .NameKana = "Not registered"
-                        .NM = "Not registered"
+                        .NameKana = MC_KANA_DEFAULT
+                        .NM = MC_NAME_DEFAULT
 
                     ' When only the kana name is present, both the name and the kana columns get
                     ' the kana text.
@@ -71,7 +71,7 @@ Partial Public Class Frm_PatientImport
 
                     ElseIf .NameKana = String.Empty And .NM <> String.Empty Then
                         '2.ｶﾅ氏名なし、氏名ありの場合
-                        .NameKana = "Not registered"
+                        .NameKana = MC_KANA_DEFAULT
                         .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
 
                     Else
@@ -201,8 +201,8 @@ Partial Public Class Frm_PatientImport
                     If .NameKana = String.Empty And .NM = String.Empty Then
 
                         '1.ｶﾅ氏名なし、氏名なしの場合
-                        .NameKana = "Not registered"
-                        .NM = "Not registered"
+                        .NameKana = MC_KANA_DEFAULT
+                        .NM = MC_NAME_DEFAULT
                         ' True marks the name as a placeholder, so a real name already stored is
                         ' kept below.
                         blnNameKanji = True
@@ -217,7 +217,7 @@ Partial Public Class Frm_PatientImport
 
                     ElseIf .NameKana = String.Empty And .NM <> String.Empty Then
                         '2.ｶﾅ氏名なし、氏名ありの場合
-                        .NameKana = "Not registered"
+                        .NameKana = MC_KANA_DEFAULT
                         .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                         blnNameKanji = False
                         ' Only the kana is a placeholder here, so only a stored real kana is
@@ -248,16 +248,16 @@ Partial Public Class Frm_PatientImport
                     ' only when blnNameKanji is True (both incoming names were empty) and the
                     ' stored value is neither empty nor "Not registered"; in every other case the
                     ' incoming name replaces it.
-                    If myInfPatient = "" OrElse myInfPatient = "Not registered" Or blnNameKanji = False Then
+                    If myInfPatient = "" OrElse myInfPatient = MC_NAME_DEFAULT Or blnNameKanji = False Then
                         myInfPatient = .NM
                     End If
                     ' With blnNameKana True (incoming kana was empty) a real kana already in
                     ' INF_PATIENT is kept; any other combination overwrites NAME_KANA with the
                     ' incoming kana.
-                    If myNameKana = "" OrElse myNameKana = "Not registered" Or blnNameKana = False Then
+                    If myNameKana = "" OrElse myNameKana = MC_KANA_DEFAULT Or blnNameKana = False Then
                         myNameKana = .NameKana
                     End If
-                    If myNameKanji = "" OrElse myNameKanji = "Not registered" Or blnNameKanji = False Then
+                    If myNameKanji = "" OrElse myNameKanji = MC_NAME_DEFAULT Or blnNameKanji = False Then
                         myNameKanji = .NM
                     End If
 
@@ -266,7 +266,7 @@ Partial Public Class Frm_PatientImport
                     '　　追加された引数mstr〜→STIMULUS.mdb〜ExcelからGetした値
                     If mstrName <> String.Empty Then
 
-                        If myInfPatient = "Not registered" Then
+                        If myInfPatient = MC_NAME_DEFAULT Then
                             myInfPatient = mstrName
                         End If
 
@@ -274,7 +274,7 @@ Partial Public Class Frm_PatientImport
 
                     If mstrNameKana <> String.Empty Then
 
-                        If myNameKana = "Not registered" Then
+                        If myNameKana = MC_KANA_DEFAULT Then
                             myNameKana = mstrNameKana
                         End If
 
@@ -283,7 +283,7 @@ Partial Public Class Frm_PatientImport
                     ' NAME_KANJI also falls back to mstrName, not mstrNameKanji.
                     If mstrName <> String.Empty Then
 
-                        If myNameKanji = "Not registered" Then
+                        If myNameKanji = MC_NAME_DEFAULT Then
                             myNameKanji = mstrName
                         End If
 
@@ -364,8 +364,8 @@ Partial Public Class Frm_PatientImport
                 If .NameKana = String.Empty And .NM = String.Empty Then
 
                     '1.ｶﾅ氏名なし、氏名なしの場合
-                    .NameKana = "Not registered"
-                    .NM = "Not registered"
+                    .NameKana = MC_KANA_DEFAULT
+                    .NM = MC_NAME_DEFAULT
                     blnNameKanji = True
                     blnNameKana = True
 
@@ -379,7 +379,7 @@ Partial Public Class Frm_PatientImport
 
                 ElseIf .NameKana = String.Empty And .NM <> String.Empty Then
                     '2.ｶﾅ氏名なし、氏名ありの場合
-                    .NameKana = "Not registered"
+                    .NameKana = MC_KANA_DEFAULT
                     .NM = LeftVB6(.NM, MC_MAXLEN_NAME)
                     blnNameKanji = False
                     blnNameKana = True
@@ -408,13 +408,13 @@ Partial Public Class Frm_PatientImport
                 ' Same rule as for INF_PATIENT: mstrName keeps its previous value only when both
                 ' incoming names were empty and it holds a real name; otherwise it takes .NM.
                 ' These fields are read later as fallbacks in UpdateInf_PatientData.
-                If mstrName = "" OrElse mstrName = "Not registered" Or blnNameKanji = False Then
+                If mstrName = "" OrElse mstrName = MC_NAME_DEFAULT Or blnNameKanji = False Then
                     mstrName = .NM
                 End If
-                If mstrNameKana = "" OrElse mstrNameKana = "Not registered" Or blnNameKana = False Then
+                If mstrNameKana = "" OrElse mstrNameKana = MC_KANA_DEFAULT Or blnNameKana = False Then
                     mstrNameKana = .NameKana
                 End If
-                If mstrNameKanji = "" OrElse mstrNameKanji = "Not registered" Or blnNameKanji = False Then
+                If mstrNameKanji = "" OrElse mstrNameKanji = MC_NAME_DEFAULT Or blnNameKanji = False Then
                     mstrNameKanji = .NM
                 End If
 
