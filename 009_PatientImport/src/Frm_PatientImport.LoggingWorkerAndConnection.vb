@@ -790,7 +790,7 @@ Partial Public Class Frm_PatientImport
 
             ' Always clears the fixed table INF_MEAS_USER, regardless of the configured table
             ' name.
-            strErr = "DELETE FROM " & "INF_MEAS_USER"
+            strErr = "DELETE FROM " & MC_INF_MEAS_USER
             funDBKarte.ExecuteSQL(strErr, False)
 
             funDBKarte.CommitTransaction()

@@ -580,7 +580,7 @@ Partial Public Class Frm_PatientImport
 
             ' Layout: <exe folder>\PatientLog\DeleteInfoLog\yyyy\MM\yyyyMM.log, one file per
             ' month.
-            Dim saveDirPath = Path.GetDirectoryName([Assembly].GetExecutingAssembly().Location) & "\" & "PatientLog\DeleteInfoLog\"
+            Dim saveDirPath = Path.GetDirectoryName([Assembly].GetExecutingAssembly().Location) & MC_LOCAL_LOG & MC_LOCAL_DEL_LOG
             Dim strYYYY As String = Now.ToString("yyyy")
             Dim strMM As String = Now.ToString("MM")
             Dim saveDirYYYY As String = saveDirPath & "" & strYYYY & "\"
@@ -632,7 +632,7 @@ Partial Public Class Frm_PatientImport
         b1YearsAgoMM = Now.AddYears(-1).ToString("MM")
 
         '----Log保持期間(12ヶ月)を超過した履歴情報を削除（年.月のフォルダを削除）----
-        Dim saveDirPath = Path.GetDirectoryName([Assembly].GetExecutingAssembly().Location) & "\" & "PatientLog\DeleteInfoLog\"
+        Dim saveDirPath = Path.GetDirectoryName([Assembly].GetExecutingAssembly().Location) & MC_LOCAL_LOG & MC_LOCAL_DEL_LOG
         ' Nothing to clean when no log has been written yet.
         If Not Directory.Exists(saveDirPath) Then
             Return
