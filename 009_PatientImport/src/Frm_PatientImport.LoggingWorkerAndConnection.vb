@@ -740,7 +740,7 @@ Partial Public Class Frm_PatientImport
     ''' </summary>
     Private Function DeleteKartePatientData() As Boolean
 
-        Dim strErr As String = String.Empty
+        Dim strSQL As String = String.Empty
 
         Dim funDBKarte As DBCommonKarte
         funDBKarte = New DBCommonKarte
@@ -754,8 +754,8 @@ Partial Public Class Frm_PatientImport
 
             ' Deletes every row of the configured table; the table name goes into the SQL as
             ' configured.
-            strErr = "DELETE FROM " & Me.mstrTableName
-            funDBKarte.ExecuteSQL(strErr, False)
+            strSQL = "DELETE FROM " & Me.mstrTableName
+            funDBKarte.ExecuteSQL(strSQL, False)
 
             funDBKarte.CommitTransaction()
 
@@ -776,7 +776,7 @@ Partial Public Class Frm_PatientImport
     End Function
     Private Function DeleteKarteUserData() As Boolean
 
-        Dim strErr As String = String.Empty
+        Dim strSQL As String = String.Empty
 
         Dim funDBKarte As DBCommonKarte
         funDBKarte = New DBCommonKarte
@@ -790,8 +790,8 @@ Partial Public Class Frm_PatientImport
 
             ' Always clears the fixed table INF_MEAS_USER, regardless of the configured table
             ' name.
-            strErr = "DELETE FROM " & MC_INF_MEAS_USER
-            funDBKarte.ExecuteSQL(strErr, False)
+            strSQL = "DELETE FROM " & MC_INF_MEAS_USER
+            funDBKarte.ExecuteSQL(strSQL, False)
 
             funDBKarte.CommitTransaction()
 
