@@ -760,7 +760,7 @@ Public Class mainForm
 
             Using dao As New Common.DataHinkaiDao
                 ' CSVファイル名作成
-                strFileName = "GDATA_" + Format(Now, MC_YYYYMMDDHHMMSS2)
+                strFileName = MC_LOG_TOP_CHAR + "_" + Format(Now, MC_YYYYMMDDHHMMSS2)
                 ' Names carry only second precision. This shifts the name forward by whole seconds
                 ' until no .csv or .tmp of that name exists in mstrCsvSavePath. The PoctUnsendDir
                 ' fallback below reuses the name without checking that folder.
@@ -913,7 +913,7 @@ Public Class mainForm
                     ' Try i is therefore the original time plus i seconds, not one second past the
                     ' previous try. Example: a taken name ending in 120059 is tried as 120100,
                     ' then 120101.
-                    tmpFileName = "GDATA_" + Format(Common.Text.GetFormatDateTimeWithSecond(Strings.Right(strFileName, 14)).AddSeconds(i), MC_YYYYMMDDHHMMSS2)
+                    tmpFileName = MC_LOG_TOP_CHAR + "_" + Format(Common.Text.GetFormatDateTimeWithSecond(Strings.Right(strFileName, 14)).AddSeconds(i), MC_YYYYMMDDHHMMSS2)
                     Output_LocalLogMsg("Change the file name since there is a file with the same name. i:" & CStr(i) & " Before change:" + strFileName + " After change:" + tmpFileName + " Output destination:" + prmDir)
                     ' If all 100 candidates exist, the loop ends without Exit For and the name 100
                     ' seconds on is returned, although it is taken.
@@ -989,7 +989,7 @@ Public Class mainForm
 
                 ' Taken after the one-second sleep, so this timestamp differs from the GDATA file
                 ' CreateCSVFile has just produced.
-                strFileName = "GDATA_" + Format(Now, MC_YYYYMMDDHHMMSS2)
+                strFileName = MC_LOG_TOP_CHAR + "_" + Format(Now, MC_YYYYMMDDHHMMSS2)
                 strFileName = GetUniqueFileName(strFileName, mstrCsvSavePath)
 
                 ' Ver 2.0 条件にてRecordSetを取得
