@@ -32,7 +32,7 @@ Partial Public Class Frm_PatientImport
 
                 'インポートしますか？
                 Dim kkSql As String = "Are you sure to import CSV?"
-                Dim kkb As Boolean = (MsgBoxResult.Yes = MsgBox(kkSql, MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "MEQNET SMBG Viewer"))
+                Dim kkb As Boolean = (MsgBoxResult.Yes = MsgBox(kkSql, MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, GC_ExeTitle))
                 If kkb = False Then
                     Exit Sub
                 End If
@@ -385,7 +385,7 @@ Partial Public Class Frm_PatientImport
                     Call Output_LocalLogMsg(strErr)
                 Else
                     If IsCmd_ExecuteStart Then
-                        MsgBox("Import of CSV file is completed.", MsgBoxStyle.Information, "MEQNET SMBG Viewer")
+                        MsgBox("Import of CSV file is completed.", MsgBoxStyle.Information, GC_ExeTitle)
                         IsCmd_ExecuteStart = False
                     End If
                 End If
@@ -397,7 +397,7 @@ Partial Public Class Frm_PatientImport
                     Call Output_LocalLogMsg(strErr)
                 Else
                     If IsCmd_ExecuteStart Then
-                        MsgBox("Import of CSV file is completed.", MsgBoxStyle.Information, "MEQNET SMBG Viewer")
+                        MsgBox("Import of CSV file is completed.", MsgBoxStyle.Information, GC_ExeTitle)
                         IsCmd_ExecuteStart = False
                     End If
                 End If
@@ -451,20 +451,20 @@ Partial Public Class Frm_PatientImport
 
         ' This table is refused for deletion.
         If Me.mstrTableName = Frm_PatientImport.MC_EASCKJ_EATBKJ Then
-            MsgBox("Patient information cannot be deleted when referring to EASCKJ_EATBKJ.", MsgBoxStyle.Information, "MEQNET SMBG Viewer")
+            MsgBox("Patient information cannot be deleted when referring to EASCKJ_EATBKJ.", MsgBoxStyle.Information, GC_ExeTitle)
             Exit Sub
         End If
 
         'Yes ... 実行、No ... 終了
-        If MsgBoxResult.Yes = MsgBox("Are you sure to delete all patient information?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "MEQNET SMBG Viewer") Then
+        If MsgBoxResult.Yes = MsgBox("Are you sure to delete all patient information?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, GC_ExeTitle) Then
 
             Dim blnUserResult As Boolean
             blnUserResult = DeleteKartePatientData()
 
             If blnUserResult = True Then
-                MsgBox("Patient information is all deleted.", MsgBoxStyle.Information, "MEQNET SMBG Viewer")
+                MsgBox("Patient information is all deleted.", MsgBoxStyle.Information, GC_ExeTitle)
             Else
-                MsgBox("Unable to delete patient information.", MsgBoxStyle.Exclamation, "MEQNET SMBG Viewer")
+                MsgBox("Unable to delete patient information.", MsgBoxStyle.Exclamation, GC_ExeTitle)
             End If
 
         End If
@@ -472,15 +472,15 @@ Partial Public Class Frm_PatientImport
 
     Private Sub btnDelUser_Click(sender As Object, e As EventArgs) Handles btnDelUser.Click
         'Yes ... 実行、No ... 終了
-        If MsgBoxResult.Yes = MsgBox("Are you sure to delete all HCP information?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "MEQNET SMBG Viewer") Then
+        If MsgBoxResult.Yes = MsgBox("Are you sure to delete all HCP information?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, GC_ExeTitle) Then
 
             Dim blnUserResult As Boolean
             blnUserResult = DeleteKarteUserData()
 
             If blnUserResult = True Then
-                MsgBox("HCP information is all deleted.", MsgBoxStyle.Information, "MEQNET SMBG Viewer")
+                MsgBox("HCP information is all deleted.", MsgBoxStyle.Information, GC_ExeTitle)
             Else
-                MsgBox("Unable to delete HCP information.", MsgBoxStyle.Exclamation, "MEQNET SMBG Viewer")
+                MsgBox("Unable to delete HCP information.", MsgBoxStyle.Exclamation, GC_ExeTitle)
             End If
 
 
@@ -668,7 +668,7 @@ Partial Public Class Frm_PatientImport
         Dim strTitle As String = btnOptimization.Text
 
         If mstrKnjDyType = "1" Then
-            MsgBox("Optimization is valid for Access only.", MsgBoxStyle.Exclamation, "MEQNET SMBG Viewer")
+            MsgBox("Optimization is valid for Access only.", MsgBoxStyle.Exclamation, GC_ExeTitle)
             Exit Sub
         End If
 
@@ -678,26 +678,26 @@ Partial Public Class Frm_PatientImport
         End If
 
         If System.IO.File.Exists(mstrDBPath) = False Then
-            MsgBox("Database file does not exist. Stop startup:" & mstrDBPath, MsgBoxStyle.Exclamation, "MEQNET SMBG Viewer")
+            MsgBox("Database file does not exist. Stop startup:" & mstrDBPath, MsgBoxStyle.Exclamation, GC_ExeTitle)
             Exit Sub
         End If
         If mIsStartOptimization Then
-            MsgBox("Optimization is processing. Stop startup.", MsgBoxStyle.Exclamation, "MEQNET SMBG Viewer")
+            MsgBox("Optimization is processing. Stop startup.", MsgBoxStyle.Exclamation, GC_ExeTitle)
             Exit Sub
         End If
 
         'Yes ... 実行、No ... 終了
-        If MsgBoxResult.Yes = MsgBox("Are you sure to " & strTitle & "?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "MEQNET SMBG Viewer") Then
+        If MsgBoxResult.Yes = MsgBox("Are you sure to " & strTitle & "?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, GC_ExeTitle) Then
 
             If mstrDBPath Is Nothing OrElse mstrDBPath = String.Empty Then
-                MsgBox("DB pass is blank or Nothing. Stop startup." & mstrDBPath, MsgBoxStyle.Exclamation, "MEQNET SMBG Viewer")
+                MsgBox("DB pass is blank or Nothing. Stop startup." & mstrDBPath, MsgBoxStyle.Exclamation, GC_ExeTitle)
                 Exit Sub
             End If
 
             If DataBaseCompact(mstrDBPath) Then
-                MsgBox(strTitle & " succeeded", MsgBoxStyle.Information, "MEQNET SMBG Viewer")
+                MsgBox(strTitle & " succeeded", MsgBoxStyle.Information, GC_ExeTitle)
             Else
-                MsgBox(strTitle & " error", MsgBoxStyle.Exclamation, "MEQNET SMBG Viewer")
+                MsgBox(strTitle & " error", MsgBoxStyle.Exclamation, GC_ExeTitle)
             End If
 
 
@@ -719,7 +719,7 @@ Partial Public Class Frm_PatientImport
         'BackgroundWorkerの中身が動いていればFalseを返して処理中止
         Try
             If Me.Worker.IsBusy Then
-                MsgBox("Import is processing. " & prmProc & " cannot be executed." & vbCrLf & "Please try again later.", MsgBoxStyle.Exclamation, "MEQNET SMBG Viewer")
+                MsgBox("Import is processing. " & prmProc & " cannot be executed." & vbCrLf & "Please try again later.", MsgBoxStyle.Exclamation, GC_ExeTitle)
 
                 Return rnVal
             End If

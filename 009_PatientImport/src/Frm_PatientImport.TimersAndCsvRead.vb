@@ -39,7 +39,7 @@ Partial Public Class Frm_PatientImport
 
             ' SAVEパスが入力されていない場合はエラー
             If Trim(Txt_Path.Text) = "" Then
-                MessageBox.Show("Select folder.", "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                MessageBox.Show("Select folder.", GC_ExeTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
                 Txt_Path.Focus()
                 Exit Sub
@@ -54,7 +54,7 @@ Partial Public Class Frm_PatientImport
 
             ' SAVEパスが存在しない場合はエラー
             If PF_CheckFolder(P_CsvSavePath & "") = 0 Then
-                MessageBox.Show("Folder does not exist.", "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                MessageBox.Show("Folder does not exist.", GC_ExeTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
                 Txt_Path.Focus()
                 Exit Sub
@@ -68,7 +68,7 @@ Partial Public Class Frm_PatientImport
             ' The config is written before the timer changes, so a failed write leaves the running
             ' interval as it was.
             If SetValueBySettingConfigPatientImport("csv", "Timer", strValue) = False Then
-                MessageBox.Show("config file update error", "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("config file update error", GC_ExeTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
             ' Timerインターバルをここのタイマーにも反映
@@ -82,7 +82,7 @@ Partial Public Class Frm_PatientImport
             End If
             strValue = P_CsvSavePath
             If SetValueBySettingConfigPatientImport("csv", strKey, strValue) = False Then
-                MessageBox.Show("config file update error", "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("config file update error", GC_ExeTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
 
@@ -92,7 +92,7 @@ Partial Public Class Frm_PatientImport
                 SetKeyBySettingConfigPatientImport("csv", MC_REGIST_MODE)
             End If
             If SetValueBySettingConfigPatientImport("csv", MC_REGIST_MODE, strValue) = False Then
-                MessageBox.Show("config file update error", "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("config file update error", GC_ExeTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
             ' Update Delete Non-Data Patient
@@ -101,7 +101,7 @@ Partial Public Class Frm_PatientImport
                 SetKeyBySettingConfigPatientImport("csv", MC_NONDATA_PATIENT_DELETE)
             End If
             If SetValueBySettingConfigPatientImport("csv", MC_NONDATA_PATIENT_DELETE, strValue) = False Then
-                MessageBox.Show("config file update error", "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("config file update error", GC_ExeTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
 
@@ -109,7 +109,7 @@ Partial Public Class Frm_PatientImport
             mblnRegistMode = chkRegistMode.Checked
             mblnNonDataPatientDelete = chkNonDataPatientDelete.Checked
 
-            MessageBox.Show("It is saved.", "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("It is saved.", GC_ExeTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         Catch ex As Exception
             Output_LocalLogMsg(System.Reflection.MethodBase.GetCurrentMethod().Name + " Error:" + ex.Message)
@@ -120,7 +120,7 @@ Partial Public Class Frm_PatientImport
         Try
             ' Check validation
             If IsNumeric(Txt_TimerInterval.Text) = False Then
-                MessageBox.Show("Please enter a numeric value.", "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                MessageBox.Show("Please enter a numeric value.", GC_ExeTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Txt_TimerInterval.Focus()
 
                 Return False
@@ -128,7 +128,7 @@ Partial Public Class Frm_PatientImport
             ' Fractions pass this check because CInt rounds, so "0.6" counts as 1 here, while the
             ' timer later gets 600 ms.
             If CInt(Txt_TimerInterval.Text) < MC_MINLEN_TIMER Or CInt(Txt_TimerInterval.Text) > MC_MAXLEN_TIMER Then
-                MessageBox.Show("Enter the value from " & MC_MINLEN_TIMER & " to " & MC_MAXLEN_TIMER & ".", "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                MessageBox.Show("Enter the value from " & MC_MINLEN_TIMER & " to " & MC_MAXLEN_TIMER & ".", GC_ExeTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Txt_TimerInterval.Focus()
                 Return False
             End If
@@ -204,7 +204,7 @@ Partial Public Class Frm_PatientImport
         Try
 
             '終了確認
-            If MsgBox("Are you sure to quit?", CInt(MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.YesNo), "MEQNET SMBG Viewer") = MsgBoxResult.Yes Then
+            If MsgBox("Are you sure to quit?", CInt(MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.YesNo), GC_ExeTitle) = MsgBoxResult.Yes Then
                 Me.Close()
             End If
         Catch ex As Exception
@@ -244,7 +244,7 @@ Partial Public Class Frm_PatientImport
 
         Try
             '終了確認
-            If MsgBox("Are you sure to quit?", CInt(MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.YesNo), "MEQNET SMBG Viewer") = MsgBoxResult.Yes Then
+            If MsgBox("Are you sure to quit?", CInt(MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.YesNo), GC_ExeTitle) = MsgBoxResult.Yes Then
                 Me.Close()
             End If
         Catch ex As Exception

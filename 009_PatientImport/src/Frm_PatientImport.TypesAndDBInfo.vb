@@ -301,7 +301,7 @@ Partial Public Class Frm_PatientImport
             ' The setting is written on every click. If the write fails, the field and checkbox
             ' keep the new value while the file keeps the old one.
             If common.XML.SetValueBySettingConfigPatientImport("csv", MC_TEMP_CHECK_OUTPUT, mstrTempCheckOutput) = False Then
-                MessageBox.Show("config file update error:TempCheckOutput:" & mstrTempCheckOutput, "MEQNET SMBG Viewer", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("config file update error:TempCheckOutput:" & mstrTempCheckOutput, GC_ExeTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
 
