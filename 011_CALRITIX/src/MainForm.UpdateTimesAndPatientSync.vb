@@ -400,7 +400,7 @@ Partial Public Class MainForm
 
             'If number of patients exceeded 100, process up to 100 patients
             intCurrectCnt = dtInfPat.Rows.Count
-            ' This cap matches the TOP 100 in the select, and both must change together.
+            ' This cap is the TOP MAX_SYNC_INFO of the select.
             If intCurrectCnt > MAX_SYNC_INFO Then
                 intCurrectCnt = MAX_SYNC_INFO
             End If

@@ -120,8 +120,7 @@ Partial Public Class MainForm
                 ' A ward with no matching patients only logs a message and writes nothing.
                 If tblINF_PATIENT.Rows.Count <> 0 Then
                     intRecordCount = tblINF_PATIENT.Rows.Count
-                    ' The query already returns at most 100 rows. This cap keeps the insert loop
-                    ' at 100 even if the TOP clause changes.
+                    ' The query already returns at most MAX_SYNC_INFO rows, the same cap as here.
                     If intRecordCount > MAX_SYNC_INFO Then
                         intRecordCount = MAX_SYNC_INFO
                     End If
