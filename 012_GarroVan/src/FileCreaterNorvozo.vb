@@ -68,8 +68,13 @@ Public Class FileCreaterNorvozo
     ''' ファイル名をGET
     ''' </summary>
     Private Function GetDatFileName(ByVal prmFilePath As String)
+        ' A name already in the folder (an import in the same second) moves on to the next free second.
+        Dim dtName As Date = Date.Now
+        Do While File.Exists(prmFilePath & dtName.ToString("yyyyMMddHHmmss") & TXT_FILE_EXTENSION)
+            dtName = dtName.AddSeconds(1)
+        Loop
 
-        Return Date.Now.ToString("yyyyMMddHHmmss") & TXT_FILE_EXTENSION
+        Return dtName.ToString("yyyyMMddHHmmss") & TXT_FILE_EXTENSION
 
     End Function
 

@@ -327,6 +327,13 @@ Public Class GarroVanTests
             Dim txt As String = Directory.GetFiles(Path.Combine(norvozo, "MEAS")).Single()
             Assert.Matches("^\d{14}\.txt$", Path.GetFileName(txt))
             Assert.Equal("V1.2,GV1" & vbCrLf & "101,240510090100", File.ReadAllText(txt))
+
+            ' A second import in the same second gets the next free second's name, not the first file's.
+            Assert.True(New GarroVan.FileCreaterNorvozo().MakeDatFile(7, "V1.2,GV2", lines.Take(1).ToList()))
+            Dim txts As String() = Directory.GetFiles(Path.Combine(norvozo, "MEAS")).OrderBy(Function(f) f).ToArray()
+            Assert.Equal(2, txts.Length)
+            Assert.Equal("V1.2,GV1" & vbCrLf & "101,240510090100", File.ReadAllText(txts(0)))
+            Assert.StartsWith("V1.2,GV2" & vbCrLf, File.ReadAllText(txts(1), Encoding.GetEncoding("shift_jis")))
         Finally
             File.WriteAllText(smbg, saved)
             If Directory.Exists(dir) Then Directory.Delete(dir, True)
