@@ -799,7 +799,8 @@ Public Class mainForm
 
                     ' Rows go to a .tmp file first, and CopyFilefromTmpToCsv then creates the
                     ' .csv, so a .csv name only appears once its content is complete. Any
-                    ' exception while writing switches to PoctUnsendDir below.
+                    ' exception while writing, or a .csv that could not be created, switches to
+                    ' PoctUnsendDir below.
                     Try
                         'Csvへの書き込みを行う
                         Using textFile As New IO.StreamWriter(mstrCsvSavePath + strFileName + MC_EXT_TMP, True, noBomUTF8)
@@ -937,23 +938,27 @@ Public Class mainForm
     End Function
 
     Private Sub CopyFilefromTmpToCsv(ByVal strFileName As String, ByVal prmDir As String)
+        Dim bCsvCreated As Boolean = False
         Try
             If (File.Exists(prmDir + strFileName + MC_EXT_TMP)) Then
                 ' File.Copy without overwrite throws if the .csv already exists, which is why
                 ' GetUniqueFileName checks both extensions. A second copy goes to LocalDir, which
                 ' is set only in auto mode.
                 IO.File.Copy(prmDir + strFileName + MC_EXT_TMP, prmDir + strFileName + MC_EXT_CSV)
+                bCsvCreated = True
 
                 IO.File.Copy(prmDir + strFileName + MC_EXT_CSV, LocalDir + strFileName + MC_EXT_CSV)
                 ' The .tmp is removed only after both copies succeed. If either copy fails, the
-                ' .tmp stays, and the error is logged but not rethrown. The caller then still
-                ' treats the file as written and marks the rows sent.
+                ' .tmp stays and the error is logged. A failed LocalDir copy is not rethrown: the
+                ' .csv is complete and the caller marks the rows sent.
                 File.Delete(prmDir + strFileName + MC_EXT_TMP)
             Else
                 Output_LocalLogMsg("File does not exist:" + prmDir + strFileName + MC_EXT_TMP)
             End If
         Catch ex As Exception
             Output_LocalLogMsg("CopyFilefromTmpToCsv Error:" + ex.Message + " strFileName:" + strFileName)
+            ' Without its .csv the rows were not exported: the caller takes this as a failed write.
+            If (bCsvCreated = False) Then Throw
         End Try
     End Sub
 

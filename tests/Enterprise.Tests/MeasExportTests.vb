@@ -179,6 +179,27 @@ Public Class MeasExportTests
     End Sub
 
     <Fact>
+    Public Sub Auto_CsvNameTakenInSaveFolder_FileGoesToPoctUnsendAndRowsStayUnsent()
+        ' Every name of the next 200 seconds is taken, so the one the run picks already exists as a .csv.
+        Dim now As DateTime = DateTime.Now
+        For i As Integer = 0 To 199
+            IO.File.WriteAllText(_out & "GDATA_" & now.AddSeconds(i).ToString("yyyyMMddHHmmss") & ".csv", "")
+        Next
+        Dim unsend As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PoctUnsend")
+        For Each folder As String In {unsend, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MeasExportLog")}
+            If Directory.Exists(folder) Then Array.ForEach(Directory.GetFiles(folder, "GDATA_*"), AddressOf IO.File.Delete)
+        Next
+
+        RunExe("SN1 202403010000 202403012359")
+
+        Assert.All(Directory.GetFiles(_out, "*.csv"), Sub(f) Assert.Equal(0L, New FileInfo(f).Length))
+        Dim written As String = Directory.GetFiles(unsend, "GDATA_*").Single()
+        Assert.Equal(2, IO.File.ReadAllLines(written).Length)
+        Assert.Equal("0,0,1,0,0", Flags("SELECT HOSTSEND_FLG FROM DATA_HINKAI ORDER BY SERIAL_NO, MEAS_DAY, MEAS_TIME"))
+        IO.File.Delete(written)
+    End Sub
+
+    <Fact>
     Public Sub Import_RegistersRows_BadDateToErrLog_FileDeleted()
         Dim csv As String = WriteCsv("2024/04/01,08:30,130,,", "2024/13/45,09:00,140,,", "2024/04/02,00:30,170,M,1")
 
