@@ -15,10 +15,10 @@ Partial Public Class DBVersionUp
         Dim sSQL As String = ""
 
         Try
-            ' The existence of WORK_ESMBG_GLUCOSE is the only marker that this step has run. If a
-            ' later statement fails, everything before it stays in place, and the next run exits
-            ' here without retrying the rest.
-            If isExistsTable("WORK_ESMBG_GLUCOSE") Then
+            ' INF_PATIENT.CONFIRM_DATETIME, added last, marks the step as done. If a statement
+            ' fails, everything before it stays in place, and the next run skips each table or
+            ' column already there and goes on with the rest.
+            If isExistsColumn("INF_PATIENT", "CONFIRM_DATETIME", "") Then
                 Exit Sub
             End If
 
@@ -78,7 +78,7 @@ Partial Public Class DBVersionUp
 
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_GLUCOSE") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             '' 食事入力
@@ -127,7 +127,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_FOOD")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_FOOD") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             ''インスリン注射
@@ -164,7 +164,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_INSULIN")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_INSULIN") = False Then DB.ExecuteSQL(sSQL, False)
 
             ''イベント
             sSQL = "CREATE TABLE WORK_ESMBG_EVENT("
@@ -199,7 +199,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_EVENT")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_EVENT") = False Then DB.ExecuteSQL(sSQL, False)
 
             ''歩数入力
             sSQL = "CREATE TABLE WORK_ESMBG_WALK("
@@ -236,7 +236,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_WALK")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_WALK") = False Then DB.ExecuteSQL(sSQL, False)
 
             '歩数入力(JSON)保存
             sSQL = "CREATE TABLE WORK_ESMBG_WALK_INPUT("
@@ -263,7 +263,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_WALK_INPUT")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_WALK_INPUT") = False Then DB.ExecuteSQL(sSQL, False)
 
             'メモ登録
             sSQL = "CREATE TABLE WORK_ESMBG_MEMO("
@@ -292,7 +292,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_MEMO")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_MEMO") = False Then DB.ExecuteSQL(sSQL, False)
 
             '血糖1から48点
             sSQL = "CREATE TABLE WORK_ESMBG_CHARENGE48 ("
@@ -364,7 +364,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_CHARENGE48")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_CHARENGE48") = False Then DB.ExecuteSQL(sSQL, False)
 
             ''基礎インスリン
             sSQL = "CREATE TABLE WORK_ESMBG_BASAL("
@@ -403,7 +403,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_BASAL")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_BASAL") = False Then DB.ExecuteSQL(sSQL, False)
 
             ''基礎インスリン　テンポラリー
             sSQL = "CREATE TABLE WORK_ESMBG_BASAL_TEMP("
@@ -445,7 +445,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_BASAL_TEMP")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_BASAL_TEMP") = False Then DB.ExecuteSQL(sSQL, False)
 
             ''基礎インスリン　ボーラス
             sSQL = "CREATE TABLE WORK_ESMBG_BOLUS("
@@ -489,7 +489,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_BOLUS")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_BOLUS") = False Then DB.ExecuteSQL(sSQL, False)
 
             'ポンプ停止
             sSQL = "CREATE TABLE WORK_ESMBG_POMP_STOP("
@@ -520,7 +520,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_POMP_STOP")
             End If
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_POMP_STOP") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             sSQL = "CREATE TABLE WORK_ESMBG_TIME_ZONE("
@@ -554,7 +554,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_TIME_ZONE")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_TIME_ZONE") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             ''マスタインスリン
@@ -578,7 +578,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_WORK_ESMBG_M_INSULIN")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("WORK_ESMBG_M_INSULIN") = False Then DB.ExecuteSQL(sSQL, False)
 
             ''DL対象者ヘッダ
             sSQL = "CREATE TABLE DATA_ESMBG_DL_HEADER("
@@ -600,7 +600,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
                 sSQL = sSQL.Replace("PrimaryKey", "PK_DATA_ESMBG_DL_HEADER")
             End If
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("DATA_ESMBG_DL_HEADER") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             ''DL詳細データ
@@ -618,7 +618,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_DATA_ESMBG_DL_DETAIL")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("DATA_ESMBG_DL_DETAIL") = False Then DB.ExecuteSQL(sSQL, False)
 
             ''DLコンフィグ
             sSQL = "CREATE TABLE DATA_ESMBG_DL_CONFIG("
@@ -635,7 +635,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
                 sSQL = sSQL.Replace("PrimaryKey", "PK_DATA_ESMBG_DL_CONFIG")
             End If
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("DATA_ESMBG_DL_CONFIG") = False Then DB.ExecuteSQL(sSQL, False)
 
             'マスタインスリン
             sSQL = "CREATE TABLE M_INSULIN("
@@ -658,7 +658,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_M_INSULIN")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("M_INSULIN") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             '' グルコース入力
@@ -708,12 +708,13 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_T_GLUCOSE_R")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("T_GLUCOSE_R") = False Then DB.ExecuteSQL(sSQL, False)
 
             ''T_EVENT
             sSQL = "ALTER TABLE T_EVENT ADD COLUMN "
-            ' From here on, existing tables get the sync columns. Each ALTER fails if any listed
-            ' column already exists, and that failure ends the step.
+            ' From here on, existing tables get the sync columns. Each ALTER is skipped when its
+            ' first column is there; otherwise it fails if any listed column already exists, and
+            ' that failure ends the step.
             sSQL &= " DEVICE_ID LONG "
 
             sSQL &= " ,SUB_ID LONG "
@@ -733,7 +734,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("T_EVENT", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
             ' T_MEMO
             sSQL = "ALTER TABLE T_MEMO ADD COLUMN "
@@ -750,7 +751,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("T_MEMO", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             ' T_INSULIN
@@ -768,7 +769,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("T_INSULIN", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
             ' 歩数入力(JSON)
             sSQL = "ALTER TABLE SMT_ESMBG_WALK_INPUT ADD COLUMN "
@@ -785,7 +786,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("SMT_ESMBG_WALK_INPUT", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
             ' 歩数入力
             sSQL = "ALTER TABLE SMT_ESMBG_WALK ADD COLUMN "
@@ -802,7 +803,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("SMT_ESMBG_WALK", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
             ' T_BASAL
             sSQL = "ALTER TABLE T_BASAL ADD COLUMN "
@@ -819,7 +820,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("T_BASAL", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
             '-- T_BASAL_INFO 
             sSQL = "ALTER TABLE T_BASAL_INFO ADD COLUMN "
@@ -832,7 +833,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("T_BASAL_INFO", "SYNC_KEY_DATETIME", "") = False Then DB.ExecuteSQL(sSQL, False)
 
             '-- T_BASAL_TEMP 
             sSQL = "ALTER TABLE T_BASAL_TEMP ADD COLUMN "
@@ -849,7 +850,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("T_BASAL_TEMP", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
             'ポンプ停止
             sSQL = "ALTER TABLE T_POMP_STOP ADD COLUMN "
@@ -866,7 +867,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("T_POMP_STOP", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
             sSQL = "ALTER TABLE T_FOOD ADD COLUMN "
             sSQL &= " DEVICE_ID LONG "
@@ -882,7 +883,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("T_FOOD", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             sSQL = "ALTER TABLE T_FOOD_PICTURE ADD COLUMN "
@@ -899,7 +900,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("T_FOOD_PICTURE", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             sSQL = "ALTER TABLE T_C48_INFO ADD COLUMN "
@@ -916,7 +917,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("T_C48_INFO", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             sSQL = "ALTER TABLE INF_TIMEZONE ADD COLUMN "
@@ -930,7 +931,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("INF_TIMEZONE", "DEVICE_ID", "") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             ' DATA_HINKAI
@@ -949,7 +950,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("DATA_HINKAI", "DELETE_FLG", "") = False Then DB.ExecuteSQL(sSQL, False)
 
             'T_BOLUS 
             sSQL = "ALTER TABLE T_BOLUS ADD COLUMN "
@@ -968,7 +969,7 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("TEXT", "nvarchar")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsColumn("T_BOLUS", "DELETE_FLG", "") = False Then DB.ExecuteSQL(sSQL, False)
 
 
             sSQL = "CREATE TABLE DATA_ESMBG_COMMENT("
@@ -1002,9 +1003,10 @@ Partial Public Class DBVersionUp
                 sSQL = sSQL.Replace("PrimaryKey", "PK_DATA_ESMBG_COMMENT")
             End If
 
-            DB.ExecuteSQL(sSQL, False)
+            If isExistsTable("DATA_ESMBG_COMMENT") = False Then DB.ExecuteSQL(sSQL, False)
 
-            ' Runs last, so a failure anywhere above leaves INF_PATIENT without CONFIRM_DATETIME.
+            ' Runs last, so a failure anywhere above leaves INF_PATIENT without CONFIRM_DATETIME,
+            ' and the next run goes through the step again (see the check at the top).
             sSQL = "ALTER TABLE INF_PATIENT ADD COLUMN "
             sSQL &= "  CONFIRM_DATETIME TEXT(14) "
 
@@ -1018,9 +1020,9 @@ Partial Public Class DBVersionUp
 
         Catch ex As Exception
             ' Any failing statement ends the step here. Later statements are not attempted,
-            ' earlier ones are not undone, and the exception is rethrown after logging so the
-            ' caller sees the failure. An ALTER that adds a column already present fails the
-            ' same way.
+            ' earlier ones are not undone (the next run skips them), and the exception is
+            ' rethrown after logging so the caller sees the failure. An ALTER whose first column
+            ' is missing but which adds another column already present fails the same way.
             LogLib.LogWriter.WriteActionLog(LogLib.LogWriter.OccuerdPointID.ADOERROR, CLASS_NAME, Diagnostics.EventLogEntryType.Error, ex.Message)
             My.Application.OutPutErr(System.Reflection.MethodBase.GetCurrentMethod().Name & " Error", ex)
             Throw

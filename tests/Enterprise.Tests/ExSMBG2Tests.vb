@@ -69,6 +69,28 @@ Public Class ExSMBG2Tests
     End Sub
 
     <Fact>
+    Public Sub VersionUp_ESMBGLinkStepStoppedAfterItsFirstTable_NextStartAddsTheRest()
+        Dim db As DBCommonVer2 = Connected()
+        ' A 2.0.1.39 database (its DB version steps done) whose last start stopped in the eSMBG link step after
+        ' WORK_ESMBG_GLUCOSE: the synced tables are still without their sync columns, INF_PATIENT without CONFIRM_DATETIME.
+        Dim synced As String() = {"T_EVENT", "T_MEMO", "T_INSULIN", "SMT_ESMBG_WALK_INPUT", "SMT_ESMBG_WALK", "T_BASAL", "T_BASAL_INFO",
+                                  "T_BASAL_TEMP", "T_POMP_STOP", "T_FOOD_PICTURE", "T_C48_INFO", "T_BOLUS"}
+        TestDb.Exec("UPDATE M_VERSION SET DB_PRIVATE_PART_NO = '39'; UPDATE DBVersion SET DBRevisionNo = '63';" &
+                    "CREATE TABLE WORK_ESMBG_GLUCOSE (ESMBG_ID TEXT(15)); ALTER TABLE INF_PATIENT DROP COLUMN CONFIRM_DATETIME;" &
+                    String.Concat(synced.Select(Function(t) "CREATE TABLE " & t & " (PATIENT_ID TEXT(15));")))
+
+        Using verUp As New DBVersionUp(db)
+            verUp.VersionUp()
+        End Using
+
+        Assert.All(synced, Sub(t) Assert.Contains("SYNC_KEY_DATETIME", Columns(t).Select(Function(c) c("name").ToString())))
+        Assert.Contains("CONFIRM_DATETIME", Columns("INF_PATIENT").Select(Function(c) c("name").ToString()))
+        Assert.Equal({"DATA_ESMBG_COMMENT", "M_INSULIN", "T_GLUCOSE_R", "WORK_ESMBG_INSULIN"},
+                     Column("SELECT name FROM sqlite_master WHERE name IN ('DATA_ESMBG_COMMENT', 'M_INSULIN', 'T_GLUCOSE_R', 'WORK_ESMBG_INSULIN') ORDER BY name"))
+        db.Disconnect()
+    End Sub
+
+    <Fact>
     Public Sub InitData_SeedsEmptyTables_ResetsFixedTexts_AndCopiesTheKarteOptions()
         Dim db As DBCommonVer2 = Connected()
         Using verUp As New DBVersionUp(db)
