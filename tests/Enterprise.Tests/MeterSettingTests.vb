@@ -201,4 +201,20 @@ Public Class MeterSettingTests
         Assert.Equal("Ward B", Assert.Single(Enumerable.Range(0, dao.GetRecordCount).Select(Function(i) dao.GetRecord(i).SetName)))
     End Sub
 
+    ' A 48-hour challenge send row (T_C48_SEND_INFO) read and written back keeps its first check's time of 1.5.
+    <Fact>
+    Public Sub CharengeSendInfo_LoadThenRegist_KeepsTheFractionOfTheTime()
+        Dim dao As New Mtr.Common.DataCharengeSendInfoDao(_db)
+        dao.CreateTbl()
+        TestDb.Exec("INSERT INTO T_C48_SEND_INFO (TERM_ID, ID, PATIENT_ID, CHECK_01_1, CHECK_01_1_TIME, CHECK_01_2_TIME, STATUS)" &
+                    " VALUES ('T1', '20250115083000', 'P1', 1, 1.5, 2.5, 1)")
+        dao.Load()
+        Dim rec As Mtr.Common.DataCharengeSendInfoDao.DataCharengeSendInfo = Assert.Single(dao.GetAll())
+        dao.Delete(dao.GetAll())
+        dao.Regist(rec)
+        Assert.Equal(1.5, CDbl(TestDb.Scalar("SELECT CHECK_01_1_TIME FROM T_C48_SEND_INFO")))
+        dao.Load()
+        Assert.Equal(1.5, Assert.Single(dao.GetAll()).Check01_1Time)
+    End Sub
+
 End Class

@@ -24,10 +24,7 @@ Public Class DataCharengeSendInfoDao
         Public Property StartDate As String
         Public Property EndDate As String
         Public Property Check01_1 As Integer
-        ''' <summary>
-        ''' This is the only time field typed Integer, while its column is FLOAT like the rest.
-        ''' </summary>
-        Public Property Check01_1Time As Integer
+        Public Property Check01_1Time As Double
         Public Property Check01_2 As Integer
         Public Property Check01_2Time As Double
         Public Property Check02_1 As Integer
@@ -102,10 +99,7 @@ Public Class DataCharengeSendInfoDao
             r.StartDate = CStr(Text.GetGCNbyDB(DbData.Rows(i)("START_DATE")))
             r.EndDate = CStr(Text.GetGCNbyDB(DbData.Rows(i)("END_DATE")))
             r.Check01_1 = CInt(Text.GetGCNbyDB(DbData.Rows(i)("CHECK_01_1")))
-            ' CInt rounds the FLOAT column to the nearest whole number, halves going to the even
-            ' side. For example, 2.5 is read as 2 and 3.5 as 4, so the fraction never reaches
-            ' Check01_1Time.
-            r.Check01_1Time = CInt(Text.GetGCNbyDB(DbData.Rows(i)("CHECK_01_1_TIME")))
+            r.Check01_1Time = CDbl(Text.GetGCNbyDB(DbData.Rows(i)("CHECK_01_1_TIME")))
             r.Check01_2 = CInt(Text.GetGCNbyDB(DbData.Rows(i)("CHECK_01_2")))
             r.Check01_2Time = CDbl(Text.GetGCNbyDB(DbData.Rows(i)("CHECK_01_2_TIME")))
             r.Check02_1 = CInt(Text.GetGCNbyDB_to_ZERO(DbData.Rows(i)("CHECK_02_1")))
