@@ -30,16 +30,17 @@ Public Class DBCheck
             End If
 
 
-            Dim DB As New Common.DBCommon
-            DB.SetMdb(ObjDbPath)
-            ' ConnectNew opens the SetMdb path (Connect opens only SMBG.config's dbPath).
-            DB.ConnectNew()
-            '状態の更新を確認
+            Using DB As New Common.DBCommon
+                DB.SetMdb(ObjDbPath)
+                ' ConnectNew opens the SetMdb path (Connect opens only SMBG.config's dbPath).
+                DB.ConnectNew()
+                '状態の更新を確認
 
-            Dim cmd_CState As String = GetDBStatus(DB)
-            If cmd_CState = "1" Then
-                Return True
-            End If
+                Dim cmd_CState As String = GetDBStatus(DB)
+                If cmd_CState = "1" Then
+                    Return True
+                End If
+            End Using
 
         Catch ex As Exception
         End Try
