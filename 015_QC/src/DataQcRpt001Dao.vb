@@ -8,7 +8,7 @@ Imports LogLib
 ''' <summary>
 ''' Data access for DATA_QC_RPT_001. Each instance opens its own connection when created, and it
 ''' stays open until Disconnect is called. Methods log their errors and do not rethrow them, except
-''' Insert.
+''' Insert and Regist.
 ''' </summary>
 Public Class DataQcRpt001Dao
 
@@ -170,7 +170,7 @@ Public Class DataQcRpt001Dao
     ''' <summary>
     ''' Decides between insert and update by searching the list from the last Loadbyp, not the
     ''' database. Load the same key first. Otherwise an existing row is treated as new and inserted
-    ''' again. Errors from Insert and Update are logged here and the caller is not told.
+    ''' again. Errors from Insert and Update are logged here and then passed on to the caller.
     ''' </summary>
     Public Sub Regist(ByVal prmData As DataQcRpt001)
         Dim chk As Boolean
@@ -203,6 +203,7 @@ Public Class DataQcRpt001Dao
                       "Regist",
                       QCCommon.Log_Level.ERROR,
                       ex.Message)
+            Throw
 
         End Try
 
@@ -275,8 +276,8 @@ Public Class DataQcRpt001Dao
 #End Region
 
     ''' <summary>
-    ''' Public and without its own error handling, so exceptions reach the caller. Regist catches
-    ''' them, but a direct caller must do so itself.
+    ''' Public and without its own error handling, so exceptions reach the caller. Regist logs them
+    ''' and passes them on.
     ''' </summary>
     Public Sub Insert(ByVal prmData As DataQcRpt001)
 

@@ -106,7 +106,7 @@ Public Class DataQcRpt003Dao
     ''' <summary>
     ''' Updates on a match of all three key fields, otherwise inserts. The check looks only at
     ''' Lists, not the table, so Loadbyp for the same key must run first. Errors from Insert or
-    ''' Update are logged here and not rethrown.
+    ''' Update are logged here and then rethrown.
     ''' </summary>
     Public Sub Regist(prmData As Record)
         Try
@@ -131,6 +131,7 @@ Public Class DataQcRpt003Dao
         Catch ex As Exception
 			WriteActionLog(CType(4, OccuerdPointID), CLASS_NAME, EventLogEntryType.Error, ex.Message)
 			OutputLog(CLASS_NAME, "Regist", OutputLogCategory.Exception, ex.Message)
+			Throw
 		End Try
     End Sub
 
@@ -166,7 +167,7 @@ Public Class DataQcRpt003Dao
 	End Sub
 
 	''' <summary>
-	''' This is public and has no Try, so unlike Regist it passes database errors to the caller.
+	''' This is public and has no Try, so it passes database errors to the caller, as Regist does.
 	''' Numbers go in unquoted, and text goes in quoted and escaped.
 	''' </summary>
 	Public Sub Insert(prmData As Record)

@@ -354,4 +354,26 @@ Public Class QCTests
         Assert.StartsWith("""Serial number"",", lines(0))
     End Sub
 
+    ' Regist picks insert or update from its last Loadbyp, so a staging row registered twice after one load
+    ' is inserted twice: the key violation reaches the caller instead of the second values passing as saved.
+    <Fact>
+    Public Sub Staging_RegistOfARowAlreadyRegisteredSinceTheLoad_FailureReachesTheCaller()
+        Dim term As String = Environment.MachineName
+        Dim dao1 As New QC.DataQcRpt001Dao, dao2 As New QC.DataQcRpt002Dao, dao3 As New QC.DataQcRpt003Dao
+        Try
+            dao1.Loadbyp(term, "1", "0") : dao2.Loadbyp(term, "1", "0") : dao3.Loadbyp(term, "1", "0")
+            Dim r1 As New QC.DataQcRpt001Dao.DataQcRpt001 With {.TermId = term, .GroupSeq = 1, .DataSeq = 0, .SerialNo = "S1001"}
+            Dim r2 As New QC.DataQcRpt002Dao.Record With {.TermId = term, .GroupSeq = 1, .DataSeq = 0, .SerialNo = "S1001"}
+            Dim r3 As New QC.DataQcRpt003Dao.Record With {.TermId = term, .GroupSeq = 1, .DataSeq = 0, .SerialNo = "S1001"}
+            dao1.Regist(r1) : dao2.Regist(r2) : dao3.Regist(r3)
+            r1.SerialNo = "S1002" : r2.SerialNo = "S1002" : r3.SerialNo = "S1002"
+            Assert.ThrowsAny(Of Exception)(Sub() dao1.Regist(r1))
+            Assert.ThrowsAny(Of Exception)(Sub() dao2.Regist(r2))
+            Assert.ThrowsAny(Of Exception)(Sub() dao3.Regist(r3))
+            Assert.Equal("S1001", CStr(TestDb.Scalar("SELECT SERIAL_NO FROM DATA_QC_RPT_001")))
+        Finally
+            dao1.Disconnect() : dao2.Disconnect() : dao3.Disconnect()
+        End Try
+    End Sub
+
 End Class
