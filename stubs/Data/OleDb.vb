@@ -215,7 +215,7 @@ Namespace Global.System.Data.OleDb
         Public Property SelectCommand As OleDbCommand
 
         Public Function Fill(ByVal table As DataTable) As Integer
-            Using reader As DbDataReader = SelectCommand.ExecuteReader()
+            Using cmd As SqliteCommand = SelectCommand.Build(), reader As DbDataReader = cmd.ExecuteReader()
                 Return SqliteDialect.Load(reader, table)
             End Using
         End Function

@@ -404,6 +404,42 @@ Public Class PatientImportTests
         End Try
     End Sub
 
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Function readlink(ByVal path As String, ByVal buf As Byte(), ByVal size As IntPtr) As IntPtr
+    End Function
+
+    ''' <summary>How many of this process's open files are the given file (Linux /proc/self/fd).</summary>
+    Private Shared Function OpenHandles(ByVal file As String) As Integer
+        Dim buf(4095) As Byte
+        Return Directory.GetFileSystemEntries("/proc/self/fd").Count(Function(fd)
+                                                                        Dim n As Integer = readlink(fd, buf, New IntPtr(buf.Length)).ToInt32
+                                                                        Return n > 0 AndAlso System.Text.Encoding.UTF8.GetString(buf, 0, n) = file
+                                                                    End Function)
+    End Function
+
+    ' The status check opens the status database named by DbchkPath_1 and closes it again, whether it reads
+    ' the status or fails to (no INF_DB_STATUS table).
+    <Fact>
+    Public Sub DbStatusCheck_ClosesTheStatusDatabase()
+        TestDb.Create()
+        Dim status As String = Path.Combine(Path.GetDirectoryName(TestDb.DbPath), "status.db")
+        Dim empty As String = Path.Combine(Path.GetDirectoryName(TestDb.DbPath), "empty.db")
+        TestDb.Exec("CREATE TABLE INF_DB_STATUS (DB_STATUS TEXT(1)); INSERT INTO INF_DB_STATUS VALUES ('1')", status)
+        TestDb.Exec("CREATE TABLE OTHER (A TEXT(1))", empty)
+        Try
+            Using check As New DBCheck
+                TestDb.SetConfig("SVDBCheck.config", "env", "DbchkPath_1", status)
+                Assert.True(check.IsDBStatusOn())
+                Assert.Equal(0, OpenHandles(status))
+                TestDb.SetConfig("SVDBCheck.config", "env", "DbchkPath_1", empty)
+                Assert.False(check.IsDBStatusOn())
+                Assert.Equal(0, OpenHandles(empty))
+            End Using
+        Finally
+            TestDb.SetConfig("SVDBCheck.config", "env", "DbchkPath_1", "SMBG.db")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub DebugLogSwitch_TrayStart_AndEnd()
         Dim frm As Frm_PatientImport = Start()
