@@ -66,7 +66,9 @@ Public Class MSSubFormAllDeleteQcData
         Try
             mclsDataPOCTDeviceDao = Nothing
             mclsDataQCDataDao = Nothing
-            ' Only the references are dropped here; the connection is not closed by this handler.
+            ' Closes the connection opened on load; Dispose passes over it when the load could not
+            ' connect.
+            _db.Dispose()
             _db = Nothing
 
         Catch ex As Exception

@@ -480,6 +480,21 @@ Public Class CalritixTests
         End Using
     End Sub
 
+    ' Job 7, bulk delete of QC data: closing the dialog closes the connection it opened on load.
+    <Fact>
+    Public Sub MeterSettings_QcDeleteDialogClosed_ClosesItsConnection()
+        NewDb()
+        Dim db As Object = Nothing
+        Using answers As New Answerer
+            ' As FormSetParam's QC data button opens it.
+            OnDialog(Of MSSubFormAllDeleteQcData)(Sub(dlg) db = Member(dlg, "_db"))
+            Using dlg As New MSSubFormAllDeleteQcData
+                dlg.ShowDialog()
+            End Using
+        End Using
+        Assert.Equal(ConnectionState.Closed, CType(Member(Member(db, "_con"), "State"), ConnectionState))
+    End Sub
+
     ' Job 8: the error-log button opens the meter error log screen; the meter's log (count, then each entry)
     ' is saved once and listed with the error master's number and explanation.
     <Fact>
