@@ -734,6 +734,7 @@ Public Class FormSubMeasResultList
                 If p_UnSendFileCount = Directory.GetFiles(p_PoctUnsendDir).Length = False Then
 
                     MessageBox.Show("It was not output to send destination folder." & vbNewLine & "File is output to unsent folder.", "CALRITIX")
+                    IsCsvExport = False
                     Exit Sub
                 End If
             End If
@@ -764,6 +765,7 @@ Public Class FormSubMeasResultList
 
         Catch ex As Exception
             MyCommon.OutputLog(CLASS_NAME, "p_MeasExportExited", 1, "p_MeasExportExited Error. " & ex.Message)
+            IsCsvExport = False
 
         End Try
     End Sub

@@ -831,6 +831,29 @@ Public Class CalritixTests
         End Using
     End Sub
 
+    ' Rule: when the resend's exporter (MeasExport2.exe, not in these files) ends with its file in the unsent
+    ' folder, the results list takes grid clicks again.
+    <Fact>
+    Public Sub MeasResults_ResendLeftInUnsentFolder_TakesClicksAgain()
+        NewDb()
+        SeedOrders()
+        Using answers As New Answerer
+            WithListForm(New FormSubMeasResultList, Sub(frm)
+                Click(frm, "btnSearch_Click")
+                Dim unsent As String = Path.Combine(Path.GetDirectoryName(TestDb.DbPath), "PoctUnsend")
+                Directory.CreateDirectory(unsent)
+                ' As the resend click and CsvExportOmron leave them once the exporter has started.
+                SetMember(frm, "p_PoctUnsendDir", unsent)
+                SetMember(frm, "p_UnSendFileCount", 0)
+                SetMember(frm, "IsCsvExport", True)
+                File.WriteAllText(Path.Combine(unsent, "GDATA_1.csv"), "")
+                CallPrivate(frm, "p_MeasExportExited", Nothing, EventArgs.Empty)
+                Assert.Contains("File is output to unsent folder.", answers.Texts.Last())
+                Assert.False(CBool(Member(frm, "IsCsvExport")))
+            End Sub)
+        End Using
+    End Sub
+
     ' Rule: a reading for an order number whose row on that date is completed, while another date is
     ' still open, is matched to the open order on the other date.
     <Fact>
