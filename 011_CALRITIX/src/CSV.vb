@@ -70,6 +70,7 @@ Public Class CSV
             prmDb.CommitTransaction()
 
         Catch ex As Exception
+            prmDb.RollbackTransaction()
             result.ReadCnt = 0
             MessageBox.Show("Unable to register HCP information." & ex.Message, "HCP import")
             Throw
