@@ -34,6 +34,7 @@ Public Class MSSubFormAllDeleteMeasData
     Private Sub MSSubFormAllDeleteMeasData_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         Try
             mclsDataHinkaiDao = Nothing
+            _db.Dispose()
             _db = Nothing
         Catch ex As Exception
             MsgBox("MSSubFormAllDeleteMeasData_Disposed Error:" & ex.Message, MsgBoxStyle.SystemModal)

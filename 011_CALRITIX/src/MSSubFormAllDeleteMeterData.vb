@@ -79,6 +79,7 @@ Public Class MSSubFormAllDeleteMeterData
             mclsDataMeterPoctPnameDao = Nothing
             mclsDataMeterPoctUnameDao = Nothing
 
+            _db.Dispose()
             _db = Nothing
         Catch ex As Exception
             MsgBox("MSSubFormAllDeleteMeterData_Disposed Error:" & ex.Message, MsgBoxStyle.SystemModal)

@@ -57,6 +57,7 @@ Public Class MSSubFormAllDeleteOrderData
                                 e As System.EventArgs) Handles Me.Disposed
         Try
             mclsDataOrderDao = Nothing
+            _db.Dispose()
             _db = Nothing
 
         Catch ex As Exception
